@@ -1,0 +1,55 @@
+Partial Class Feuille2
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents mnuregl As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnumonocourb As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnumulticourb As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnutraitement As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnurev As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnufiltre As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnulang As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents dispmod_screen As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents dispmod_printer As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents dispscr_other As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents dispptr_other As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents dispmod As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnufiltermod As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnufractal As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnulogscale As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnufont As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnurestorpersod As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnudiv As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnudatafiles As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuimages As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnudrawings As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuworkingdirs As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnu_unlock As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuenviron As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuasso As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnufcolor As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuhcolor As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents m1color As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents bmpbmc As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents bmcbmp As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents cbitmpaps As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuopt As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuassist As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents testicon As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents test_printer As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnupropos As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuregister As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnumodule3 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnutrace As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents defequat2 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents genercase1 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tracbellows1 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents belapp1 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents calcequat2 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuequa2 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnusuite12 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnusuite22 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnusuitecpar2 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnusuites11 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnusuitberno2 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnusuitecomp2 As System.Windows.Forms.ToolStripMenuItem
+End Class
