@@ -470,7 +470,19 @@ sortie1:
             Case 1 : progajout1("disp", "")
             Case 2 : progajout2("disp")
             Case 3 : progajout3("disp", "")
+            Case 4 : progajout4("disp")
         End Select
+    End Sub
+
+    ' "progajout": the user picks the way the points are added, then dispajout starts it.
+    Sub progajout()
+        Dim paj As Short
+        If langue = "F" Then
+            paj = Val(InputBox("1 : insertion de points" & q & "2 : positionnement manuel ou automatique" & q & "3 : courbe par courbe" & q & "4 : en ordre croissant", mess(37, 0), "1"))
+        Else
+            paj = Val(InputBox("1 : insert points" & q & "2 : manual or automatic positioning" & q & "3 : curve by curve" & q & "4 : in increasing order", mess(37, 0), "1"))
+        End If
+        If paj >= 1 And paj <= 4 Then dispajout(paj)
     End Sub
 
     Public Sub majcurv(ByRef f As Short, ByRef nump As Integer)

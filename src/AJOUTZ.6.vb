@@ -291,7 +291,7 @@ Partial Module AJOUTZ
 
     End Function
     
-    Public Function cheksingle(ByVal tochek As String, ByVal bet1v As Single, ByVal bet2v As Single) As String
+    Public Function cheksingle(ByVal tochek As String, Optional ByVal bet1v As Single = Single.MinValue, Optional ByVal bet2v As Single = Single.MaxValue) As String
 		
 		Dim larg1 As String
 		Dim larg2 As String

@@ -11,7 +11,7 @@ Partial Module displayz
     '         ****************************************
     '         *           ACTIVATION OU NOM DU PANEL  *
     '         ****************************************
-	Sub drz_print(ByVal dpj0 As Short, ByVal dst0 As Short, ByRef stra As String, ByRef l As Short, ByRef sv As Short)
+	Sub drz_print(ByVal dpj0 As Short, ByVal dst0 As Short, ByRef stra As String, Optional ByRef l As Short = 0, Optional ByRef sv As Short = 0)
 		Dim vfrm As Short
 		Dim vimg As Short
 		Dim strnom As Short
@@ -253,7 +253,7 @@ Partial Module displayz
     '         ****************************************
     '         *           ACTIVATION OU NOM DU PANEL  *
     '         ****************************************
-	Sub drz_cls(ByVal dpj0 As Short, ByVal dst0 As Short)
+	Sub drz_cls(ByVal dpj0 As Short, Optional ByVal dst0 As Short = 0)
 		Dim dpj1 As Short
 		Dim dpj2 As Short
 		Dim strnbdessous As Short
@@ -502,7 +502,7 @@ Partial Module displayz
 	End Function
 
     '               directions
-	Sub drz_currentx(ByVal dpj0 As Short, ByVal dst0 As Short, ByRef p As Single, ByRef m As Short, ByRef n As Short)
+	Sub drz_currentx(ByVal dpj0 As Short, ByVal dst0 As Short, ByRef p As Single, Optional ByRef m As Short = 0, Optional ByRef n As Short = 0)
 		Dim reset As Short
 		Dim newp As Single
 		Dim answer As Short
@@ -587,7 +587,7 @@ Partial Module displayz
 	End Sub
 
     '               directions
-	Sub drz_currenty(ByVal dpj0 As Short, ByVal dst0 As Short, ByRef p As Single, ByRef m As Short, ByRef n As Short)
+	Sub drz_currenty(ByVal dpj0 As Short, ByVal dst0 As Short, ByRef p As Single, Optional ByRef m As Short = 0, Optional ByRef n As Short = 0)
 		Dim reset As Short
 		Dim newp As Single
 		Dim answer As Short
@@ -877,7 +877,7 @@ Partial Module displayz
 	End Sub
 
     '               FontSize
-	Function drs_fontsize(ByVal dpj0 As Short, ByVal dst0 As Short) As Single
+	Function drs_fontsize(ByVal dpj0 As Short, Optional ByVal dst0 As Short = 0) As Single
 		Dim nbmots As Short
 		Dim strnrde As Short
 
@@ -1037,9 +1037,9 @@ Partial Module displayz
 			If typ = "image" Then
 				If dpj0 = 11 Or dpj0 = 191 Then
 					' 1440 twips make an inch, so at 96 DPI, 1440 twips become 96 pixels.
-					dpj3.Left = CInt(Support.TwipsToPixelsX(l))
+					dpj3.Left = CInt(VB6.Support.TwipsToPixelsX(l))
 				Else
-					dpj2.Left = CInt(Support.TwipsToPixelsX(l))
+					dpj2.Left = CInt(VB6.Support.TwipsToPixelsX(l))
 				End If
 			Else
 
@@ -1099,12 +1099,12 @@ Partial Module displayz
 		If spfm = 1 Then
 			If typ = "image" Then
 				If dpj0 = 11 Or dpj0 = 191 Then
-					dpj3.Top = CInt(Support.TwipsToPixelsY(t))
+					dpj3.Top = CInt(VB6.Support.TwipsToPixelsY(t))
 				Else
-					dpj2.Top = CInt(Support.TwipsToPixelsY(t))
+					dpj2.Top = CInt(VB6.Support.TwipsToPixelsY(t))
 				End If
 			Else
-				dpj1.Top = CInt(Support.TwipsToPixelsY(t))
+				dpj1.Top = CInt(VB6.Support.TwipsToPixelsY(t))
 			End If
 		Else
 			If typ = "image" Then
@@ -1429,7 +1429,7 @@ Partial Module displayz
     '         *************************************************************
     '         *          DRAW LINE
     '         *************************************************************
-	Sub drz_line(ByVal dpj0 As Short, ByVal dst0 As Short, ByVal a1 As Single, ByVal a2 As Single, ByVal a3 As Single, ByVal a4 As Single, ByRef p1 As Short, ByRef p2 As Short, ByRef c1 As Integer, ByRef p3 As String)
+	Sub drz_line(ByVal dpj0 As Short, ByVal dst0 As Short, ByVal a1 As Single, ByVal a2 As Single, ByVal a3 As Single, ByVal a4 As Single, Optional ByRef p1 As Short = 0, Optional ByRef p2 As Short = 0, Optional ByRef c1 As Integer = 0, Optional ByRef p3 As String = "")
 		Dim dpj1 As Short
 		Dim dpj2 As Short
 		Dim bf1 As Short
@@ -2480,7 +2480,7 @@ Partial Module displayz
 	End Sub
 
     '           direct macro : pre-load
-	Sub drz_load(ByVal dpj0 As Short, ByVal dst0 As Short)
+	Sub drz_load(ByVal dpj0 As Short, Optional ByVal dst0 As Short = 0)
 
     'ACTION DEJA REALISEE ?
 		pre_init(dpj0)
@@ -3126,7 +3126,7 @@ Partial Module displayz
     '         *************************************************************
     '         *          FORECOLOR
     '         *************************************************************
-	Function drs_forecolor(ByVal dpj0 As Short, ByVal dst0 As Short) As Integer
+	Function drs_forecolor(ByVal dpj0 As Short, Optional ByVal dst0 As Short = 0) As Integer
 		Dim strnbdessous As Short
 		Dim typ As String
 		Dim teststd As String
@@ -5145,7 +5145,7 @@ Partial Module displayz
 
 	End Function
 
-	Sub drz_showmodal(ByVal dpj0 As Short, ByVal dst0 As Short, Optional ByVal sim As Short = 0)
+	Sub drz_showmodal(ByVal dpj0 As Short, Optional ByVal dst0 As Short = 0, Optional ByVal sim As Short = 0)
 
 		Dim goon As Short
 		Dim oy As System.Windows.Forms.Form

@@ -46,7 +46,6 @@ Partial Module EQUAZ
 	'        defs of constants
 	'*****************************
 	Public Const nodif As Single = 0.0001 ' coordinate difference not significant - {mm}
-	Public Const anodif As Single = 0.03 ' angle difference not significant - degree sexag.
 	Public Const ovrmargin As Short = 5 ' overlap margin [mm]
 	Public Const rad2 As Single = 2.0! 'diameter multiplier to determine tubes direction (radius = diam/2)
 	''' <summary>

@@ -10,7 +10,7 @@ Partial Module MESSAGIZ
 	''' param2 picks what an unrecognised answer becomes: "" or "non" give "N", "oui" gives "O", and
 	''' "undef" gives "undef". Any other param2 leaves the result as "".
 	''' </summary>
-	Function noyes(ByVal param1 As String, ByVal param2 As String) As String
+	Function noyes(ByVal param1 As String, Optional ByVal param2 As String = "") As String
 		
 		' Stays "" when param2 matches none of the four modes, so the caller gets an empty string
 		' and not "O" or "N".

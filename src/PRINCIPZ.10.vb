@@ -295,7 +295,7 @@ Done:
                     End If
                 End If
                 If Not direxists(director) Then
-                    k = "c:\temp\313"
+                    k = director
                     ret313 = make_dir(k)
                 End If
                 ' The message appears only if a make_dir call ran and returned a positive value.

@@ -6,10 +6,6 @@ Partial Module PRINCIPZ
 
     '-----unit data------------------------------------------------------------
 
-    Public Const txgreyp As Integer = &HC0C0C0 'gray pale
-    Public Const txgrey3p As Integer = &H808080 'gray 3 0 pour legendes
-    Public Const txorangep As Integer = &H3475BF 'orange pale
-    Public Const txchocol As Integer = &H1E69D2 'chocolat
 
     '-----unit code------------------------------------------------------------
 
@@ -40,19 +36,19 @@ Partial Module PRINCIPZ
 
         Select Case nf
             Case 0
-                filename = "c:\temp\313\control" & l & ".doc"
+                filename = director & "\control" & l & ".doc"
                 var_type = 0
                 status = popen(var_type, filename, newfn(0, 1), "o", 0, 1)
                 If testkit(4) Then opnfn = 0 : Exit Function
             Case 1
                 prf = "\image1"
-                filename = "c:\temp\313\" & prf & ".doc"
+                filename = director & "\" & prf & ".doc"
                 status = popen(0, filename, newfn(1, 1), "a", 0, 1)
                 If testkit(4) Then opnfn = 0 : Exit Function
                 dbgfileopen1 = 1
             Case 2
                 prf = "\faba"
-				filename = "c:\temp\313\" & prf & ".txt"
+				filename = director & "\" & prf & ".txt"
 				' fabnom keeps this path for use outside this routine.
 				fabnom = filename
 				status = popen(0, fabnom, newfn(2, 1), "a", 0, 1)
@@ -60,7 +56,7 @@ Partial Module PRINCIPZ
                 numer1 = 1
             Case 3
                 prf = "\dbgmdl" & CStr(indmdl)
-                filename = "c:\temp\313\" & prf & ".doc"
+                filename = director & "\" & prf & ".doc"
                 status = popen(0, filename, newfn(3, 1), "a", 0, 1)
                 If testkit(4) Then opnfn = 0 : Exit Function
             Case 4
@@ -68,7 +64,7 @@ Partial Module PRINCIPZ
                 ' empty newfm entry selects the default.
                 If newfm(4) = "" Then
                     prf = "\gradu"
-                    filename = "c:\temp\313\" & prf & ".doc"
+                    filename = director & "\" & prf & ".doc"
                     status = popen(0, filename, newfn(4, 1), "o", 0, 1)
                 Else
                     filename = newfm(4)
@@ -79,14 +75,14 @@ Partial Module PRINCIPZ
                 If varquit = "O" Then opnfn = 0 : Exit Function
             Case 5
                 prf = "\image2"
-                filename = "c:\temp\313\" & prf & ".doc"
+                filename = director & "\" & prf & ".doc"
                 status = popen(0, filename, newfn(5, 1), "a", 0, 1)
                 If testkit(4) Then opnfn = 0 : Exit Function
                 dbgfileopen2 = 1
             Case 6
                 If newfm(6) = "" Then
                     prf = "\graphisme"
-                    filename = "c:\temp\313\" & prf & ".doc"
+                    filename = director & "\" & prf & ".doc"
                     status = popen(0, filename, newfn(6, 1), "o", 0, 1)
                 Else
                     filename = newfm(6)
@@ -96,7 +92,7 @@ Partial Module PRINCIPZ
             Case 7
                 If newfm(7) = "" Then
                     prf = "\curxy" & l
-                    filename = "c:\temp\313\" & prf & ".doc"
+                    filename = director & "\" & prf & ".doc"
                     status = popen(-1, filename, newfn(7, 1), "o", 0, 1)
                 Else
                     filename = newfm(7)
@@ -115,7 +111,7 @@ Partial Module PRINCIPZ
             Case 9
                 If newfm(9) = "" Then
                     prf = "\balgappli"
-                    filename = "c:\temp\313\" & prf & ".txt"
+                    filename = director & "\" & prf & ".txt"
                     status = popen(0, filename, newfn(9, 1), "o", 0, 1)
                 Else
                     filename = newfm(9)
@@ -124,7 +120,7 @@ Partial Module PRINCIPZ
             Case 10
                 If newfm(10) = "" Then
                     prf = "\statistics"
-                    filename = "c:\temp\313\" & prf & ".txt"
+                    filename = director & "\" & prf & ".txt"
                 Else
                     filename = newfm(10)
                 End If
@@ -139,7 +135,7 @@ Partial Module PRINCIPZ
             Case 11
                 If newfm(11) = "" Then
                     prf = "\prngrf"
-                    filename = "c:\temp\313\" & prf & ".txt"
+                    filename = director & "\" & prf & ".txt"
                 Else
                     filename = newfm(11)
                 End If
@@ -152,7 +148,7 @@ Partial Module PRINCIPZ
             Case 12
                 If newfm(12) = "" Then
                     prf = "\prnclass"
-                    filename = "c:\temp\313\" & prf & ".doc"
+                    filename = director & "\" & prf & ".doc"
                     status = popen(0, filename, newfn(12, 1), "o", 0, 1)
                 Else
                     filename = newfm(12)
@@ -162,7 +158,7 @@ Partial Module PRINCIPZ
             Case 13
                 If newfm(13) = "" Then
                     prf = "\f1image"
-                    filename = "c:\temp\313\" & prf & ".doc"
+                    filename = director & "\" & prf & ".doc"
                     status = popen(0, filename, newfn(13, 1), "o", 0, 1)
                 Else
                     filename = newfm(13)
@@ -172,7 +168,7 @@ Partial Module PRINCIPZ
             Case 14
                 If newfm(14) = "" Then
                     prf = "\extenduser"
-                    filename = "c:\temp\313\" & prf & ".doc"
+                    filename = director & "\" & prf & ".doc"
                     status = popen(0, filename, newfn(14, 1), "o", 0, 1)
                 Else
                     filename = newfm(14)

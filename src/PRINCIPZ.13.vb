@@ -2,7 +2,6 @@ Partial Module PRINCIPZ
 
 
     Private hc As String
-    Public Const vb_red As Integer = &HFF
     'subprogopnb
     'acces operateur
     'acces axess
@@ -11,7 +10,6 @@ Partial Module PRINCIPZ
     '   twipspix
 
 
-    Public Const logscaleinv As Double = 0.001
     'old filtre
 
 

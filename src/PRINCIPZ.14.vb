@@ -173,6 +173,8 @@ Partial Module PRINCIPZ
         ddevb3
         ddeml
         ddemsg
+        DDEmanual
+        DDEautom
     End Enum
 
     Enum deblog

@@ -22,7 +22,7 @@ Partial Module PRINCIPZ
             FixedLength = S & Space(CShort(limit - LenSofar))
         End If
     End Function
-    Function chekinteger(ByRef tochek As String, ByVal bet1 As Integer, ByVal bet2 As Integer) As String
+    Function chekinteger(ByRef tochek As String, Optional ByVal bet1 As Integer = Integer.MinValue, Optional ByVal bet2 As Integer = Integer.MaxValue) As String
         If isi13numerik(tochek) = False Then
             chekinteger = "nonum"
             Exit Function

@@ -398,7 +398,7 @@ L20:
  GoTo L22
  End Select
  abc = abc + 1
- aa = Chr$(64 + abc)
+ aa = Chr(64 + abc)
  txtpresave = aa & "#"
  Resume L21
 L21:
@@ -439,7 +439,7 @@ Dim afterwindir As String
 Dim windir As String
 Dim windirex As String
 Dim ilen As Integer
-windir = New String(Chr$(0), 145)
+windir = New String(Chr(0), 145)
 ' The API returns the copied length, or 0 on failure, which leaves an empty string and a result of
 ' "\".
 ilen = GetWindowsDirectory(windir, 145)
@@ -460,7 +460,7 @@ End Function
 Function GetwindowsSysDir() As String
 Dim iLen As Integer
 Dim SysDir As String
-SysDir = New String(Chr$(0), 145)
+SysDir = New String(Chr(0), 145)
 iLen = GetSystemDirectory(SysDir, 145)
 SysDir = Left(SysDir, iLen)
 If Right$(SysDir, 1) <> "\" Then

@@ -152,15 +152,6 @@ Partial Module PRINCIPZ
     Public Const cpueval As Short = 500
     Public Const ddelinktime As Short = 1500
 
-    ''' <summary>
-    ''' A module field of this enum starts at 0, so vddemethod is xlpaste until something assigns
-    ''' wm_set_text.
-    ''' </summary>
-    Public Enum eddemethod 'filter method coding
-        xlpaste = 0
-        wm_set_text = 1
-    End Enum
-
     ' filter method (copy/paste or use ddeclient adapted from vdb6:
     Public vddemethod As eddemethod
 
@@ -934,5 +925,106 @@ Partial Module PRINCIPZ
     Public dpj2scal(13, 2, 2) As Short
     Public f13partab(5) As String
     Public restab(10) As String
+
+    '===================================================================================
+    ' The start: sets what the modules read and nothing else sets, runs the start-up
+    ' routines and the registration check, then shows Feuille2 until proxbye sets
+    ' modlaunch to "progdied", running the job that each menu leaves in modlaunch.
+    '===================================================================================
+    Public Sub Mainpoint()
+        Dim fil As String
+        spfm = 1
+        tpfm = 2
+        q = vbCrLf
+        nl = vbCrLf
+        mydocuments = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+        ' c:\temp\313 of the Windows edition: the working folder is now the user's own.
+        director = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\313"
+        If Not direxists(director) Then make_dir(director)
+        datfile = "trace313.dat"
+        fuldatfile = director & "\" & datfile
+        soapfile = director & "\soap.par"
+        uidfile = director & "\uid.par"
+        sysdir = GetwindowsSysDir()
+        vddemethod = eddemethod.ddeml
+        setlang()
+        readreg()
+        initfont()
+        initperm()
+        initdoc()
+        initdrz()
+        initnewfn()
+        initgotab()
+        initres()
+        evalcpu()
+        regctl(0)
+        ' A .xy file given on the command line is plotted at once.
+        fil = vb6commandbug(Command())
+        If LCase(Right(fil, 3)) = ".xy" Then
+            progentry(fil)
+            modlaunch = ""
+        End If
+        Do Until modlaunch = "progdied"
+            drz_showmodal(2, 0, 0)
+            fil = modlaunch
+            modlaunch = ""
+            launchmod(fil)
+        Loop
+    End Sub
+
+    ' Runs the job whose code a menu of Feuille2 left in modlaunch.
+    Public Sub launchmod(ByVal code As String)
+        Select Case code
+            Case "progentry" : progentry("")
+            Case "progopen" : progopen()
+            Case "pictur" : pictur()
+            Case "monaperçu" : prog2apers()
+            Case "progequa" : progequa()
+            Case "progcad", "tracbellows" : progcad()
+            Case "progbalg" : progbalg()
+            Case "suites logistic 1" : progsuitc()
+            Case "suites logistic 2" : progsuitd()
+            Case "suites chrono param" : progsuitcp()
+            Case "suites bernouilli" : progsuitf()
+            Case "suites complex jo" : progsuite()
+            Case "suites complex ju" : progsuiteg(0, 0, 0, 0, 0)
+            Case "fractales" : environdivt()
+            Case "dbmdl" : progdbmdl()
+            Case "proggrille" : proggrille("")
+            Case "proglink" : proglink()
+            Case "progajout" : progajout()
+            Case "suppression" : suppression()
+            Case "programme" : programme()
+            Case "progintero" : progintero()
+            Case "détection" : détection()
+            Case "progimport" : progimport()
+            Case "fusion" : fusion()
+            Case "sauvegarder" : CENTERZ.save()
+            Case "unlock" : progunlok()
+            Case "paramfile" : paramfiles()
+            Case "symxy" : symyx()
+            Case "traitement-mono" : traitementmono()
+            Case "traitement-multi" : traitementmulti()
+            Case "filter" : progFilter()
+            Case "regression" : regression()
+            Case "regclass" : regclass()
+            Case "critere" : linrelati()
+            Case "deseason" : désaison()
+            Case "test" : test()
+            Case "progsoap" : callfig()
+            Case "progrealtime" : progrealtime()
+            Case "progcurrencies" : progcurrencies()
+            Case "dispmod_screen" : dispcaps1()
+            Case "dispmod_printer" : dispcaps2()
+            Case "dispscr_other" : dispcaps3()
+            Case "dispptr_other" : dispcaps4()
+            Case "resolution" : progresol()
+            Case "reglage" : progreglo()
+            Case "assist" : progassist()
+            Case "àpropos" : progabout()
+            Case "register" : register()
+            Case "progend" : proxbye()
+        End Select
+    End Sub
 
 End Module

@@ -405,7 +405,7 @@ Endo:   Resume Next
         Exit Sub
 Endo:   Resume Next
     End Sub
-    Public Sub dialog_cancelerror(ByVal dpj0 As Short, ByVal vf As Short, Optional ByVal typed As String = "")
+    Public Sub dialog_cancelerror(ByVal dpj0 As Short, Optional ByVal vf As Short = -1, Optional ByVal typed As String = "")
         'Cette fonctionnalité n'est pas indispensable pour la migration
         Dim tp As Short
         If (tpfm = 0 And 0) Then

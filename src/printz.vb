@@ -287,7 +287,7 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
     ''' used; any other n shows it and leaves lx at 0. With m 1, p is added to the x read back by
     ''' prs_currentx.
     ''' </summary>
-    Public Sub prz_currentx(ByRef p As Single, ByRef m As Short, ByRef n As Short)
+    Public Sub prz_currentx(ByRef p As Single, Optional ByRef m As Short = 0, Optional ByRef n As Short = 0)
 
         Dim lx As Single
         Dim v As Short
@@ -385,7 +385,7 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
     ''' Same rules as prz_currentx, but for y. The tune offsets come from column 1 instead of column
     ''' 2.
     ''' </summary>
-    Public Sub prz_currenty(ByRef p As Single, ByRef m As Short, ByRef n As Short)
+    Public Sub prz_currenty(ByRef p As Single, Optional ByRef m As Short = 0, Optional ByRef n As Short = 0)
 
         Dim ly As Single
         Dim v As Short
@@ -477,7 +477,7 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
     ''' outline and "BF" for a filled box. A c1 of -1 takes the fore color from dpjparp(1), and
     ''' since c1 is ByRef that color is written back to the caller.
     ''' </summary>
-    Public Sub prz_line(ByRef a1 As Single, ByRef a2 As Single, ByRef a3 As Single, ByRef a4 As Single, ByRef p1 As Short, ByRef p2 As Short, ByRef c1 As Integer, ByRef p3 As String, ByRef comment As String)
+    Public Sub prz_line(ByRef a1 As Single, ByRef a2 As Single, ByRef a3 As Single, ByRef a4 As Single, ByRef p1 As Short, ByRef p2 As Short, ByRef c1 As Integer, Optional ByRef p3 As String = "", Optional ByRef comment As String = "")
 
 
         Dim scu As Short
@@ -1244,7 +1244,7 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
     ''' <summary>
     ''' Prints text. l 0 ends the line and l 1 stays after the text; vbprinter also accepts 2.
     ''' </summary>
-    Public Sub prz_print(ByRef stra As String, ByRef l As Short)
+    Public Sub prz_print(ByRef stra As String, Optional ByRef l As Short = 0)
 
 
         Dim dpji0 As Short
@@ -2542,9 +2542,9 @@ L2:
 
             ' The available width in screen units is scaled by the ratio of the target width to
             ' the screen width in twips. x1 and x2 decide which side of pvh is measured.
-            If x2 < 0 Then cvh = CSng((resoh - pvh + c1) * (prs_width(printobj) / Support.PixelsToTwipsX(System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width)))
-            If x1 > 0 Then cvh = CSng(((pvh - c1) * (prs_width(printobj) / Support.PixelsToTwipsX(System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width))))
-            If x1 < 0 And x2 > 0 Then cvh = CSng((resoh - pvh + c1) * (prs_width(printobj) / Support.PixelsToTwipsX(System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width)))
+            If x2 < 0 Then cvh = CSng((resoh - pvh + c1) * (prs_width(printobj) / VB6.Support.PixelsToTwipsX(System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width)))
+            If x1 > 0 Then cvh = CSng(((pvh - c1) * (prs_width(printobj) / VB6.Support.PixelsToTwipsX(System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width))))
+            If x1 < 0 And x2 > 0 Then cvh = CSng((resoh - pvh + c1) * (prs_width(printobj) / VB6.Support.PixelsToTwipsX(System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width)))
 
 
             If tailletxt.cx > cvh Then
@@ -3289,7 +3289,7 @@ again:
 
                     Case 2
 
-                        prs_height = (Support.PixelsToTwipsY(printerobj2.Height))
+                        prs_height = (VB6.Support.PixelsToTwipsY(printerobj2.Height))
 
                 End Select
             Case 2
