@@ -111,7 +111,7 @@ Partial Module IMPORTZ
             odbcconect()
             Exit Sub
         End If
-        If False Then
+        If daodbengine_definst Is Nothing Then
             daodbengine_definst = New DAO.DBEngine
         End If
         PRINCIPZ.dialoc = "o"

@@ -534,8 +534,8 @@ fin:    dbclose = 0
                     Dim ss As String
                     s1 = "Provider= Microsoft.Jet.OLEDB.4.0"
                     Select Case typ
-                        Case 4, 5, 6, 7
-                            ' For typ 4 to 7, str2 is the whole data source. For 9, 10 and 11,
+                        Case 2, 3, 4, 5, 6, 7
+                            ' For typ 2 to 7, str2 is the whole data source. For 9, 10 and 11,
                             ' str2 is a folder and str1 the file name, joined with a backslash:
                             ' str2 "C:\data" and str1 "a.csv" give "C:\data\a.csv".
                             ss = "Data Source = " & str2 & ";Extended Properties=" & ado_connect
@@ -570,7 +570,7 @@ fin:    dbclose = 0
                     ' above.
                     rs.CursorLocation = CursorLocationEnum.adUseClient
                     Select Case typ
-                        Case 4, 5, 6, 7
+                        Case 2, 3, 4, 5, 6, 7, 11
                             ' Option 2 is adCmdTable, so table is opened as a table or sheet name,
                             ' while the data control gets the equivalent select.
                             rs.Open(table, cn, , , 2)
@@ -580,7 +580,6 @@ fin:    dbclose = 0
                             ' select statement.
                             rs.Open("select * from " & calform, cn, , , 1) 'curseur statique
                             Feuille4.Adodc1.RecordSource = "select * from " & calform
-                        Case 11 'csv
                     End Select
                     ' mfind is rebuilt after every reopen, so reqfirst and reqnext search the
                     ' current rs and not one left from an earlier refresh.

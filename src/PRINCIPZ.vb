@@ -941,8 +941,17 @@ Partial Module PRINCIPZ
         ' c:\temp\313 of the Windows edition: the working folder is now the user's own.
         director = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\313"
         If Not direxists(director) Then make_dir(director)
-        datfile = "trace313.dat"
-        fuldatfile = director & "\" & datfile
+        ' The shared folder of the installation is the program's own; its files are put in the
+        ' user's folder (windir) as the installer did, and the statistical tables in statpath.
+        If Environ("allusersprofile") = "" Then Environment.SetEnvironmentVariable("allusersprofile", My.Application.Info.DirectoryPath)
+        windir = Replace(getwindowsdirex(), "\", IO.Path.DirectorySeparatorChar)
+        If Not direxists(windir) Then make_dir(windir)
+        For Each fil In IO.Directory.GetFiles(Environ("allusersprofile") & "\IIax-Tracer_3.1.3")
+            If Not fileexists(windir & IO.Path.GetFileName(fil)) Then FileCopy(fil, windir & IO.Path.GetFileName(fil))
+            If Not fileexists(statpath & IO.Path.GetFileName(fil)) And IO.Path.GetExtension(fil) = "" Then FileCopy(fil, statpath & IO.Path.GetFileName(fil))
+        Next
+        datfile = "tracer.dat"
+        fuldatfile = windir & datfile
         soapfile = director & "\soap.par"
         uidfile = director & "\uid.par"
         sysdir = GetwindowsSysDir()

@@ -100,7 +100,7 @@ Module REGRESSI
     ''' <summary>
     ''' Set once when the module loads; the table file names are joined to it in tabstat.
     ''' </summary>
-    Public statpath As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
+    Public statpath As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\"
     Public anoabs, condsiz As String
     Public coefdiralt, coefdir3alt, tlitalt As String, vv(,) As Single
 

@@ -1091,6 +1091,15 @@ Deucaux: Resume Next
         If spfm > 0 Then Feuille6.mig_frm_resize()
         drz_showmodal(6, 0, 0)
     End Sub
+    ' "assist": the help text that the program ships, in Feuille5.
+    Public Sub progassist()
+        Dim rt As New RichTextBox
+        program = "assist"
+        drz_load(5, 0)
+        rt.LoadFile(windir & "iiax-tr" & IIf(langue = "F", "f", "a") & ".rtf")
+        Feuille5.Texte1.Text = rt.Text
+        drz_showmodal(5, 0, 0)
+    End Sub
     Public Sub progresol()
         Dim lan As String
         Dim la As Short
