@@ -298,7 +298,7 @@ L6:
 				mypnd(1) = -1
 			End If
 		End If
-		ib = pboxp(ascp(langue), calvers(), mypnd(0))
+		ib = pboxp(ascp(langue), calvers(), mypnd)
 		If Not (ib = 1) Then GoTo L9
 119290: 
 		' Each follow-up view opens a new inst. reponse is cleared only on the first visit and

@@ -156,7 +156,7 @@ Partial Module CENTERZ
 	Sub infobitmap(ByRef var As String)
 		Dim retval As Short
 		Call totab255((var))
-        retval = infobmp(tabval(0), tabsrc(0))
+        retval = infobmp(tabval, tabsrc)
 		Dim puzzle As Boolean
         puzzle = True
         src1a = 0

@@ -193,7 +193,7 @@ Partial Module CENTERZ
 
             ' copie juste pour un affichage propre
             hdlb1 = prs_hdc(pzcase)
-            dcsrc1a = openmemdc(hdlb1, dcsrc1b, tabval(0), tabsrc(0), wd, hg, depht, depwh)
+            dcsrc1a = openmemdc(hdlb1, dcsrc1b, tabval, tabsrc, wd, hg, depht, depwh)
 
 122080:     srcdim()
 

@@ -199,21 +199,27 @@ Module DDEMLAPI
 	''' g_lInstID must hold 0 before the first call and receives the instance ID. Every later DDEML
 	''' call passes that ID back.
 	''' </summary>
-	Public Declare Function DdeInitialize Lib "user32" Alias "DdeInitializeA" (ByRef pidInst As Integer, ByVal pfnCallback As DDECallbackfunc, ByVal afCmd As Integer, ByVal ulRes As Integer) As Short
+	Public Function DdeInitialize(ByRef pidInst As Integer, ByVal pfnCallback As DDECallbackfunc, ByVal afCmd As Integer, ByVal ulRes As Integer) As Short
+		Return Ddeml.DdeInitialize(pidInst, pfnCallback, afCmd, ulRes) : End Function
 	Public Declare Function DdeUninitialize Lib "user32" (ByVal idInst As Integer) As Integer
-	Public Declare Function DdeConnect Lib "user32" (ByVal idInst As Integer, ByVal hszService As Integer, ByVal hszTopic As Integer, ByRef pcc As CONVCONTEXT) As Integer
+	Public Function DdeConnect(ByVal idInst As Integer, ByVal hszService As Integer, ByVal hszTopic As Integer, ByRef pcc As CONVCONTEXT) As Integer
+		Return Ddeml.DdeConnect(idInst, hszService, hszTopic) : End Function
 	Public Declare Function DdeDisconnect Lib "user32" (ByVal hConv As Integer) As Integer
 	''' <summary>
 	''' The ANSI entry point is used, matching the CP_WINANSI code page passed with every handle.
 	''' </summary>
-	Public Declare Function DdeCreateStringHandle Lib "user32"  Alias "DdeCreateStringHandleA" (ByVal idInst As Integer, ByVal psz As String, ByVal iCodePage As Integer) As Integer
-	Public Declare Function DdeFreeStringHandle Lib "user32" (ByVal idInst As Integer, ByVal hsz As Integer) As Integer
+	Public Function DdeCreateStringHandle(ByVal idInst As Integer, ByVal psz As String, ByVal iCodePage As Integer) As Integer
+		Return Ddeml.DdeCreateStringHandle(idInst, psz, iCodePage) : End Function
+	Public Function DdeFreeStringHandle(ByVal idInst As Integer, ByVal hsz As Integer) As Integer
+		Return Ddeml.DdeFreeStringHandle(idInst, hsz) : End Function
 	
 	'Déclaration de la Fonction DdeClientTransaction:
-	Public Declare Function DdeClientTransaction Lib "user32" (ByVal pData As String, ByVal cbData As Integer, ByVal hConv As Integer, ByVal hszItem As Integer, ByVal wFmt As Integer, ByVal wType As Integer, ByVal dwTimeout As Integer, ByRef pdwResult As Integer) As Integer
+	Public Function DdeClientTransaction(ByVal pData As String, ByVal cbData As Integer, ByVal hConv As Integer, ByVal hszItem As Integer, ByVal wFmt As Integer, ByVal wType As Integer, ByVal dwTimeout As Integer, ByRef pdwResult As Integer) As Integer
+		Return Ddeml.DdeClientTransaction(pData, cbData, hConv, hszItem, wFmt, wType, dwTimeout, pdwResult) : End Function
 	
 	'Declaration de la Fonction DdeGetData:
-	Public Declare Function DdeGetData Lib "user32" (ByVal hData As Integer, ByVal pDst As String, ByVal cbMax As Integer, ByVal cbOff As Integer) As Integer
+	Public Function DdeGetData(ByVal hData As Integer, ByRef pDst As String, ByVal cbMax As Integer, ByVal cbOff As Integer) As Integer
+		Return Ddeml.DdeGetData(hData, pDst, cbMax, cbOff) : End Function
 	
 	'Declaration des Fonctions DdeQueryConvInfo et DdeQueryNextServer:
 	Public Declare Function DdeQueryConvInfo Lib "user32" (ByVal hConv As Integer, ByVal idTransaction As Integer, ByRef pConvInfo As CONVINFO) As Integer
@@ -227,10 +233,12 @@ Module DDEMLAPI
 	Public Declare Function DdeQueryString Lib "user32" Alias "DdeQueryStringA" (ByVal idInst As Integer, ByVal hsz As Integer, ByVal psz As String, ByVal cchMax As Integer, ByVal iCodePage As Integer) As Integer
 	
 	'Declaration de la Fonction DdeFreeDataHandle:
-	Public Declare Function DdeFreeDataHandle Lib "user32" (ByVal hData As Integer) As Integer
+	Public Function DdeFreeDataHandle(ByVal hData As Integer) As Integer
+		Return Ddeml.DdeFreeDataHandle(hData) : End Function
 	
 	'Declaration de la Fonction DdeGetLastError:
-	Public Declare Function DdeGetLastError Lib "user32" (ByVal idInst As Integer) As Integer
+	Public Function DdeGetLastError(ByVal idInst As Integer) As Integer
+		Return Ddeml.DdeGetLastError(idInst) : End Function
 	
 	'Declaration de la Fonction DdeEnableCallback:
 	Public Declare Function DdeEnableCallback Lib "user32" (ByVal idInst As Integer, ByVal hConv As Integer, ByVal wCmd As Integer) As Integer

@@ -193,7 +193,7 @@ Partial Module ENTRYZ
         resultatint = resultatint * heures * 3600 + minutes * 60 + secondes
         ' The day count goes in as nbjours - 1 with 86400 seconds per day. The reverse path adds 1
         ' back (nent + 1) before splitting into a date. A return of 0 means failure.
-        i1 = calforgiga(nbjours - 1, 24 * 3600, resultatint, 3, 1, tabval(0), i, 0)
+        i1 = calforgiga(nbjours - 1, 24 * 3600, resultatint, 3, 1, tabval, i, 0)
 
         If i1 = 0 Then
             If showmess(1, mess(196, 0), 16 + 4 + 16, mess(98, 0)) = vbYes Then
@@ -289,7 +289,7 @@ test143a:
         Else
             zresult = ""
             totab255((zresb))
-            i1 = calforgiga(0, 86400, 0, 5, 0, tabval(0), i, 1)
+            i1 = calforgiga(0, 86400, 0, 5, 0, tabval, i, 1)
             If i1 = 0 Then
                 If showmess(1, mess(196, 0), 16 + 4 + 16, mess(98, 0)) = vbYes Then
                     GoTo 50310

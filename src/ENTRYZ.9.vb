@@ -187,7 +187,7 @@ Partial Module ENTRYZ
             GoTo explmdl_Exit
         End If
         ' oribp is "o" only when the palette write returns 0.
-        locerror = wpalcol(tabval(0), rcol(0), gcol(0), bcol(0), cardcol, 0)
+        locerror = wpalcol(tabval, rcol, gcol, bcol, cardcol, 0)
         If locerror = 0 Then
             oribp = "o"
         Else

@@ -97,7 +97,7 @@ Partial Module EQUAZ
         For pp = 0 To 6
             lesol(pp) = 0
         Next
-        n = bboxb(ascp(langue), calvers(), vecdon(0), topflds(0), sideflds(0), tabval(0), lesol(0))
+        n = bboxb(ascp(langue), calvers(), vecdon, topflds, sideflds, tabval, lesol)
         'sinon calcul et sortie pour otenir eventuel fichier
         If n = 2 Then Exit Sub
         For pp = 1 To 255

@@ -1747,7 +1747,7 @@ kjfin:
                     jk = 1
                 End If
 
-                jp = tboxt(ascp(langue), calvers(), X, Y, myopt(0))
+                jp = tboxt(ascp(langue), calvers(), X, Y, myopt)
                 If jp = 2 Then msg1060 = "o"
 
                 If myopt(0) = 1 Then

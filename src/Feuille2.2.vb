@@ -106,17 +106,9 @@ Partial Friend Class Feuille2
     ' Every menu exists twice, a French set and an English set (suffix 1 or a). Exactly one set is
     ' visible, chosen by langue, and the other is hidden.
     If langue = "F" Then : mnumodule1.Visible = True : mnuaffich.Visible = True : mnugrille.Visible = True : mnumodule2.Visible = True : mnutest.Visible = True : mnustat.Visible = True : mnuopt.Visible = True : mnumodule3.Visible = True : mnumodule1a.Visible = False : mnuaffich1.Visible = False : mnugrille1.Visible = False : mnumodule2a.Visible = False : mnutest1.Visible = False : mnustat1.Visible = False : mnuopt1.Visible = False : mnumodule31.Visible = False
-      ' The suite menu entry of the shown language is disabled when center6b.dll is absent from
-      ' sysdir.
-      If Not fileexists(sysdir & "center6b.dll") Then
-        mnusuitcomp1.Enabled = False
-      End If
       ' enapers = 0 turns the preview entry off; any other value turns it on.
       If enapers = 0 Then : mnuaperçu.Enabled = False : Else : mnuaperçu.Enabled = True : End If
     Else : mnumodule1.Visible = False : mnuaffich.Visible = False : mnugrille.Visible = False : mnumodule2.Visible = False : mnutest.Visible = False : mnustat.Visible = False : mnuopt.Visible = False : mnumodule3.Visible = False : mnumodule1a.Visible = True : mnuaffich1.Visible = True : mnugrille1.Visible = True : mnumodule2a.Visible = True : mnutest1.Visible = True : mnustat1.Visible = True : mnuopt1.Visible = True : mnumodule31.Visible = True
-      If Not fileexists(sysdir & "center6b.dll") Then
-        mnusuitcomp2.Enabled = False
-      End If
       If enapers = 0 Then : mnuaperçu1.Enabled = False : Else : mnuaperçu1.Enabled = True : End If
     End If
     valu = 0

@@ -736,7 +736,7 @@ err_Commande14_Click:
         Next j1
         ' sboxs fills mycrit(1) to mycrit(14), and only a return value of 1 means the criteria can
         ' be used.
-        av = sboxs(ascp(langue), calvers, mycrit(1)) 'sboxMM
+        av = sboxs(ascp(langue), calvers, mycrit) 'sboxMM
         If av <> 1 Then
             MsgBox("erreur de liaison", MsgBoxStyle.Information, "information")
         Else
@@ -1388,6 +1388,7 @@ suite:
         '
         Static incremz As Integer
         Static incremz2 As Integer
+        Dim ln6 As Short
         '
         On Error GoTo err_slider1_Scroll
         Dim av As String

@@ -545,7 +545,7 @@ passliaison5:
 passliaison43:
 5390:   Select Case vddemethod
 
-            Case eddemethod.DDEmanual, eddemethod.DDEautom
+            Case eddemethod.DDEmanual, eddemethod.DDEautom, eddemethod.ddeml
                 dde_linkmode(91, 1)
 
             Case Else

@@ -403,7 +403,7 @@ errattr:
         opfres1 = openfile(tabstring1(0), 0)
 
         If opfres1 = 1 Then
-            archr = convert_from_bmp(tabstring1(0), 0)
+            archr = convert_from_bmp(tabstring1, 0)
             If archr = 1 Then
                 archr = showmess(0, mess(1097, 0), 64, "information")
             Else
@@ -434,7 +434,7 @@ errattr:
         varstr = fichiers
 
         totab255(varstr)
-        archr = convert_to_bmp(tabval(0), 0, 0)
+        archr = convert_to_bmp(tabval, 0, 0)
         If archr = 1 Then
             bhr = showmess(0, mess(1097, 0), 64, "information")
         Else

@@ -676,7 +676,7 @@ Partial Module PRINCIPZ
             ' transforme varfile ds un tableau a tete courte en tete de pgrme tabstring()
             Dim dummy As Boolean = True
             totab255((varfile))
-            p1 = convert_to_bmp(tabval(0), 0, 0)
+            p1 = convert_to_bmp(tabval, 0, 0)
             If p1 = 1 Then
                 If fileexists(tochan) <> 0 Then varfile = tochan Else varfile = tabstring
                 converted = "o"

@@ -120,7 +120,7 @@ If ponand(condensed, pondens, "n") = 1 Then mymdl(8) = False Else mymdl(8) = 1
 If ponand(stdcol, ptdcol, "n") = 1 Then mymdl(9) = False Else mymdl(9) = 1
 If ponand(oribmp, pribmp, "o") = 1 Then mymdl(10) = False Else mymdl(10) = 1
 If dirfigur < mymdl(6) Then mymdl(7) = dirfigur
-a = rboxr(ascp(langue), calvers(), mymdl(0))
+a = rboxr(ascp(langue), calvers(), mymdl)
 If mymdl(0) = 1 Then
  mdlfree = 0
  searmdls(mymdl(7))

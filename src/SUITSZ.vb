@@ -1324,16 +1324,6 @@ L10:
         End If
         Call myext()
 
-        ' The library is needed unless way is "vb". This check runs before an empty way
-        ' defaults to "delfi", so an empty way also needs it.
-        If Not fileexists(sysdir & "center6b.dll") Then
-            If way <> "vb" Then
-                nm1 = showmess(0, mess(1102, 0), 16, mess(11, 0))
-                varquit = "O"
-                Exit Sub
-            End If
-        End If
-
         If way = "" Then way = "delfi"
         If pran = 0 Then pran = 200
 
@@ -1386,7 +1376,7 @@ L10:
 
             ddi = fboxf(ascp(langue), calvers(), uppflag, paramset, refix, refiy,
             inf1, inf2, inf3, inf4,
-            myfractopt(0), pran2)
+            myfractopt, pran2)
             ' 0 means the dialog was cancelled, 1 takes the bounds from myfractopt(1..4), and
             ' 2 uses the default square -1.75..1.75.
             If ddi = 0 Then

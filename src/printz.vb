@@ -660,16 +660,16 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
                         If p1 = 1 And p2 = 1 Then cpprinter.Line((False), a, b, (False), a + a3, b + a4, couleur)
 
                     Case "X", "B"
-                        If p1 = 0 And p2 = 0 Then cpprinter.Line((False), a1, a2, (a3 <> 0), a4, couleur)
-                        If p1 = 1 And p2 = 0 Then cpprinter.Line((False), a + a1, b + a2, (a3 <> 0), a4, couleur)
-                        If p1 = 0 And p2 = 1 Then cpprinter.Line((False), a1, a2, (a1 + a3 <> 0), a2 + a4, couleur)
-                        If p1 = 1 And p2 = 1 Then cpprinter.Line((False), a, b, (a + a3 <> 0), b + a4, couleur)
+                        If p1 = 0 And p2 = 0 Then cpprinter.Line((False), a1, a2, (False), a3, a4, couleur, True)
+                        If p1 = 1 And p2 = 0 Then cpprinter.Line((False), a + a1, b + a2, (False), a3, a4, couleur, True)
+                        If p1 = 0 And p2 = 1 Then cpprinter.Line((False), a1, a2, (False), a1 + a3, a2 + a4, couleur, True)
+                        If p1 = 1 And p2 = 1 Then cpprinter.Line((False), a, b, (False), a + a3, b + a4, couleur, True)
 
                     Case "BF"
-                        If p1 = 0 And p2 = 0 Then cpprinter.Line((False), a1, a2, (a3 <> 0), a4, couleur, , True)
-                        If p1 = 1 And p2 = 0 Then cpprinter.Line((False), a, b, (a3 <> 0), a4, couleur, , True)
-                        If p1 = 0 And p2 = 1 Then cpprinter.Line((False), a1, a2, (a3 + a <> 0), a4 + b, couleur, , True)
-                        If p1 = 1 And p2 = 1 Then cpprinter.Line((False), a + a1, b + a2, (a + a3 <> 0), b + a4, couleur, , True)
+                        If p1 = 0 And p2 = 0 Then cpprinter.Line((False), a1, a2, (False), a3, a4, couleur, True, True)
+                        If p1 = 1 And p2 = 0 Then cpprinter.Line((False), a + a1, b + a2, (False), a3, a4, couleur, True, True)
+                        If p1 = 0 And p2 = 1 Then cpprinter.Line((False), a1, a2, (False), a1 + a3, a2 + a4, couleur, True, True)
+                        If p1 = 1 And p2 = 1 Then cpprinter.Line((False), a, b, (False), a + a3, b + a4, couleur, True, True)
 
                 End Select
             Case 2

@@ -32,40 +32,55 @@ Module vbDDE
 	End Enum
 
 #Region "Non-VB API declares"
-	Friend Declare Function GlobalLock Lib "Kernel32" (ByVal hMem As IntPtr) As IntPtr
-	Friend Declare Function GlobalUnlock Lib "Kernel32" (ByVal hMem As IntPtr) As IntPtr
+	Friend Function GlobalLock(ByVal hMem As IntPtr) As IntPtr
+		Return DdeWindows.GlobalLock(hMem) : End Function
+	Friend Function GlobalUnlock(ByVal hMem As IntPtr) As IntPtr
+		Return DdeWindows.GlobalUnlock(hMem) : End Function
 
 	''' <summary>
 	''' The overloads only change how each half of the packed lParam is marshalled, as a 16-bit
 	''' value or as a handle.
 	''' </summary>
-	Friend Declare Function UnpackDDElParam Lib "User32" (ByVal msg As Integer, ByVal lParam As IntPtr, ByRef LowWord As Short, ByRef HighWord As Short) As Integer
-	Friend Declare Function UnpackDDElParam Lib "User32" (ByVal msg As Integer, ByVal lParam As IntPtr, ByRef LowWord As IntPtr, ByRef HighWord As Short) As Integer
-	Friend Declare Function PackDDElParam Lib "User32" (ByVal msg As Integer, ByVal LowWord As Short, ByVal HighWord As Short) As Integer
-	Friend Declare Function PackDDElParam Lib "User32" (ByVal msg As Integer, ByVal LowWord As IntPtr, ByVal HighWord As Short) As Integer
-	Friend Declare Function PackDDElParam Lib "User32" (ByVal msg As Integer, ByVal LowWord As IntPtr, ByVal HighWord As IntPtr) As Integer
+	Friend Function UnpackDDElParam(ByVal msg As Integer, ByVal lParam As IntPtr, ByRef LowWord As Short, ByRef HighWord As Short) As Integer
+		Return DdeWindows.UnpackDDElParam(msg, lParam, LowWord, HighWord) : End Function
+	Friend Function UnpackDDElParam(ByVal msg As Integer, ByVal lParam As IntPtr, ByRef LowWord As IntPtr, ByRef HighWord As Short) As Integer
+		Return DdeWindows.UnpackDDElParam(msg, lParam, LowWord, HighWord) : End Function
+	Friend Function PackDDElParam(ByVal msg As Integer, ByVal LowWord As Short, ByVal HighWord As Short) As Integer
+		Return DdeWindows.PackDDElParam(msg, LowWord, HighWord) : End Function
+	Friend Function PackDDElParam(ByVal msg As Integer, ByVal LowWord As IntPtr, ByVal HighWord As Short) As Integer
+		Return DdeWindows.PackDDElParam(msg, LowWord, HighWord) : End Function
+	Friend Function PackDDElParam(ByVal msg As Integer, ByVal LowWord As IntPtr, ByVal HighWord As IntPtr) As Integer
+		Return DdeWindows.PackDDElParam(msg, LowWord, HighWord) : End Function
 	''' <summary>
 	''' An lParam built by PackDDElParam is released with FreeDDElParam once the receiver has
 	''' unpacked it.
 	''' </summary>
-	Friend Declare Function FreeDDElParam Lib "User32" (ByVal msg As Integer, ByVal lParam As IntPtr) As Integer
+	Friend Function FreeDDElParam(ByVal msg As Integer, ByVal lParam As IntPtr) As Integer
+		Return DdeWindows.FreeDDElParam(msg, lParam) : End Function
 
 	''' <summary>
 	''' These are ANSI entry points, and lParam is passed as a 32-bit value.
 	''' </summary>
-	Friend Declare Function SendMessage Lib "User32" Alias "SendMessageA" (ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As IntPtr, ByVal lParam As Integer) As Integer
-	Friend Declare Function PostMessage Lib "User32" Alias "PostMessageA" (ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As IntPtr, ByVal lParam As Integer) As Integer
+	Friend Function SendMessage(ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As IntPtr, ByVal lParam As Integer) As Integer
+		Return DdeWindows.SendMessage(hWnd, Msg, wParam, lParam) : End Function
+	Friend Function PostMessage(ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As IntPtr, ByVal lParam As Integer) As Integer
+		Return DdeWindows.PostMessage(hWnd, Msg, wParam, lParam) : End Function
 
-	Friend Declare Auto Function InSendMessage Lib "User32" () As Boolean
+	Friend Function InSendMessage() As Boolean
+		Return DdeWindows.InSendMessage() : End Function
 
-	Friend Declare Auto Function IsWindowUnicode Lib "User32" (ByVal hWnd As IntPtr) As Boolean
+	Friend Function IsWindowUnicode(ByVal hWnd As IntPtr) As Boolean
+		Return DdeWindows.IsWindowUnicode(hWnd) : End Function
 
-	Friend Declare Function GlobalAddAtom Lib "Kernel32" Alias "GlobalAddAtomA" (ByRef Buffer As String) As Short
+	Friend Function GlobalAddAtom(ByRef Buffer As String) As Short
+		Return DdeWindows.GlobalAddAtom(Buffer) : End Function
 	' Use GlobalDeleteAtom to free an atom
-	Friend Declare Function GlobalGetAtomName Lib "Kernel32" Alias "GlobalGetAtomNameA" (ByVal Atom As Short, ByRef Buffer As String, ByVal BufferLen As Integer) As Integer
+	Friend Function GlobalGetAtomName(ByVal Atom As Short, ByRef Buffer As String, ByVal BufferLen As Integer) As Integer
+		Return DdeWindows.GlobalGetAtomName(Atom, Buffer, BufferLen) : End Function
 	' result of GlobalGetAtomName is number of characters returned
 	' note buffer for GlobalGetAtomName must be at least 256 characters
-	Friend Declare Auto Function GlobalDeleteAtom Lib "Kernel32" (ByVal Atom As Short) As Short
+	Friend Function GlobalDeleteAtom(ByVal Atom As Short) As Short
+		Return DdeWindows.GlobalDeleteAtom(Atom) : End Function
 	' result of GlobalDeleteAtom is 0 if the Atom is deleted or passed Atom
 
 #End Region
