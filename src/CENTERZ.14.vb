@@ -132,6 +132,7 @@ Partial Module CENTERZ
         On Error GoTo errhisto
         ReDim socoord(nbc, limi, maxpt, 3)
         Dim cra As Short
+        Dim crb As Short
         Dim vutest As Short
         Dim cra2 As Short
         Dim idc As Short

@@ -2,6 +2,7 @@ Partial Module CENTERZ
     Public Sub prog1a(ByRef snst As Short, ByVal disp As Short, ByVal prit As Short, Optional ByVal p4net As Short = 0)
         '------------------------------------------ PROGRAM CENTER
         Dim t5 As Short
+        Dim bz As Single
         Dim f As Short
         Dim e As Short
         Dim g As Short

@@ -11,6 +11,7 @@ Partial Module CENTERZ
 
         Dim c, g, i As Short
         Dim w As Single
+        Dim cd As Single
         Dim y, z As Short
         Dim d, e, f, h As Short
         Dim j, k, l, m, n, o As Single

@@ -5,6 +5,7 @@ Partial Module CENTERZ
     Optional ByVal p4net As Short = 0)
 
         Dim c As Short
+        Dim ch As Single
         Dim d As Short
         Dim e As Short
         Dim f As Short

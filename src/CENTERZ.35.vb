@@ -11,6 +11,7 @@ Partial Module CENTERZ
 
 
         Dim k, n, yoff As Single
+        Dim ci As Single
         Dim k1, pp, h, ux, c, ncount, g As Short
         Dim k2, y, z1, ax As Short
         Dim z, z2, pi1, pi2, pi3, firsty, xi As Single

@@ -6,6 +6,7 @@ Partial Module CENTERZ
 	
 	'2 CORES BEST in-depth modification 17 apr 2009 version 312-02: addition of "(coin)"
 Public Sub prog3c(ByRef snst As Short, ByVal disp As Short, ByVal prit As Short, Optional ByVal p4net As Short = 0)
+Dim ck As Single
 
 3000:
 On Error GoTo FINZ

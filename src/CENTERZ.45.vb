@@ -58,6 +58,7 @@ Partial Module CENTERZ
     Public Sub regallf7(ByRef nb7 As Integer, ByRef pos As Integer, ByRef nf0 As Short)
         On Error GoTo 20500
         Dim l As Short
+        Dim rept As Short
         If nf0 = 0 Then : l = 1 : Else : l = nf0 : End If
         '20010:
         If pos > 0 Then : Seek(1, pos) : End If
@@ -114,6 +115,7 @@ Partial Module CENTERZ
     ''' </summary>
     Public Function checknb7() As Integer
         Dim RI As Short
+        Dim rept As Short
         If fichier7 <> "" Then
             RI = popen(0, fichier7, 7, "r", Len(fiche7), 0)
             If testkit(4) = True Then Exit Function

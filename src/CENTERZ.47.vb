@@ -11,6 +11,7 @@ Partial Module CENTERZ
         Dim pasdev, elem, flo, dprintg, sps, dscreeng, k, xgrx2p As Single
         Dim indy1, y2, y As Short
         Dim indg, cd As Single
+        Dim yv, dev As Single
         Dim astrm As StringBuilder = New StringBuilder("")
         y2 = detcca(prit)
         subopenprint()

@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On
 Partial Module CENTERZ
 	Sub prog2a(ByRef snst As Short, ByVal disp As Short, ByVal prit As Short, Optional ByVal p4net As Short = 0)
+		Dim ce As Single
 34000:
 		' Any runtime error jumps to label 145600, which asks the user. A showmess result of 6
 		' resumes at the statement after the failing one. Any other answer clears the error with

@@ -10,6 +10,8 @@ Partial Module EQUAZ
         Dim pl As Short
         Dim n As Short
         Dim e, c, d, e1, e2, e3, i As Short
+        Static eh As String, ej As Short 'paire c1:c2 du lien précédent et son rang, d'un appel au suivant
+        Dim ei As String
         Dim val1, val2, vall, relop, linktex1, linktex2, valchar, baz, ba, char_2 As String
         Dim btest As Boolean
         Dim pa, pb As Short

@@ -165,7 +165,7 @@ Friend Class Feuille1
 
             ' spans is given element 1 of each buffer. Every buffer is filled to its full size
             ' before this call.
-            Calcul1 = spans(ascp(langue), acevaria, nbcpila, tblongsa(1), tabnoms(1), tabnumca(1))
+            Calcul1 = spans(ascp(langue), acevaria, nbcpila, tblongsa, tabnoms, tabnumca)
 
         Else
 
@@ -181,7 +181,7 @@ Friend Class Feuille1
                 tabnoms(doss) = mynames(doss, see)
 
             Next doss
-            Calcul1 = spans(ascp(langue), acevaria, nbcpila, tblongsa(1), tabnoms(1), tabnumca(1))
+            Calcul1 = spans(ascp(langue), acevaria, nbcpila, tblongsa, tabnoms, tabnumca)
 
         End If
         Exit Sub

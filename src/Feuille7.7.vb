@@ -7,6 +7,13 @@ Partial Friend Class Feuille7
 	Inherits System.Windows.Forms.Form
 	' modules de la feuille 7
 
+	' La feuille des options se place en haut à droite de l'écran, à côté du tracé, sans en déborder.
+	Friend Sub positi7()
+		Dim wa As System.Drawing.Rectangle = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea
+		Left = Math.Max(wa.Left, wa.Right - Width)
+		Top = wa.Top
+	End Sub
+
 	Friend Sub mig_frm_load()
 		Dim nbre2, nbre1 As Short
 		' This ReDim comes before the "loaded" test, so cumyf is resized to nbc on every call,

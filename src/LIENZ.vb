@@ -448,7 +448,7 @@ passliaison2:
                     twoasci3(col) = Asc(Mid(mess(1474), col + 1, 1))
                 End If
             Next col
-            z = inputqueryu10(twoasci3(0), twoasci(0), twoasci2(0))
+            z = inputqueryu10(twoasci3, twoasci, twoasci2)
             If z = 1 Then
                 ddetexte = vbNullString
                 ' The answer is rebuilt from its non-zero codes. It must be a server number from 1

@@ -379,14 +379,13 @@ err_handler:
         If typ1 = 0 Then
 
             toto = 0
-            ' z(0) and codec(0) are passed ByRef as the first elements of their buffers. codec
-            ' must have room for at least 4 entries.
-            Call DECLIZ.messagep(lgc, n1, n2, n3, indar, x, codec(0), z(0), toto)
+            ' z and codec are passed whole; codec must have room for at least 4 entries.
+            Call DECLIZ.messagep(lgc, n1, n2, n3, indar, x, codec, z, toto)
             showmess = 1
 
         Else
 
-            showmess = DECLIZ.messagef(lgc, n1, n2, n3, indar, x, codec(0), z(0))
+            showmess = DECLIZ.messagef(lgc, n1, n2, n3, indar, x, codec, z)
 
         End If
 

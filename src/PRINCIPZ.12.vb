@@ -383,7 +383,7 @@ err1:
         Next i
         j = 0
         sname = ""
-        tmp178 = readkey(0, 2, j, tabstring1(0))
+        tmp178 = readkey(0, 2, j, tabstring1)
         res = appendchar255()
         Static lg(5) As Short
         Dim flag As Boolean = True
@@ -474,7 +474,7 @@ suite:
         glofontsz = 0
         glofontdef = "arial"
         glofontdefsz = 9
-        tmp178 = readkey(0, 8, l, tabstring1(0))
+        tmp178 = readkey(0, 8, l, tabstring1)
         z = appendchar255()
         'an index entry is: font,font size,last drop index
         i1 = InStr(z, "-")

@@ -400,7 +400,7 @@ errattr:
 
         picnom = ""
 
-        opfres1 = openfile(tabstring1(0), 0)
+        opfres1 = openfile(tabstring1, 0)
 
         If opfres1 = 1 Then
             archr = convert_from_bmp(tabstring1, 0)
@@ -635,14 +635,14 @@ tga:    Resume Next
             hdrop = (System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData))
             ddif = (hdrop & "\" & "IIax-Tracer_" & "3.1.3")
             totab255(ddif)
-            dx11 = defexwindows(tabval(0))
+            dx11 = defexwindows(tabval)
 
             For dx10 = 0 To 255
                 tabstring1(dx10) = 0
             Next dx10
 
             rf = ""
-            dx12 = getexwindows(tabstring1(0))
+            dx12 = getexwindows(tabstring1)
             rf = vbcompat.appendchar255()
 
             detexwindir = rf
@@ -724,21 +724,21 @@ errexwin:
                 If typ_reply = 2 Then Exit Sub
                 strxx = FileIO.SpecialDirectories.MyDocuments & "\" & "xy_files"
                 totab255(strxx)
-                zg1 = writekey(0, 0, 0, tabval(0))
+                zg1 = writekey(0, 0, 0, tabval)
             Case "im" '   image files
 
                 typ_reply = showmess(1, mess(1444, 0) & " : image files", 65, "")
                 If typ_reply = 2 Then Exit Sub
                 strxx = FileIO.SpecialDirectories.MyDocuments & "\" & "img_files"
                 totab255(strxx)
-                zg1 = writekey(0, 1, 0, tabval(0))
+                zg1 = writekey(0, 1, 0, tabval)
             Case "dr" '   drawing 
 
                 typ_reply = showmess(1, mess(1444, 0) & " : drawing files (bellows ...)", 65, "")
                 If typ_reply = 2 Then Exit Sub
                 strxx = FileIO.SpecialDirectories.MyDocuments & "\" & "drawing_app"
                 totab255(strxx)
-                zg1 = writekey(0, 7, 0, tabval(0))
+                zg1 = writekey(0, 7, 0, tabval)
 
         End Select
         ' This message is shown for any acase that reaches the end, including one that matches no

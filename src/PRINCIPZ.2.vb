@@ -162,7 +162,7 @@ Partial Module PRINCIPZ
         Next
         nexta = 0
         pondens = ""
-        R = readkey(0, 3, nexta, nulstr(0))
+        R = readkey(0, 3, nexta, nulstr)
         ' nexta stays 0 when readkey gives no value, which counts as off ("n").
         If nexta = 0 Then
             pondens = "n"
@@ -172,7 +172,7 @@ Partial Module PRINCIPZ
 
         ptdcol = ""
         nexta = 0
-        R = readkey(0, 4, nexta, nulstr(0))
+        R = readkey(0, 4, nexta, nulstr)
         If nexta = 0 Then
             ptdcol = "n"
         Else
@@ -182,7 +182,7 @@ Partial Module PRINCIPZ
         pribmp = ""
         nexta = 0
         ' This key is inverted compared with the others: a zero answer turns pribmp on ("o").
-        R = readkey(0, 5, nexta, nulstr(0))
+        R = readkey(0, 5, nexta, nulstr)
         If nexta = 0 Then
             pribmp = "o"
         Else
@@ -192,7 +192,7 @@ Partial Module PRINCIPZ
         regext = ""
         ' The extension is built from the nonzero codes in nulstr(1..3), so it is at most three
         ' characters. An empty result makes myext use ".bmc".
-        R = readkey(0, 6, nexta, nulstr(0))
+        R = readkey(0, 6, nexta, nulstr)
         For nexta = 1 To 3
             If nulstr(nexta) <> 0 Then
                 regext = regext & Chr(nulstr(nexta))
@@ -702,7 +702,7 @@ Partial Module PRINCIPZ
             'initialise à 0 à chaque ls
             verif = True
             r = 1
-            opfres1 = openfile(tabstring1(0), r)
+            opfres1 = openfile(tabstring1, r)
             If opfres1 = 1 Then
                 picnom = appendchar255()
 

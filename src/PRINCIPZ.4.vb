@@ -14,6 +14,7 @@ Partial Module PRINCIPZ
         Dim ratiol As Single
         Dim ratioh As Single
         Dim direx03 As Short, fix As Short
+        Dim cab As Boolean
         Dim wid As Single
         Dim hei As Single
         Dim vari() As String

@@ -15,7 +15,7 @@ Sub dinal(ByVal myfile As String, ByVal lkey As Short)
  If GetAttr(myfile) <> FileAttribute.Directory Then mypath = file_path(myfile) Else mypath = myfile
  Dim test1 As Short
  totab255(mypath)
- test1 = writekey(0, lkey, 0, tabval(0))
+ test1 = writekey(0, lkey, 0, tabval)
 End Sub
 
 Function dinitial(ByVal lkey As Short) As String
@@ -38,7 +38,7 @@ Function dinitial(ByVal lkey As Short) As String
 
  'read key from registry or ini file
  test1 = 0
- test = readkey(0, lkey, test1, tabstring1(0))
+ test = readkey(0, lkey, test1, tabstring1)
  Select Case lkey
  Case 0
  nomreskey = workingroot
@@ -58,7 +58,7 @@ Function dinitial(ByVal lkey As Short) As String
 
 
  'is directory found in the key valid
- fileok = isdirectorywriteable(tabstring1(0))
+ fileok = isdirectorywriteable(tabstring1)
 
  'translate the drive letter of direct into ASCII value rep
  If direct <> "" Then rep = Asc(Left(direct, 1)) Else rep = 0

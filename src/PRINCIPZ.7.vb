@@ -32,27 +32,27 @@ Partial Module PRINCIPZ
         ' Each string value goes through totab255 just before the writekey call that passes
         ' tabval(0).
         totab255(stlang)
-        g = writekey(0, 2, 0, tabval(0))
+        g = writekey(0, 2, 0, tabval)
         ' Stored as name-size-normal, e.g. "Arial-10-normal".
         totab255(glofont & "-" & glofontsz & "-" & "normal")
-        g = writekey(0, 8, 0, tabval(0))
+        g = writekey(0, 8, 0, tabval)
         totab255(kollor)
         If condensed = "o" Then
-            g = writekey(0, 3, 1, tabval(0))
+            g = writekey(0, 3, 1, tabval)
         Else
-            g = writekey(0, 3, 0, tabval(0))
+            g = writekey(0, 3, 0, tabval)
         End If
         If stdcol = "o" Then
-            g = writekey(0, 4, 1, tabval(0))
+            g = writekey(0, 4, 1, tabval)
         Else
-            g = writekey(0, 4, 0, tabval(0))
+            g = writekey(0, 4, 0, tabval)
         End If
         ' This flag is inverted: oribmp = "o" writes 0, while condensed and stdcol write 1 for
         ' "o".
         If oribmp = "o" Then
-            g = writekey(0, 5, 0, tabval(0))
+            g = writekey(0, 5, 0, tabval)
         Else
-            g = writekey(0, 5, 1, tabval(0))
+            g = writekey(0, 5, 1, tabval)
         End If
         Dim j As Short
         For j = 1 To inst

@@ -356,6 +356,7 @@ Partial Module PRINCIPZ
 	Public Sub pclose(ByRef nf As Short)
 		
 		Dim ida, nopen As Short
+		Dim bug As Short
 		Dim i As Short
 		
 		On Error GoTo 99

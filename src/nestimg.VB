@@ -47,7 +47,7 @@ Friend Class nestimg
         Else : iapplicable(docu) = 0
         End If
     End Sub
-    Public Sub ivisible(ByVal v As Short, ByVal m As Short)
+    Public Sub ivisible(Optional ByVal v As Short = 0, Optional ByVal m As Short = 0)
         Dim flv1 As Short = 0
         Dim flv2 As Short = 0
         If v = -1 Then
@@ -119,11 +119,10 @@ Friend Class nestimg
             End If
         End Set
     End Property
-    Public Property hscaleheight(ByVal dpj0 As Short, ByVal dst0 As Short) As Single
-        Get
-            Return ihscaleheight(docu)
-        End Get
-        Set(ByVal Value As Single)
+    Public Function get_hscaleheight(ByVal dpj0 As Short, ByVal dst0 As Short) As Single
+        Return ihscaleheight(docu)
+    End Function
+    Public Sub set_hscaleheight(ByVal dpj0 As Short, ByVal dst0 As Short, ByVal Value As Single)
             If dst0 > 0 Then
                 Call def_target(dpj0, dst0)
                 If docu > 0 Then
@@ -139,8 +138,7 @@ Friend Class nestimg
                 ihscaleheight(docu) = Value
                 gr = Value
             End If
-        End Set
-    End Property
+    End Sub
     Public Property top_position() As Single
         Get
             Return itop(docu)

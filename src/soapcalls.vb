@@ -3,8 +3,18 @@ Option Explicit On
 Imports AxMSFlexGridLib
 Imports Microsoft.VisualBasic.Compatibility.VB6
 Module soapcalls
-    Private Const END_POINT_URL1 As String = "http://www.xignite.com/xRealTime.asmx?WSDL"
-    Private Const END_POINT_URL2 As String = "http://www.xignite.com/xcurrencies.asmx?WSDL"
+    ' The addresses of the services are settings (My.Settings, app.config), by default
+    ' http://www.xignite.com/xRealTime.asmx?WSDL and http://www.xignite.com/xcurrencies.asmx?WSDL.
+    Private ReadOnly Property END_POINT_URL1() As String
+        Get
+            Return My.Settings.Trace313_com_xignite_www_XigniteRealTime & "?WSDL"
+        End Get
+    End Property
+    Private ReadOnly Property END_POINT_URL2() As String
+        Get
+            Return My.Settings.Trace313_com_xignite_www_XigniteCurrencies & "?WSDL"
+        End Get
+    End Property
     Private Const SoapAction1 As String = "http://www.xignite.com/services/GetRealQuote"
     Private Const SoapAction2 As String = "http://www.xignite.com/services/GetRealTimeCrossRate"
     Private Const CALC_NS1 As String = "http://www.xignite.com/services/"
@@ -15,6 +25,25 @@ Module soapcalls
     Private cpartsmal As Short
     Private ons As String
     Private partsmal() As String
+
+    '
+    ' - SOAP Toolkit objects : WSDL reading, client, answer
+    '
+    Private WReader As MSSOAPLib30.WSDLReader30
+    Private ServiceEnumerator As MSSOAPLib30.EnumWSDLService
+    Private PortEnumerator As MSSOAPLib30.EnumWSDLPorts
+    Private OperationEnumerator As MSSOAPLib30.EnumWSDLOperations
+    Private MapperEnumerator As MSSOAPLib30.EnumSoapMappers
+    Private WService As MSSOAPLib30.WSDLService
+    Private WPort As MSSOAPLib30.WSDLPort
+    Private WOperation As MSSOAPLib30.WSDLOperation
+    Private WMapper As MSSOAPLib30.SoapMapper
+    Private objService As New MSSOAPLib30.SoapClient30
+    Private objHeader As New clientheaderhandler
+    Private reader As MSSOAPLib30.SoapReader30
+    Private objresulte As MSXML2.IXMLDOMNode
+    Private nodelist As MSXML2.IXMLDOMNodeList
+    Private objresults As MSXML2.IXMLDOMNodeList
 
     Structure realquote
         Dim refer() As Short
@@ -661,7 +690,7 @@ Trap1000:
         If std = 0 Then
 
             If numservices = 1 Then
-                ServiceEnumerator.Find(Support.GetItemString(feuille12.List1, 0), WService)
+                ServiceEnumerator.Find(Microsoft.VisualBasic.Compatibility.VB6.Support.GetItemString(feuille12.List1, 0), WService)
                 wsr = -1
 
             Else
@@ -758,7 +787,7 @@ Rep2000:
         If std = 0 Then
 
             If numports = 1 Then
-                PortEnumerator.Find(Support.GetItemString(feuille12.List2, 0), WPort)
+                PortEnumerator.Find(Microsoft.VisualBasic.Compatibility.VB6.Support.GetItemString(feuille12.List2, 0), WPort)
                 wpt = -1
 
             Else
@@ -853,7 +882,7 @@ Rep3000:
         If std = 0 Then
 
             If numoperations = 1 Then
-                OperationEnumerator.Find(Support.GetItemString(feuille12.List3, 0), WOperation)
+                OperationEnumerator.Find(Microsoft.VisualBasic.Compatibility.VB6.Support.GetItemString(feuille12.List3, 0), WOperation)
                 wop = -1
 
             Else
@@ -960,7 +989,7 @@ Rep4000:
 
         finold = fichiers
 
-        porig = "c:\temp\313"
+        porig = director
 
         Call mnufileopen2(porig)
         If testkit(1) Then GoTo Ret6
@@ -1170,7 +1199,8 @@ Trap5000:
 
         strval = parsoap(3, 2)
 
-        objval = "http://localhost/webservices/xRealTime.asmx?WSDL"
+        ' By default http://localhost/webservices/xRealTime.asmx?WSDL (setting soapcalls_RealTimeWsdl).
+        objval = My.Settings.soapcalls_RealTimeWsdl
         objService.MSSoapInit(Trim(objval), "", "", "")
 
         Dim varstr As String
@@ -2005,10 +2035,10 @@ Trap20:
     End Function
 
     ''' <summary>
-    ''' When spfm is 0, calls listcurrencies on the service and returns element 3 of the reply,
-    ''' after writing it as one line to xcurrencies.lst. If element 0 contains "error", it stops
-    ''' with a message and sets varquit. When spfm is not 0, an empty line is written and ""
-    ''' returned.
+    ''' When spfm is 0, calls listcurrencies on the service through the SOAP client and returns
+    ''' element 3 of the reply (the currencies, each code followed by its name), after writing it
+    ''' as one line to xcurrencies.lst. If element 0 contains "error", it stops with a message and
+    ''' sets varquit. When spfm is not 0 the same list comes from the proxy XigniteCurrencies.
     ''' </summary>
     Public Function listcurrencies() As String
 
@@ -2026,7 +2056,7 @@ Trap20:
         Dim cursognc As Short
         Dim fout As Short
         Dim openmode As String
-        currenc = "c:\temp\313\xcurrencies.lst"
+        currenc = director & "\xcurrencies.lst"
 115:
 
         retstring = ""
@@ -2067,6 +2097,24 @@ Trap20:
                 Exit Function
 
             End If
+        Else
+            '
+            ' - .NET forms : the same list through the proxy
+            '
+            Dim xlist As com.xignite.www.CurrencyList
+            xlist = currencyproxy().ListCurrencies()
+
+            If xlist.Outcome <> com.xignite.www.OutcomeTypes.Success Then
+
+                errop = showmess(0, mess(1243, 0) & q & mess(1244, 0) & xlist.Message, 16, mess(98, 0))
+                varquit = "O"
+                Exit Function
+
+            End If
+
+            For Each xitem As com.xignite.www.CurrencyItem In xlist.Currencies
+                retstring = retstring & xitem.Symbol & xitem.Name & xitem.ActiveMessage
+            Next
         End If
 
         Dim writelist As Boolean
@@ -2134,6 +2182,274 @@ Trap35000:
         kl2 = fout
 
         Call pclose(kl2)
+
+    End Function
+
+    ''' <summary>
+    ''' Loads the WSDL file named in Text2 of Feuille12 ("connect" button). Text2 turns green when
+    ''' it is read, orange otherwise; saved selections (f12maj) are then replayed by autoelek.
+    ''' </summary>
+    Public Sub loadwsdl()
+
+        On Error GoTo Trap16
+
+        Dim varrest As Short
+
+        WSDLFile = Trim(feuille12.Text2.Text)
+        Call reader_reset()
+        If testkit(1) Then Exit Sub
+
+        WReader.Load(WSDLFile, WSMLFile)
+        wld = -1
+        feuille12.Text2.BackColor = System.Drawing.ColorTranslator.FromOle(&HFF00)
+        feuille12.Text1(2).Text = WSDLFile
+
+        If f12maj(3) >= 1 Then
+            Call autoelek()
+        Else
+            Call majframe4()
+        End If
+        Exit Sub
+
+Trap16:
+        Call errorplus()
+        wld = 0
+        feuille12.Text2.BackColor = System.Drawing.ColorTranslator.FromOle(&H4080FF)
+        varrest = showmess(0, mess(1203, 0) & q & mess(1249, 0) & q & Err.Description, 16, mess(98, 0))
+        Resume Rep16
+Rep16:
+        Call majframe4()
+
+    End Sub
+    ''' <summary>
+    ''' Sends the operation chosen in Feuille12 to the address of Text1(2), with the values typed
+    ''' in Text1(6) ("name=value" separated by ";"), and shows the answer through treatresult.
+    ''' </summary>
+    Public Sub soaprequest()
+
+        On Error GoTo Trap9600
+
+        Dim connector As New MSSOAPLib30.HttpConnector30
+        Dim serializer As New MSSOAPLib30.SoapSerializer30
+        Dim param As String
+        Dim posit, varrest As Short
+
+        Call elekttag()
+        Call isitok()
+        If itisok = 0 Then
+            varrest = showmess(0, mess(1201, 0), 16, "information")
+            Exit Sub
+        End If
+
+        Call sendrequest()
+        '
+        ' - Sending a SOAP Message : envelope, header of objHeader, operation and its parameters
+        '
+        connector.Property("EndPointURL") = Trim(feuille12.Text1(2).Text)
+        connector.Connect()
+        connector.Property("SoapAction") = soapaktion
+        connector.BeginMessage()
+
+        serializer.Init(connector.InputStream)
+        serializer.StartEnvelope()
+        serializer.StartHeader()
+        CType(objHeader, MSSOAPLib30.IHeaderHandler).WriteHeaders(serializer, Nothing)
+        serializer.EndHeader()
+        serializer.StartBody()
+        serializer.StartElement(Trim(feuille12.Text1(5).Text), ons)
+        For Each param In Split(feuille12.Text1(6).Text, ";")
+            posit = InStr(param, "=")
+            If posit > 0 Then
+                serializer.StartElement(Trim(Left(param, posit - 1)), ons)
+                serializer.WriteString(Trim(Mid(param, posit + 1)))
+                serializer.EndElement()
+            End If
+        Next
+        serializer.EndElement()
+        serializer.EndBody()
+        serializer.EndEnvelope()
+        connector.EndMessage()
+        '
+        ' - Reading the answer
+        '
+        reader = New MSSOAPLib30.SoapReader30
+        reader.Load(connector.OutputStream)
+        ReDim resoaptab(20, 1)
+        Call treatresult(1)
+        Exit Sub
+
+Trap9600:
+        Call errorplus()
+        varrest = showmess(0, mess(1249, 0) & q & Err.Description & msgplus, 16, mess(98, 0))
+
+    End Sub
+
+    ''' <summary>
+    ''' The currencies proxy, at the address of the settings, with the user and password asked.
+    ''' </summary>
+    Private Function currencyproxy() As com.xignite.www.XigniteCurrencies
+
+        currencyproxy = New com.xignite.www.XigniteCurrencies
+        currencyproxy.HeaderValue = New com.xignite.www.Header
+        currencyproxy.HeaderValue.Username = uid2
+        currencyproxy.HeaderValue.Password = pwd2
+
+    End Function
+    ''' <summary>
+    ''' Asks the user name, the password and then the request, each offered with its stored value.
+    ''' Sets uid2 and pwd2 and returns the request, or "annul" when a question is cancelled.
+    ''' </summary>
+    Private Function askrequest(ByVal user As String, ByVal paswd As String, ByVal question As String, ByVal request As String) As String
+
+        Dim ask As Short
+        Dim answers() As String = {Trim(user), Trim(paswd), Trim(request)}
+        Dim questions() As String = {mess(1210, 0), mess(1211, 0), question}
+
+        For ask = 0 To 2
+            Call udrzload()
+            Texte1 = concatext(1, mess(1212, 0) & q & questions(ask))
+            antwort = "n"
+            intermin = answers(ask)
+            Texte2 = intermin
+            Call evalutext()
+            If testkit(1) Then Call sortie() : Return "annul"
+            If intermed = "annul" Then Return "annul"
+            answers(ask) = intermed
+        Next
+
+        uid2 = answers(0)
+        pwd2 = answers(1)
+        Return answers(2)
+
+    End Function
+    ''' <summary>
+    ''' Real-time quote ("progrealtime"): user, password and symbol are asked and may be stored
+    ''' (majuid 1 and 2), the quote comes from XigniteRealTime.GetRealQuote, fillfields reads it
+    ''' and its fields are shown.
+    ''' </summary>
+    Public Sub progrealtime()
+
+        program = "soapcall"
+        modulo = "progrealtime"
+
+        On Error GoTo Trap40000
+
+        Dim xrt As New com.xignite.www.XigniteRealTime
+        Dim objext As com.xignite.www.RealTimeQuote
+        Dim varrest As Short
+
+        sym2 = askrequest(quserid.user, quserid.paswd, mess(1213, 0), quserid.symbol)
+        If sym2 = "annul" Then Exit Sub
+        sym2 = UCase(Trim(sym2))
+
+        Call majuid(1)
+        Call majuid(2)
+
+        xrt.HeaderValue = New com.xignite.www.Header
+        xrt.HeaderValue.Username = uid2
+        xrt.HeaderValue.Password = pwd2
+        objext = xrt.GetRealQuote(com.xignite.www.ECNTypes.Island, sym2, True)
+
+        If objext.Outcome <> com.xignite.www.OutcomeTypes.Success Then
+            varrest = showmess(0, mess(1243, 0) & q & mess(1244, 0) & objext.Message, 16, mess(98, 0))
+            Exit Sub
+        End If
+
+        Call fillfields(objext)
+        varrest = showmess(0, quotefields(), 64, mess(1233, 0))
+        Exit Sub
+
+Trap40000:
+        Call errorplus()
+        varrest = showmess(0, mess(1249, 0) & q & Err.Description & msgplus, 16, mess(98, 0))
+
+    End Sub
+    ''' <summary>
+    ''' The fields read by fillfields, one "name = value" a line; refer tells the table of each
+    ''' value.
+    ''' </summary>
+    Public Function quotefields() As String
+
+        Dim nd As Short
+
+        quotefields = ""
+        For nd = 0 To 21
+            Select Case xrealquote.refer(nd)
+                Case 0
+                    quotefields = quotefields & xrealquote.names(nd) & " = " & xrealquote.stritem(nd) & q
+                Case 1
+                    quotefields = quotefields & xrealquote.names(nd) & " = " & xrealquote.intitem(nd) & q
+                Case 2
+                    quotefields = quotefields & xrealquote.names(nd) & " = " & xrealquote.dblitem(nd) & q
+            End Select
+        Next nd
+
+    End Function
+    ''' <summary>
+    ''' Real-time currencies ("progcurrencies"): user, password and "from X to Y" are asked, the
+    ''' rate comes from crossrate, the choices may be stored (majuid 3 and 4), and the list of
+    ''' currencies is written by listcurrencies to xcurrencies.lst and parsed by parselist.
+    ''' </summary>
+    Public Sub progcurrencies()
+
+        program = "soapcall"
+        modulo = "progcurrencies"
+
+        On Error GoTo Trap41000
+
+        Dim devstr As String
+        Dim cross As com.xignite.www.CrossRate
+        Dim varrest As Short
+        Dim message As String
+
+        If langue = "F" Then
+            message = "Veuillez entrer les devises sous la forme : from EUR to USD"
+        Else
+            message = "Please enter the currencies as : from EUR to USD"
+        End If
+Rep41000:
+        devstr = askrequest(cuserid.user, cuserid.paswd, message, "from " & Trim(cuserid.fromdev) & " to " & Trim(cuserid.todev))
+        If devstr = "annul" Then Exit Sub
+
+        cross = crossrate(devstr)
+        If cross Is Nothing Then
+            If showmess(1, mess(1243, 0) & q & mess(1244, 0) & devstr, 36, mess(98, 0)) = vbYes Then GoTo Rep41000
+            Exit Sub
+        End If
+
+        Call majuid(3)
+        Call majuid(4)
+
+        If cross.Outcome <> com.xignite.www.OutcomeTypes.Success Then
+            varrest = showmess(0, mess(1243, 0) & q & mess(1244, 0) & cross.Message, 16, mess(98, 0))
+            Exit Sub
+        End If
+
+        varrest = showmess(0, "1 " & dev12 & " = " & cross.Rate & " " & dev22 & q & cross.Date & " " & cross.Time, 64, "information")
+        '
+        ' - List of currencies
+        '
+        Call parselist(listcurrencies())
+        Exit Sub
+
+Trap41000:
+        Call errorplus()
+        varrest = showmess(0, mess(1249, 0) & q & Err.Description & msgplus, 16, mess(98, 0))
+
+    End Sub
+    ''' <summary>
+    ''' Splits "from X to Y" with parsecur (into dev12 and dev22) and asks the rate of X in Y from
+    ''' XigniteCurrencies.GetRealTimeCrossRate. Returns Nothing, without a request, when the text
+    ''' does not parse or names a code the proxy does not know.
+    ''' </summary>
+    Public Function crossrate(ByVal devstr As String) As com.xignite.www.CrossRate
+
+        Dim currencies As System.Type = GetType(com.xignite.www.Currencies)
+
+        If parsecur(devstr, dev12, dev22) = 0 OrElse Not ([Enum].IsDefined(currencies, dev12) And [Enum].IsDefined(currencies, dev22)) Then
+            Return Nothing
+        End If
+        Return currencyproxy().GetRealTimeCrossRate([Enum].Parse(currencies, dev12), [Enum].Parse(currencies, dev22))
 
     End Function
 End Module

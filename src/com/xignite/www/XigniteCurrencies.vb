@@ -141,9 +141,9 @@ Namespace com.xignite.www
         
         Public Sub New()
             MyBase.New
-            ' The default endpoint is a remote HTTP address, so the local-file test below is false
-            ' unless this assignment is changed.
-            Me.Url = "http://www.xignite.com/xcurrencies.asmx"
+            ' The endpoint comes from the settings (by default http://www.xignite.com/xcurrencies.asmx),
+            ' a remote HTTP address, so the local-file test below is false.
+            Me.Url = Global.Trace313.My.MySettings.Default.Trace313_com_xignite_www_XigniteCurrencies
             If (Me.IsLocalFileSystemWebService(Me.Url) = true) Then
                 ' This goes through the shadowed setter, which also sets the explicit flag to
                 ' true. The flag must be reset on the next line, after this assignment, so that a

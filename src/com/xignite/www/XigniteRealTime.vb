@@ -31,9 +31,10 @@ Namespace com.xignite.www
         
         Public Sub New()
             MyBase.New
-            ' This is the default endpoint. Each instance can set Url to another address before
-            ' its first call, and later calls use the new value.
-            Me.Url = "http://www.xignite.com/xRealTime.asmx"
+            ' The endpoint comes from the settings (by default http://www.xignite.com/xRealTime.asmx).
+            ' Each instance can set Url to another address before its first call, and later calls
+            ' use the new value.
+            Me.Url = Global.Trace313.My.MySettings.Default.Trace313_com_xignite_www_XigniteRealTime
         End Sub
         
         ''' <summary>
