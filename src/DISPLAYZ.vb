@@ -415,7 +415,7 @@ Partial Module displayz
 
 		selobj = 1
 
-		If debog = 0 And (ov = 11 Or ov = 191) Then
+		If debog = "o" And (ov = 11 Or ov = 191) Then
 			printz.newfprint(13, "N= " & deboglistn & " ; affectation à dpj3 :  ; " & ov & " ; " & ow)
 		End If
 
@@ -3683,7 +3683,7 @@ Partial Module displayz
 				Next inte2
 
 150:
-				If debog = 0 And nomorpncurxy <> "o" Then
+				If debog = "o" And nomorpncurxy <> "o" Then
 160:
 					If dclock = 0 Then
 170:
@@ -5225,7 +5225,13 @@ Partial Module displayz
 		If sim = 0 Then
 			' Codes 3 and 13 are kept on top only while their dialog is open.
 			If ontop Then oy.TopMost = True
-			oy.ShowDialog(feuille0)
+			' The window's own code ends the dialog by hiding, closing or disposing of it, which
+			' Mono's ShowDialog does not all see: the wait is made here.
+			oy.Show(feuille0)
+			Do While oy.Visible And Not oy.IsDisposed
+				System.Windows.Forms.Application.DoEvents()
+				Sleep(10)
+			Loop
 			If ontop Then
 				oy.TopMost = False
 				ontop = False

@@ -933,6 +933,24 @@ Partial Module PRINCIPZ
     '===================================================================================
     Public Sub Mainpoint()
         Dim fil As String
+        initmain()
+        ' A .xy file given on the command line is plotted at once.
+        fil = vb6commandbug(Command())
+        If LCase(Right(fil, 3)) = ".xy" Then
+            progentry(fil)
+            modlaunch = ""
+        End If
+        Do Until modlaunch = "progdied"
+            drz_showmodal(2, 0, 0)
+            fil = modlaunch
+            modlaunch = ""
+            launchmod(fil)
+        Loop
+    End Sub
+
+    ' What the modules read and nothing else sets, the start-up routines and the registration check.
+    Public Sub initmain()
+        Dim fil As String
         spfm = 1
         tpfm = 2
         q = vbCrLf
@@ -967,18 +985,6 @@ Partial Module PRINCIPZ
         initres()
         evalcpu()
         regctl(0)
-        ' A .xy file given on the command line is plotted at once.
-        fil = vb6commandbug(Command())
-        If LCase(Right(fil, 3)) = ".xy" Then
-            progentry(fil)
-            modlaunch = ""
-        End If
-        Do Until modlaunch = "progdied"
-            drz_showmodal(2, 0, 0)
-            fil = modlaunch
-            modlaunch = ""
-            launchmod(fil)
-        Loop
     End Sub
 
     ' Runs the job whose code a menu of Feuille2 left in modlaunch.

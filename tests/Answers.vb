@@ -8,6 +8,9 @@ Friend Class Answers
     Private ReadOnly typed As New Queue(Of String)
     Private WithEvents clock As New Timer With {.Interval = 50}
     Public ReadOnly Seen As New List(Of String)
+    Private ReadOnly answered As New HashSet(Of Form)
+    ' The windows that the test itself works in, left open.
+    Public ReadOnly keep As New List(Of Type)
 
     Sub New(ParamArray answers() As String)
         For Each a As String In answers : typed.Enqueue(a) : Next
@@ -15,20 +18,28 @@ Friend Class Answers
     End Sub
 
     Private Sub clock_Tick(sender As Object, e As EventArgs) Handles clock.Tick
+        answered.RemoveWhere(Function(f) Not f.Visible)
+        If Environment.GetEnvironmentVariable("TRACE313_DEBUG") <> "" Then Console.WriteLine("tick " & Application.OpenForms.Count & " " & Form.ActiveForm?.Text)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If Not f.Visible OrElse Not f.Modal Then Continue For
+            If Environment.GetEnvironmentVariable("TRACE313_DEBUG") <> "" Then Console.WriteLine(f.GetType().Name & " " & f.Text & " " & f.Visible & " " & f.Modal)
+            If Not f.Visible OrElse answered.Contains(f) OrElse TypeOf f Is Feuille1 OrElse TypeOf f Is Feuille2 OrElse keep.Contains(f.GetType()) Then Continue For
+            answered.Add(f)
             If TypeOf f Is Feuille3 Then
                 Dim p As Feuille3 = f
                 Seen.Add(p.RichText1p.Text)
                 p.Texte2.Text = If(typed.Count > 0, typed.Dequeue(), "")
-                If p.Texte2.Text = "annul" Then p.Commande2.PerformClick() Else p.Commande1.PerformClick()
+                p.BeginInvoke(New Action(Sub() If p.Texte2.Text = "annul" Then p.Commande2.PerformClick() Else p.Commande1.PerformClick()))
             Else
                 Seen.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
-                f.DialogResult = DialogResult.OK
-                f.Close()
+                Dim ok As IButtonControl = If(f.AcceptButton, If(Buttons(f).FirstOrDefault(Function(b) b.Text.Trim().ToUpper() = "OK"), Buttons(f).FirstOrDefault()))
+                f.BeginInvoke(New Action(Sub() If ok IsNot Nothing Then ok.PerformClick() Else f.DialogResult = DialogResult.OK : f.Close()))
             End If
         Next
     End Sub
+
+    Private Function Buttons(c As Control) As IEnumerable(Of Button)
+        Return c.Controls.OfType(Of Button)().Concat(c.Controls.Cast(Of Control)().SelectMany(Function(x) Buttons(x)))
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         clock.Stop()
