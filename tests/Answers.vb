@@ -45,3 +45,15 @@ Friend Class Answers
         clock.Stop()
     End Sub
 End Class
+
+' The program's start, once per test run: what Mainpoint sets before the main window shows.
+Friend Module Start
+    Private started As Boolean
+    Sub Once()
+        If started Then Exit Sub
+        Using New Answers()
+            PRINCIPZ.initmain()
+        End Using
+        started = True
+    End Sub
+End Module
