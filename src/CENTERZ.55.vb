@@ -43,7 +43,6 @@ Partial Module CENTERZ
             go.DrawPolygon(New Pen(ColorTranslator.FromWin32(c1)), pts)
             polygona = polygona + 1
         Next f
-        drz_refresh(img, snst)
     End Function
 
     ' Image de fond (picnom) portée à l'imprimante dans le cadre left2, haut2, right2, bas2 : le pendant de backpic1.

@@ -104,6 +104,7 @@ Partial Class Feuille12
         Me.Frame1.Location = New System.Drawing.Point(8, 36)
         Me.Frame1.Size = New System.Drawing.Size(664, 200)
         Me.Frame1.Name = "Frame1"
+        Me.Frame1.Tag = "frame1"
         ' Text1(0) to Text1(11) hold rows 1 to 12 of parsoap, in two columns of six
         For i = 0 To 11
             Me.Label3(i) = New System.Windows.Forms.Label()

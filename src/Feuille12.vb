@@ -127,6 +127,7 @@ Partial Friend Class Feuille12
             Case 3
                 List4.Items.Clear()
                 Call enumparts()
+                Call majframe4()
             Case 4
                 Call soaprequest()
         End Select

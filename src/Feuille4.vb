@@ -151,9 +151,9 @@ Partial Friend Class Feuille4
 	End Sub
 	
 	''' <summary>
-	''' Keeps numrecd, the 1-based record number, in step with rs. Reason 12 resets it to 1, 14
-	''' steps back, 13 steps forward, 15 jumps to incount() and 8 sets 0. Steps are clamped to
-	''' 1..incount().
+	''' Keeps numrecd, the 1-based record number, in step with rs, which the caller moves. Reason
+	''' 12 resets it to 1, 14 steps back, 13 steps forward, 15 jumps to incount() and 8 sets 0.
+	''' Steps are clamped to 1..incount().
 	''' </summary>
 	Friend Sub donnee_willmove(ByVal reason As Short, ByVal save As Short)
 		Static es As Integer
@@ -174,23 +174,18 @@ Partial Friend Class Feuille4
 				es = es + 1
 				If numrecd > 1 Then
 					numrecd = numrecd - 1
-					rs.MovePrevious()
 				Else
 					numrecd = numrecd
-					rs.MoveFirst()
 				End If
 			Case 13
 				et = et + 1
 				If numrecd < counter Then
 					numrecd = numrecd + 1
-					rs.MoveNext()
 				Else
 					numrecd = counter
-					rs.MoveLast()
 				End If
 			Case 15
 				numrecd = counter
-				rs.MoveLast()
 			Case 8
 				numrecd = 0
 		End Select
@@ -777,9 +772,13 @@ sortie:
 			critère.Text = "criteria"
 		End If
 		
+		' Each drawing area gets its bitmap once: the first shares the form's slot 0, the others have
+		' slots 2 and 3, which resetdpjarp clears when the form loads again.
 		drz_autoredraw((41), 0, True)
-		drz_autoredraw((42), 0, True)
-		drz_autoredraw((43), 0, True)
+		drz_autoredraw((42), 2, True)
+		drz_autoredraw((43), 3, True)
+		' The job draws in them before the form first shows.
+		f4_loaded = True
 		' This overrides the designer's KeyPreview False.
 		Me.KeyPreview = True
 		crit = "n"

@@ -30,11 +30,11 @@ Partial Module IMPORTZ
 				' time of day can push the count up a day: 45000.75 gives 45001.
 				locv = CInt(rs.Fields(pof).Value.toOADate)
 			Case 5
-				locv = Int(rs.Fields(pof).Value)
+				locv = rs.Fields(pof).Value
 			Case 6
 				
 			Case 4
-				locv = Int(rs.Fields(pof).Value)
+				locv = rs.Fields(pof).Value
 			Case 2
 				locv = rs.Fields(pof).Value
 			Case 3

@@ -439,7 +439,8 @@ attendre:
                 x = DECLIZ.make_dir(e)
             End If
             On Error GoTo err_
-            ChDrive(e)
+            ' A drive is changed only where the path names one (none does on this system).
+            If Mid(e, 2, 1) = ":" Then ChDrive(e)
             ChDir(e)
             ' A drive root such as "C:\" already ends with a backslash, so none is added.
             If Right(CurDir, 1) = "\" Then

@@ -168,8 +168,9 @@ Partial Module IMPORTZ
 		If testkit(3) Then Exit Sub
 		If chemin = "" Then GoTo 225
 		
-		' ChDrive must come first so that CurDir returns the chosen folder on the chosen drive.
-		ChDrive(chemin)
+		' ChDrive must come first so that CurDir returns the chosen folder on the chosen drive, where
+		' the path names a drive (none does on this system).
+		If Mid(chemin, 2, 1) = ":" Then ChDrive(chemin)
 		ChDir(chemin)
 		' Avoids a doubled backslash when the current directory is a drive root such as "C:\".
 		If Right(CurDir(), 1) = "\" Then

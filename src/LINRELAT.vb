@@ -581,7 +581,7 @@ errorpoint:
 		Dim j As Short
 		Dim vale As Short
 		Dim hs As String
-		For j = 1 To nbc
+		For j = 1 To nbcx
 			For i = 1 To xi
 				For L = 1 To yi
 					' Only non-empty cells are written. Counts are cut to Short.

@@ -943,7 +943,8 @@ Partial Module PRINCIPZ
         Do Until modlaunch = "progdied"
             drz_showmodal(2, 0, 0)
             fil = modlaunch
-            modlaunch = ""
+            ' Quit from the menu or the close box runs proxbye itself: "progdied" is kept to end the loop.
+            If fil <> "progdied" Then modlaunch = ""
             launchmod(fil)
         Loop
     End Sub

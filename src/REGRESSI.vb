@@ -1676,7 +1676,8 @@ L20:        '118:
         Call pclose(1)
         Call pclose(2)
         Call pclose(3)
-        ChDir("c:/")
+        ' c:/ of the Windows edition: the working folder.
+        ChDir(director)
         Feuille6.Dialogue1Open.FileName = ""
         If program = "tabstatwi" Then
 300:        Call MESSAGIZ.udrzload()

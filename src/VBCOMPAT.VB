@@ -1098,6 +1098,8 @@ Deucaux: Resume Next
         drz_load(5, 0)
         rt.LoadFile(windir & "iiax-tr" & IIf(langue = "F", "f", "a") & ".rtf")
         Feuille5.Texte1.Text = rt.Text
+        ' the preview's picture would hide part of the text
+        Feuille5.image1.Visible = False
         drz_showmodal(5, 0, 0)
     End Sub
     Public Sub progresol()
@@ -1153,7 +1155,7 @@ Deucaux: Resume Next
             Feuille7.Texte1.Text = "choose the option suited to the displaying resolution as settled in Windows' parameters"
         End If
 
-        resoh = CShort(TwipsPerPixelX() / 15)
+        resoh = resohs
         'showform
         form7show(1)
 

@@ -2627,8 +2627,8 @@ again:
 15000:
         Select Case Err.Number
             ' Error 52 means the file number is not open. opnfn is called and the failed write is
-            ' retried.
-            Case 52
+            ' retried. Mono's run-time numbers that error 57.
+            Case 52, 57
 
                 erpz = opnfn(nf, "")
                 Resume
@@ -2667,7 +2667,7 @@ again:
 
 15000:
         Select Case Err.Number
-            Case 52
+            Case 52, 57
 
                 erpz = opnfn(nf, "")
                 ' If newfn(nf, 2) is 1 after opnfn, the write is tried again. Otherwise the

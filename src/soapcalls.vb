@@ -1142,11 +1142,11 @@ Trap5000:
             ' ons is module-level and never reset here, so later operations compare against the
             ' first namespace ever read.
             If ons = "" Then
-                ons = partnames(practp + cpartsmal, 3)
+                ons = partnames(WMapper.ParameterOrder + cpartsmal, 3)
                 splist = ons
             Else
-                If partnames(practp + cpartsmal, 3) <> ons Then
-                    splist = splist & "-" & partnames(practp + cpartsmal, 3)
+                If partnames(WMapper.ParameterOrder + cpartsmal, 3) <> ons Then
+                    splist = splist & "-" & partnames(WMapper.ParameterOrder + cpartsmal, 3)
 
                 End If
             End If

@@ -64,6 +64,11 @@ End Class
 Public Class Host
     Inherits MarshalByRefObject
 
+    ''' <summary>No lease: without this the object is dropped after 5 idle minutes and the next request fails.</summary>
+    Public Overrides Function InitializeLifetimeService() As Object
+        Return Nothing
+    End Function
+
     Public Function Process(ByVal page As String, ByVal query As String, ByVal verb As String, ByVal contenttype As String, ByVal soapaction As String, ByVal body As Byte(), ByVal port As Integer, ByRef status As Integer, ByRef responsetype As String) As String
         Dim output As New StringWriter()
         Dim wr As New WorkerRequest(page, query, output, verb, contenttype, soapaction, body, port)
