@@ -30,7 +30,8 @@ Friend Class Answers
                 p.Texte2.Text = If(typed.Count > 0, typed.Dequeue(), "")
                 p.BeginInvoke(New Action(Sub() If p.Texte2.Text = "annul" Then p.Commande2.PerformClick() Else p.Commande1.PerformClick()))
             Else
-                Seen.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                Dim boxtext = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Seen.Add(f.Text & ": " & boxtext?.GetValue(f) & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
                 Dim ok As IButtonControl = If(f.AcceptButton, If(Buttons(f).FirstOrDefault(Function(b) b.Text.Trim().ToUpper() = "OK"), Buttons(f).FirstOrDefault()))
                 f.BeginInvoke(New Action(Sub() If ok IsNot Nothing Then ok.PerformClick() Else f.DialogResult = DialogResult.OK : f.Close()))
             End If
