@@ -22,7 +22,7 @@ Partial Module CENTERZ
 				cpprintform = New Microsoft.VisualBasic.PowerPacks.Printing.PrintForm()
 				cpprintform.DocumentName = "IIax-Tracer"
 				cpprintform.PrintAction = PrintAction.PrintToPrinter
-				cpprintform.PrintFileName = "c:\temp\313\printed_document"
+				cpprintform.PrintFileName = director & "\printed_document"
 				dlgstep = 2
 			Case 2
 				printdialognet()
@@ -510,7 +510,7 @@ L6:
 		mmodulo = "prnow"
 		pcase = detcca(prit)
 		' The caller's font is saved here and restored on every exit.
-		cubas = prs_fontname(pcase)
+		cubas = prs_fontname(pzcase)
 		prz_fontname("arial")
 		ibb = imprimif(pcase)
 		If ibb > 0 Then

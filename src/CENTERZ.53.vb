@@ -624,8 +624,14 @@ L1:
         Geps = e.PageSettings
 
         gop = e.Graphics
+        ' Mono places text in the device's unit whatever the page unit, and a printer page is in
+        ' points: the page is set in points, scaled to the hundredths of an inch the code draws in.
+        gop.PageUnit = GraphicsUnit.Point : gop.ScaleTransform(0.72F, 0.72F)
         Dim nci As Short
         initprinter(colmod)
+        ' The drawing is done again for the page: reponse 1 (the plot closed) would skip it, as in
+        ' progapers2.
+        reponse = 0
         selmod(inst)
 	End Sub
 	Sub beginprintfunction(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs)
@@ -637,7 +643,7 @@ L1:
         printing_done = False
         ' gop gets a measurement Graphics here so it holds printer metrics before PrintPage
         ' replaces it with the page Graphics.
-        gop = printersettings.CreateMeasurementGraphics()
+        gop = printergraphics(printersettings)
         printinprogres = 1
 
 	End Sub

@@ -104,6 +104,7 @@ Partial Module CENTERZ
 	End Function
 	Public Sub gopreviewfunction(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 		gop = e.Graphics
+		If Not sender.PrintController.IsPreview Then gop.PageUnit = GraphicsUnit.Point : gop.ScaleTransform(0.72F, 0.72F) 'printed: as in goprintfunction
 		Ge = e
 		Geps = e.PageSettings
 		If initprinterdone = 0 Then

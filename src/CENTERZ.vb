@@ -109,7 +109,7 @@ Fail:
 		pstretchdim((snst))
 		useiut = True
 		backpic1p((snst))
-        go.DrawImage(Image.FromFile(picnom), left1(snst), haut1(snst), right1(snst) - left1(snst), bas1(snst) - haut1(snst))
+        go.DrawImage(Image.FromFile(Replace(picnom, "\", IO.Path.DirectorySeparatorChar)), left1(snst), haut1(snst), right1(snst) - left1(snst), bas1(snst) - haut1(snst))
 		
 		If imprim = "o" And barpic <> "o" Then backpic3(prit)
 		

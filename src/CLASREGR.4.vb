@@ -312,6 +312,8 @@ L4:
 		End If
 		
 300: 
+		' calcul2 reads the classes as supregclas lays them out (xi, tablexy) and their counts in mop.
+		ReDim mop(nt1) : supregclas()
 		calcul2()
 		If testkit(1) Then Exit Sub
 		On Error GoTo L5

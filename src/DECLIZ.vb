@@ -56,7 +56,7 @@ Module DECLIZ
     Public Const NUMMARKERS As Integer = 20, NUMFONTS As Integer = 22, NUMCOLORS As Integer = 24, PDEVICESIZE As Integer = 26
     Public Const CLIPCAPS As Integer = 36, RASTERCAPS As Integer = 38, ASPECTX As Integer = 40, ASPECTY As Integer = 42
     Public Const ASPECTXY As Integer = 44, LOGPIXELSX As Integer = 88, LOGPIXELSY As Integer = 90
-    Public Const SIZEPALETTE As Integer = 104, NUMRESERVED As Integer = 106
+    Public Const SIZEPALETTE As Integer = 104, NUMRESERVED As Integer = 106, COLORRES As Integer = 108
     Public Const MM_TEXT As Integer = 1
     Public Const GWL_EXSTYLE As Integer = -20, WS_EX_LAYERED As Integer = &H80000
     Public Const WM_DDE_INITIATE As Integer = VBDDE.WM_DDE.INITIATE, WM_DDE_TERMINATE As Integer = VBDDE.WM_DDE.TERMINATE
@@ -253,7 +253,7 @@ Module DECLIZ
         Dim ps As New Drawing.Printing.PrinterSettings
         If lpszDevice <> "" Then ps.PrinterName = lpszDevice
         Try
-            Return dcnew(New dctx With {.g = ps.CreateMeasurementGraphics, .ps = ps})
+            Return dcnew(New dctx With {.g = printz.printergraphics(ps), .ps = ps})
         Catch
             lasterr = 1801 'ERROR_INVALID_PRINTER_NAME
             Return 0
@@ -270,7 +270,7 @@ Module DECLIZ
                 dx = s.DpiX : dy = s.DpiY
             End Using
         Else
-            Dim r As RectangleF = d.ps.DefaultPageSettings.PrintableArea 'en centièmes de pouce
+            Dim r As RectangleF = printz.printarea(d.ps.DefaultPageSettings) 'en centièmes de pouce
             w = CInt(r.Width * dx / 100) : h = CInt(r.Height * dy / 100) : bpp = If(d.ps.SupportsColor, 24, 1)
         End If
         Select Case nIndex
@@ -294,6 +294,7 @@ Module DECLIZ
             Case LOGPIXELSY : Return CInt(dy)
             Case SIZEPALETTE : Return If(bpp > 8, 0, 1 << bpp)
             Case NUMRESERVED : Return If(bpp > 8, 0, 20)
+            Case COLORRES : Return bpp
         End Select
         Return 0 'NUMMARKERS, PDEVICESIZE
     End Function

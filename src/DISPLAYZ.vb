@@ -3071,7 +3071,7 @@ Partial Module displayz
 
 			' Image.FromFile throws for a missing file or an unreadable format. It keeps the file
 			' open for as long as the Image object lives.
-			ob = System.Drawing.Image.FromFile(strpic)
+			ob = System.Drawing.Image.FromFile(Replace(strpic, "\", IO.Path.DirectorySeparatorChar))
 
 			fmt = ob.PixelFormat
 

@@ -239,6 +239,8 @@ Partial Module EQUAZ
 600:
             parsertyp = "n/a"
             ReDim oline1(linprpt)
+            ' Sized like the file branch does, from the typed line count.
+            ReDim copoints(linprpt), equac(linprpt), edgy(linprpt), dclarl(linprpt), dclarp(linprpt), dclare(linprpt), dclarm(linprpt)
 
             ' input by keyboard
 605:

@@ -18,6 +18,9 @@ Module FUSIONZ
         Dim jj, xy, kk, outs, nbelpnth, nopm, nopm2, nlgn As Integer
         Dim namef As String
         Dim namecor As String = ""
+        ' Feuille1 is the listing screen here: loaded so, it gets its drawing surface, as in
+        ' détection.
+        short3 = "o"
         f1cde1()
         displayz.drz_cls(11, 0)
         Dim dialoc1 As String = ""

@@ -1508,12 +1508,14 @@ debut:      program = "paramfiles"
             End If
 310:            fila = LCase(Dir())
         Loop
+        ' The listing window is made ready before its font is chosen, as progintero does: loaded
+        ' earlier, it would get no drawing surface.
+        f1lscreen()
+        Feuille1.Show()
         choofont1(1, 1)
         limlin = calim(20)
 
         val2 = 2
-        f1lscreen()
-        Feuille1.Show()
 
         drz_print(11, 0, Space(20) & mess(1388, 0) & pathr, 0, 0)
         drz_print(11, 0, "", 0, 0)

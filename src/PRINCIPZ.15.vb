@@ -12,7 +12,7 @@ Partial Module PRINCIPZ
 
     ' tampons de codes de caractères : (0) longueur, (1..255) codes ; tabval entre, tabstring1 et nulstr reçoivent
     Public tabval(255), tabstring1(255), nulstr(255) As Short
-    Public tabsrc(1) As Integer 'largeur et hauteur de l'image de fond (infobmp)
+    Public tabsrc(3) As Integer 'largeur, hauteur, bits par point et couleurs de l'image de fond (infobmp)
     Public tabpts As pointsng 'centre de la cible (f1imag2) dans l'image du document
     Public rcol(255), gcol(255), bcol(255) As Short 'palette du modèle bmc (wpalcol)
     Public mymdl(10) As Short 'options des fractales (rboxr)

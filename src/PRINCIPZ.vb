@@ -954,6 +954,7 @@ Partial Module PRINCIPZ
         Dim fil As String
         spfm = 1
         tpfm = 2
+        pzcase = 1
         q = vbCrLf
         nl = vbCrLf
         mydocuments = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)

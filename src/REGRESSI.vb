@@ -1448,24 +1448,18 @@ L6:     '6530:
             Else
 
             End If
-            ' No goes back to the row-count prompt at L19. Yes keeps the Student and chi-square
-            ' rows and then asks about Fisher: Yes there exits, No jumps to L20.
+            ' Yes keeps the Student and chi-square rows and then asks about Fisher: Yes there exits.
+            ' A No reloads the tables below, asking their sizes again.
             If program = "statistic2" And hl > 0 And hm > 0 Then
                 rep = showmess(1, mess(710, 0) & hl & mess(1468, 0), 36, "confirmation")
-                If rep = 7 Then GoTo L19
-                rep = showmess(1, mess(711, 0) & hm & mess(1468, 0), 36, "confirmation")
+                If rep = 6 Then rep = showmess(1, mess(711, 0) & hm & mess(1468, 0), 36, "confirmation")
                 If rep = 6 Then Exit Sub
-                GoTo L20
             End If
         Else
-            ' No goes back to the row-count prompts; Yes goes straight to the lookup dialog.
+            ' Yes goes straight to the lookup dialog; No reloads the tables below, asking their sizes again.
             If program = "tabstatwi" And hl > 0 And hm > 0 Then
                 rep = showmess(1, mess(710, 0) & hl & " ; " & mess(711, 0) & hm & mess(1469, 0), 36, "confirmation")
-                If rep = 7 Then
-                    GoTo L19
-                Else
-                    GoTo 300
-                End If
+                If rep <> 7 Then GoTo 300
             End If
         End If
         rep = showmess(0, mess(709, 0), 32, mess(37, 0))

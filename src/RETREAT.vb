@@ -57,8 +57,6 @@ Module RETREAT
 		FileGet(3, PRINCIPZ.fiche3, 1)
 		If UCase(PRINCIPZ.fiche3.qdati) = "O" Then
 			sta = PRINCIPZ.showmess(0, MESSAGIZ.mess(930), 64, "Information")
-			' This reset of qdati reaches the file only through the FilePut in the ynumi branch
-			' below.
 			PRINCIPZ.fiche3.qdati = "n"
 		End If
 
@@ -106,8 +104,8 @@ Module RETREAT
 				PRINCIPZ.fiche3.sigxi = 9
 				PRINCIPZ.fiche3.sigyi = 5
 			End If
-			FilePut(3, PRINCIPZ.fiche3, 1)
 		End If
+		FilePut(3, PRINCIPZ.fiche3, 1)
 
 		DECLIZ.ef_update(3, -1)
 		PRINCIPZ.pclose(0)

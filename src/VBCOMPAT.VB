@@ -1762,6 +1762,8 @@ Deb:
                 Case 5
 
             End Select
+            ' The folder of the file taken becomes the current one, as Windows' dialog makes it.
+            If ac <= 2 And restab(1) <> "" Then ChDir(filepath(restab(1)))
 
         End If
 
@@ -2365,7 +2367,7 @@ Deb:
 
     End Structure
     Public Structure mdlrecord
-        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=20), VBFixedString(20)> Dim rd_zone As String
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=20), VBFixedString(20)> Dim rd_zone As String
         Dim rd_num As Short
         Dim rd_prf As Short
         Dim rd_manx1 As Double

@@ -273,19 +273,19 @@ Public Class printerclass
         If orientation = pageorientation.vblandscape Then
             ' In landscape, the printable area's width and height, and its left and top, are
             ' swapped to match the rotated page.
-            prnwidth = PageSetup.PrintableArea.Height
-            prnheight = PageSetup.PrintableArea.Width
-            prnscalewidth = PageSetup.PrintableArea.Height
-            prnscaleheight = PageSetup.PrintableArea.Width
-            prnscaletop = PageSetup.PrintableArea.Left
-            prnscaleleft = PageSetup.PrintableArea.Top
+            prnwidth = printarea(PageSetup).Height
+            prnheight = printarea(PageSetup).Width
+            prnscalewidth = printarea(PageSetup).Height
+            prnscaleheight = printarea(PageSetup).Width
+            prnscaletop = printarea(PageSetup).Left
+            prnscaleleft = printarea(PageSetup).Top
         Else
-            prnwidth = PageSetup.PrintableArea.Width
-            prnheight = PageSetup.PrintableArea.Height
-            prnscalewidth = PageSetup.PrintableArea.Width
-            prnscaleheight = PageSetup.PrintableArea.Height
-            prnscaletop = PageSetup.PrintableArea.Top
-            prnscaleleft = PageSetup.PrintableArea.Left
+            prnwidth = printarea(PageSetup).Width
+            prnheight = printarea(PageSetup).Height
+            prnscalewidth = printarea(PageSetup).Width
+            prnscaleheight = printarea(PageSetup).Height
+            prnscaletop = printarea(PageSetup).Top
+            prnscaleleft = printarea(PageSetup).Left
         End If
         Pages(0).scaleheight = prnscaleheight
         Pages(0).scalewidth = prnscalewidth
@@ -621,7 +621,7 @@ L2:
             Case Else
         End Select
 
-        ge = MyDoc.PrinterSettings.CreateMeasurementGraphics
+        ge = printergraphics(MyDoc.PrinterSettings)
 
         ' Measured sizes are divided by 100 and taken as inches (mode 5) before conversion into
         ' the text's scale mode.
@@ -856,6 +856,10 @@ L5:
         ' Page bounds and unit come from this print call. Conversions made before printing use
         ' prnwidth/prnheight and an innerpageunit of 0 instead.
         InnerBounds = e.PageBounds
+        ' Mono gives the sheet upright in landscape too, and places text in points whatever the
+        ' page unit: the page is turned, and drawn in points (page unit 3, converted below).
+        If e.PageSettings.Landscape And InnerBounds.Width < InnerBounds.Height Then InnerBounds = New Rectangle(0, 0, InnerBounds.Height, InnerBounds.Width)
+        e.Graphics.PageUnit = GraphicsUnit.Point
         InnerGraphics = e.Graphics
         innerpageunit = CType(e.Graphics.PageUnit, PrinterUnit)
         prnmawidth = InnerBounds.Width

@@ -239,8 +239,8 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
         informa = informa & q & "(SIZEPALETTE)" & Space(2) & "Number of palette entries:" & nbcolor
         nbreserv = GetDeviceCaps(hdc, NUMRESERVED)
         informa = informa & q & "(NUMRESERVED)" & Space(2) & "Reserved palette entries:" & nbreserv
-        bitpp = GetDeviceCaps(hdc, SIZEPALETTE)
-        informa = informa & q & "(SIZEPALETTE)" & Space(2) & "Actual color resolution:" & bitpp
+        bitpp = GetDeviceCaps(hdc, COLORRES)
+        informa = informa & q & "(COLORRES)" & Space(2) & "Actual color resolution:" & bitpp
         get_Device_Information = 1
 
     End Function
@@ -1023,9 +1023,9 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
                 ' printable height of 1100 with n 550 gives a factor of 2.
                 If Geps.Landscape Then
 
-                    gop.ScaleTransform(1.0F, CSng(Geps.PrintableArea.Width / n))
+                    gop.ScaleTransform(1.0F, CSng(printarea(Geps).Width / n))
                 Else
-                    gop.ScaleTransform(1.0F, CSng(Geps.PrintableArea.Height / n))
+                    gop.ScaleTransform(1.0F, CSng(printarea(Geps).Height / n))
                 End If
 
 
@@ -1085,9 +1085,9 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
 
                 If Geps.Landscape Then
 
-                    gop.ScaleTransform(CSng(Geps.PrintableArea.Height / n), 1.0F)
+                    gop.ScaleTransform(CSng(printarea(Geps).Height / n), 1.0F)
                 Else
-                    gop.ScaleTransform(CSng(Geps.PrintableArea.Width / n), 1.0F)
+                    gop.ScaleTransform(CSng(printarea(Geps).Width / n), 1.0F)
                 End If
 
             Case 3
@@ -2328,14 +2328,12 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
 
     End Function
     ''' <summary>
-    ''' Returns a device context handle for the print object. With tpfm 1 and printobj 1 it is the
-    ''' handle of a measurement Graphics for the default printer of a new PrintDocument.
+    ''' Returns a device context handle for the print object. With tpfm 1 and printobj 1 it is an
+    ''' information context for the default printer of a new PrintDocument.
     ''' </summary>
     Public Function prs_hdc(ByRef printobj As Short) As Integer
 
 
-        Dim grg As Graphics
-        Dim handle As System.IntPtr
         Dim ps As PrintDocument
 
         Dim hrpz As Boolean
@@ -2372,10 +2370,8 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
                 Select Case printobj
                     Case 0
                     Case 1
-                        grg = ps.PrinterSettings.CreateMeasurementGraphics()
-
-                        handle = grg.GetHdc()
-                        prs_hdc = handle
+                        ' An information context of DECLIZ, which the device questions know.
+                        prs_hdc = CreateIC("winspool", ps.PrinterSettings.PrinterName, "", 0)
                     Case 2
 
                     Case 3
@@ -2956,7 +2952,7 @@ again:
                 Select Case printobj
                     Case 0, 1, 2, 3
 
-                        prs_width = Geps.PrintableArea.Width
+                        prs_width = printarea(Geps).Width
 
 
                 End Select
@@ -3296,7 +3292,7 @@ again:
                 Select Case printobj
                     Case 0, 1, 2, 3
 
-                        prs_height = Geps.PrintableArea.Height
+                        prs_height = printarea(Geps).Height
 
                 End Select
 
@@ -4016,4 +4012,23 @@ again:
         prz_fillstyle(motiv, p3)
 
     End Sub
+    ''' <summary>
+    ''' A Graphics that measures for the printer ps, at its resolution: CreateMeasurementGraphics,
+    ''' which Mono does not have.
+    ''' </summary>
+    Public Function printergraphics(ByVal ps As PrinterSettings) As Graphics
+        If Not ps.IsValid Then Throw New InvalidPrinterException(ps)
+        Dim b As New Bitmap(1, 1), r As PrinterResolution = ps.DefaultPageSettings.PrinterResolution
+        If r.X > 0 And r.Y > 0 Then b.SetResolution(r.X, r.Y)
+        printergraphics = Graphics.FromImage(b)
+        printergraphics.PageUnit = GraphicsUnit.Display
+    End Function
+    ''' <summary>
+    ''' The printable area of the page in hundredths of an inch. Mono leaves PrintableArea empty and
+    ''' prints on the whole sheet, so the sheet is taken then, upright as PrintableArea is read here.
+    ''' </summary>
+    Public Function printarea(ByVal pg As PageSettings) As RectangleF
+        printarea = pg.PrintableArea
+        If printarea.Width = 0 Then printarea = New RectangleF(0, 0, pg.PaperSize.Width, pg.PaperSize.Height)
+    End Function
 End Module

@@ -508,10 +508,11 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
                 doc.PrintController = New StandardPrintController()
                 AddHandler doc.PrintPage,
                     Sub(s, e)
-                        ' from twips to the page's hundredths of an inch
-                        e.Graphics.PageUnit = GraphicsUnit.Display
+                        ' from twips to points (Mono places the text of a printer page in points
+                        ' whatever the page unit)
+                        e.Graphics.PageUnit = GraphicsUnit.Point
                         e.Graphics.ResetTransform()
-                        e.Graphics.ScaleTransform(100 / 1440.0!, 100 / 1440.0!)
+                        e.Graphics.ScaleTransform(1 / 20.0!, 1 / 20.0!)
                         For Each a As Action(Of Graphics) In pages(i)
                             a(e.Graphics)
                         Next
