@@ -107,9 +107,8 @@ Partial Module CENTERZ
 		If Not sender.PrintController.IsPreview Then gop.PageUnit = GraphicsUnit.Point : gop.ScaleTransform(0.72F, 0.72F) 'printed: as in goprintfunction
 		Ge = e
 		Geps = e.PageSettings
-		If initprinterdone = 0 Then
-			Call initprinter(2)
-		End If
+		' Every page comes with a new Graphics, which initprinter scales.
+		Call initprinter(2)
         Dim ua, iu As Short
         progapers2(gop)
     End Sub

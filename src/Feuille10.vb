@@ -179,20 +179,20 @@ L0:
         Texte1.Enabled = True
 6090:   Texte1.Text = ""
         Me.Hide()
-        ShowDialog()
+        drz_showmodal(10, 0, 0)
 6100:   modif = UCase(intermed)
 6110:   If modif = "O" Then
 6120:       drz_cls(101, 0)
             Texte1.Text = ""
             drz_print(101, 0, mess(357, 0), 0, 0)
 6122:       drz_print(101, 0, mess(358, 0) & Space(1) & table & Space(1) & mess(359, 0), 0, 0)
-6124:       ShowDialog()
+6124:       drz_showmodal(10, 0, 0)
 6126:       sbstuser = intermed
 6140:       drz_cls(101, 0)
             Texte1.Text = ""
             drz_print(101, 0, mess(357, 0), 0, 0)
 6142:       drz_print(101, 0, mess(832, 0) & Space(1) & mess(359, 0), 0, 0)
-6144:       ShowDialog()
+6144:       drz_showmodal(10, 0, 0)
 6146:       cap0 = intermed
         End If
 6150:   Adodc1.Recordset.Close()
@@ -228,7 +228,7 @@ L2:
 6195:   If sele > 0 Then
 6200:       drz_cls(101, 0)
             drz_print(101, 0, mess(362, 0), 0, 0)
-6210:       ShowDialog()
+6210:       drz_showmodal(10, 0, 0)
 6220:       raz = intermed
 6225:
         Else
@@ -270,7 +270,7 @@ L2:
     End Sub
 
     ''' <summary>
-    ''' Every prompt in this form is shown by ShowDialog on the form itself. These buttons hide it,
+    ''' Every prompt in this form is shown by drz_showmodal on the form itself. These buttons hide it,
     ''' and control returns to the waiting caller with intermed holding the text typed, intermin
     ''' when the box is empty, or "annul".
     ''' </summary>
@@ -287,7 +287,7 @@ L2:
         Me.Hide()
     End Sub
     ''' <summary>
-    ''' varquit "O" makes every loop waiting on ShowDialog leave at once. Resume Next lets each
+    ''' varquit "O" makes every loop waiting on drz_showmodal leave at once. Resume Next lets each
     ''' close run even if an earlier one fails.
     ''' </summary>
     Private Sub Commande3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles commande3.Click
@@ -359,7 +359,7 @@ L0:
             critère.Enabled = False
             classement.Enabled = False
             finselect.Enabled = False
-            ShowDialog()
+            drz_showmodal(10, 0, 0)
 
             If varquit = "O" Then
                 Exit Sub
@@ -434,7 +434,7 @@ L0:
                         drz_print(101, 0, "and eventually with the default options of the data management software", 0, 0)
                         drz_print(101, 0, "if necessary modify Windows parameters.)", 0, 0)
                     End If
-                    ShowDialog()
+                    drz_showmodal(10, 0, 0)
                     If varquit = "O" Then
                         Exit Sub
                     End If
@@ -487,7 +487,7 @@ L1:
                         drz_print(101, 0, "and eventually with the default options of the data management software", 0, 0)
                         drz_print(101, 0, "if necessary modify Windows parameters.)", 0, 0)
                     End If
-                    ShowDialog()
+                    drz_showmodal(10, 0, 0)
                     If varquit = "O" Then
                         Exit Sub
                     End If
@@ -532,7 +532,7 @@ L2:
                         drz_print(101, 0, "enter a second term for your request without comparison operator", 0, 0)
                         drz_print(101, 0, "if it is a date, enter it under the format :" & Space(2) & reponse_date & " )", 0, 0)
                     End If
-                    ShowDialog()
+                    drz_showmodal(10, 0, 0)
                     If varquit = "O" Then
                         Exit Sub
                     End If
@@ -730,7 +730,7 @@ L3:
                     drz_print(101, 0, mess(369, 0) & Space(1) & g, 0, 0)
                 End If
 4045:           Me.Hide()
-                ShowDialog()
+                drz_showmodal(10, 0, 0)
                 If varquit = "O" Then
                     Exit Sub
                 End If
@@ -793,7 +793,7 @@ L3:
             ' RecordCount). The second covers a sub-range. Inside each, a non-empty criterion
             ' reads matches through mfind from rs, and no criterion reads Adodc1 sequentially.
             If début(f) = 1 And fin(f) = Adodc1.Recordset.RecordCount Then
-4304:           If requete(f) <> "" Or IsNothing(requete(f)) Then
+4304:           If requete(f) <> "" Or ifempty(requete(f)) Then
 4305:               reponse = mfind.FindFirst(requete(f))
 4310:               If reponse Then
 4312:                   nop(f) = nop(f) + 1
@@ -894,7 +894,7 @@ L3:
 4430:
                 End If
             Else
-6304:           If requete(f) <> "" Or IsNothing(requete(f)) Then
+6304:           If requete(f) <> "" Or ifempty(requete(f)) Then
 6305:               reponse = mfind.FindFirst(requete(f))
 6310:               If reponse Then
 6312:                   nop(f) = nop(f) + 1
@@ -1043,6 +1043,7 @@ L5:
         ' Loading runs once. A second call returns when the form is already marked loaded.
         If goflod(10, 0) = "loaded" Then Exit Sub
         inifdim(10)
+        resetdpjarp(10)
         preload(Me, 10)
         Me.AcceptButton = Me.commande1
         Me.CancelButton = Me.commande2
@@ -1069,9 +1070,13 @@ L5:
         End If
 
         Adodc1.ConnectionString = ""
+        ' Each drawing area gets its bitmap once: the first shares the form's slot 0, the others have
+        ' slots 2 and 3, which resetdpjarp clears when the form loads again.
         drz_autoredraw(101, 0, -1)
-        drz_autoredraw(102, 0, -1)
-        drz_autoredraw(103, 0, -1)
+        drz_autoredraw(102, 2, -1)
+        drz_autoredraw(103, 3, -1)
+        ' The job draws in them before the form first shows.
+        f10_loaded = True
         Me.KeyPreview = True
 
         crit = "n"
@@ -1232,7 +1237,7 @@ L0:
                             Texte1.Enabled = True
                             Adodc1.Enabled = False
                             deselcde()
-                            ShowDialog()
+                            drz_showmodal(10, 0, 0)
                             If varquit = "O" Then
                                 Exit Sub
                             End If
@@ -1271,7 +1276,7 @@ L1:
                             drz_print(101, 0, mess(395, 0), 0, 0)
                             drz_print(101, 0, mess(396, 0), 0, 0)
                             deselcde()
-                            ShowDialog()
+                            drz_showmodal(10, 0, 0)
                             If varquit = "O" Then
                                 Exit Sub
                             End If
@@ -1310,7 +1315,7 @@ L2:
                 drz_print(101, 0, mess(377, 0) & Space(1) & requete(g), 0, 0)
                 drz_print(101, 0, mess(400, 0), 0, 0)
                 deselcde()
-                ShowDialog()
+                drz_showmodal(10, 0, 0)
                 If varquit = "O" Then
                     Exit Sub
                 End If
@@ -1384,7 +1389,7 @@ L2:
                     End If
                     finselect.Enabled = True
                     Me.Hide()
-                    ShowDialog()
+                    drz_showmodal(10, 0, 0)
 
                     If varquit = "O" Then
                         Exit Sub
@@ -1414,7 +1419,7 @@ L2:
 
                     Me.Hide()
 
-                    ShowDialog()
+                    drz_showmodal(10, 0, 0)
 
                     If varquit = "O" Then
                         Exit Sub
@@ -1476,7 +1481,7 @@ L2:
                             End If
                         End If
 
-                        ShowDialog()
+                        drz_showmodal(10, 0, 0)
                         If varquit = "O" Then
                             Exit Sub
                         End If
@@ -1517,7 +1522,7 @@ L2:
                     finselect.Enabled = False
 
                     Me.Hide()
-                    ShowDialog()
+                    drz_showmodal(10, 0, 0)
 
                     If varquit = "O" Then
                         Exit Sub
@@ -1566,7 +1571,7 @@ L2:
                 classement.Enabled = False
             End If
 
-            ShowDialog()
+            drz_showmodal(10, 0, 0)
             If varquit = "O" Then
                 Exit Sub
             End If

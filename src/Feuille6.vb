@@ -197,7 +197,8 @@ err_mig_frm_resize:
         Dim gof As String
         Dim num As Short
         frm_ausladen(6)
-        If calvers() = 0 Then
+        ' Under "register" the registration follows at once (register): it is not asked here too.
+        If calvers() = 0 And program <> "register" Then
             ' Only copies for which calvers() = 0 are asked. The default is "o", and UCase accepts
             ' "o" or "O". Cancel returns an empty string, so no registration happens.
             gof = InputBox(mess(927, 0), mess(928, 0), "o")

@@ -103,16 +103,18 @@ Partial Module IMPORTZ
         If chem <> "ok" Then GoTo 15
 36:
         typ = CShort(intermed)
-        ' ODBC is handled entirely by odbcconect through the "ado" model, so nothing below runs
-        ' for type 12.
+        ' The engine lists the tables of an Access file, for type 1 and for an ODBC "access" source.
+        If daodbengine_definst Is Nothing Then
+            daodbengine_definst = New DAO.DBEngine
+        End If
+        ' ODBC is handled by odbcconect through the "ado" model, then by prog2import with
+        ' Feuille10, so nothing below runs for type 12.
         If typ = 12 Then
             frm_ausladen(4)
             model = "ado"
             odbcconect()
+            If Not testkit(2) And Not testkit(3) Then prog2import()
             Exit Sub
-        End If
-        If daodbengine_definst Is Nothing Then
-            daodbengine_definst = New DAO.DBEngine
         End If
         PRINCIPZ.dialoc = "o"
 45:

@@ -143,6 +143,8 @@ Partial Module IMPORTZ
 
         cn = New ADODB.Connection
         rs = New ADODB.Recordset
+        ' Feuille10 is loaded, with its drawing areas, as progimport loads Feuille4.
+        frm_laden(10)
 
         ' Any error from here on goes to label 300. Errors other than the refresh failure are
         ' passed to errorplus and then the sub ends.

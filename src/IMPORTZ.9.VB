@@ -246,7 +246,7 @@ Partial Module IMPORTZ
             Else
 
 6304:
-                If requete(PRINCIPZ.f) <> "" Or IsNothing(requete(PRINCIPZ.f)) Then
+                If requete(PRINCIPZ.f) <> "" Or ifempty(requete(PRINCIPZ.f)) Then
 
 6305:
                     k = reqfirst(requete(PRINCIPZ.f))

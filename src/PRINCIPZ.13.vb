@@ -769,6 +769,9 @@ showerr:
                 dpjarp(4, 1, 1) = 0 'index 4 button
                 dpjarp(4, 2, 0) = 0
                 dpjarp(4, 3, 0) = 0
+            Case 10
+                dpjarp(10, 2, 0) = 0
+                dpjarp(10, 3, 0) = 0
         End Select
     End Sub
     Public Sub casresof(ByVal fn As Short, ByVal filstr As String)

@@ -919,7 +919,8 @@ Partial Module PRINCIPZ
     Public f12maj(17) As Short
     Public dpj3SM(16) As Short
     Public dpj1SM(13) As Short
-    Public dpj2SM(13, 2) As Short
+    ' Scale modes of the drawing areas, by their codes (41 to 43 of Feuille4, 101 to 103 of Feuille10).
+    Public dpj2SM(103, 2) As Short
     Public dpj3scal(16, 2) As Short
     Public dpj1scal(13, 2) As Short
     Public dpj2scal(13, 2, 2) As Short

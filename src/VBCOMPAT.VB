@@ -454,8 +454,9 @@ Endo:   Resume Next
     Public Sub frm_ausladen(ByRef dpj0 As Short)
         Dim np As Short
         np = dpj2fl(dpj0)
-        compatclose(np) = "code"
+        ' a window already closed is not marked: the mark would make its next close box a close by code
         If disposed_f(np) Then Exit Sub
+        compatclose(np) = "code"
 
         Select Case np
             Case 0
