@@ -3336,7 +3336,9 @@ fin:
 
         Feuille8.Text3.Text = MESSAGIZ.mess(1022, 0)
 
-        PRINCIPZ.numrec = PRINCIPZ.numrec + 1
+        ' The new point goes after the last one (nopi2, as delpnts counts them), whatever record the
+        ' grid last updated.
+        PRINCIPZ.numrec = PRINCIPZ.nopi2 + 1
 
         Feuille8.Commande10.Enabled = True
 

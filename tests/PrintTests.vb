@@ -1,0 +1,217 @@
+Imports Xunit
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports Trace313
+
+' Printing, the print preview and the device questions (jobs A.4, H.57, G.46). The printer is the CUPS queue
+' PDF of cups-pdf, which keeps each job as a PDF in ~/PDF.
+Public Class PrintTests
+    Private Shared ReadOnly pdfdir As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+    ' A series typed at the prompts of job A.1: 4 points of y = x^2 (x from 2, so no polar graph is offered).
+    Private Shared ReadOnly series() As String = {"S", "1", "80", "25", "Courbe test", "4", "N", "N", "Carres", "0", "N",
+        "2", "4", "3", "9", "4", "16", "5", "25", "N", "N", "3", "3"}
+
+    ' What the user does around the prompts: names the data file in the save dialog, ticks printing in the
+    ' options window if asked, clicks the drawing once shown and leaves the printing window be. Message boxes
+    ' (whose text Mono draws) are read into Boxes and answered with their default button.
+    Private Class User
+        Implements IDisposable
+        Public ReadOnly Boxes As New List(Of String)
+        Public Preview As Action(Of PrintPreviewDialog)
+        Private ReadOnly clock As New Timer With {.Interval = 50}, done As New HashSet(Of Form)
+        Private ReadOnly file As String = IO.Path.Combine(IO.Path.GetTempPath(), "t313print" & Environment.TickCount & "s") 'a name may not end in 2 to 5
+        Private Shared ReadOnly priv As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Private Shared ReadOnly swf As Reflection.Assembly = GetType(Form).Assembly
+        Private Shared ReadOnly boxtype As Type = swf.GetType("System.Windows.Forms.MessageBox+MessageBoxForm")
+        Private Shared ReadOnly dlgtype As Type = swf.GetTypes().First(Function(t) t.Name = "DialogForm")
+
+        Sub New(a As Answers, print As Boolean)
+            a.keep.AddRange({boxtype, dlgtype, GetType(Feuille7), GetType(PrintPreviewDialog), swf.GetType("System.Windows.Forms.PrintControllerWithStatusDialog+PrintingDialog")})
+            AddHandler clock.Tick,
+                Sub()
+                    done.RemoveWhere(Function(f) Not f.Visible)
+                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible And Not done.Contains(x)).ToList()
+                        done.Add(f)
+                        If f.GetType() Is boxtype Then
+                            Boxes.Add(boxtype.GetField("msgbox_text", priv).GetValue(f))
+                            Dim ok As IButtonControl = If(f.AcceptButton, All(f).OfType(Of Button)().First())
+                            f.BeginInvoke(New Action(Sub() ok.PerformClick()))
+                        ElseIf f.GetType() Is dlgtype Then
+                            Dim c As List(Of Control) = All(f)
+                            If f.Text.Contains("Save") Then c.OfType(Of ComboBox)().First(Function(x) x.GetType() Is GetType(ComboBox) And x.DropDownStyle = ComboBoxStyle.DropDown).Text = file & ".xy"
+                            f.BeginInvoke(New Action(Sub() c.OfType(Of Button)().First(Function(b) b.Text = "Save" Or b.Text = "OK").PerformClick()))
+                        ElseIf TypeOf f Is Feuille7 Then
+                            Dim o As Feuille7 = f 'printing ticked as a click does (Checked raises no CheckStateChanged in Mono)
+                            f.BeginInvoke(New Action(Sub()
+                                                         If print Then o.check5.CheckState = CheckState.Checked
+                                                         o.Commande1.PerformClick()
+                                                     End Sub))
+                        ElseIf TypeOf f Is Feuille1 Then 'the notice shown first, then the drawing
+                            Dim img As Control = CType(f, Feuille1).Image1, m As New MouseEventArgs(MouseButtons.Left, 1, 100, 100, 0)
+                            For Each ev As String In {"OnMouseDown", "OnMouseUp", "OnClick"}
+                                Dim arg As EventArgs = If(ev = "OnClick", EventArgs.Empty, m), h As Reflection.MethodInfo = GetType(Control).GetMethod(ev, priv)
+                                f.BeginInvoke(New Action(Sub() h.Invoke(img, {arg})))
+                            Next
+                        ElseIf TypeOf f Is PrintPreviewDialog Then
+                            f.BeginInvoke(New Action(Sub() Preview(f)))
+                        End If
+                    Next
+                End Sub
+            clock.Start()
+        End Sub
+
+        Private Shared Function All(c As Control) As List(Of Control)
+            All = c.Controls.Cast(Of Control)().ToList()
+            For Each k As Control In All.ToList() : All.AddRange(All(k)) : Next
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            clock.Stop()
+            For Each f As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(file), IO.Path.GetFileName(file) & "*") 'the data file and its working files
+                IO.File.Delete(f)
+            Next
+        End Sub
+    End Class
+
+    ' Types and plots the series (job A.1), printing it if asked, and returns to the main window's state.
+    Private Shared Sub Plot()
+        PRINCIPZ.launchmod("progentry")
+        PRINCIPZ.razvq() 'what Feuille2 does when it shows again
+    End Sub
+
+    ' The PDF that the queue writes for the job just sent, once complete.
+    Private Shared Function Printed(before As String()) As String
+        For i As Integer = 1 To 120
+            Dim f As String = IO.Directory.GetFiles(pdfdir, "*.pdf").Except(before).FirstOrDefault()
+            If f IsNot Nothing AndAlso Run("pdfinfo", f).Contains("Pages:") Then Return f
+            Threading.Thread.Sleep(500)
+        Next
+        Throw New TimeoutException("no PDF in " & pdfdir)
+    End Function
+
+    Private Shared Function Run(cmd As String, args As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo(cmd, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+        Run = p.StandardOutput.ReadToEnd() & p.StandardError.ReadToEnd()
+        p.WaitForExit()
+    End Function
+
+    ' A drawn graph: a horizontal and a vertical dark line across half the page (the axes), and ink in the
+    ' upper right quarter (the curve rising to its last point).
+    Private Shared Sub AssertGraph(page As Bitmap)
+        Dim ink = Function(x As Integer, y As Integer) page.GetPixel(x, y).GetBrightness() < 0.6
+        Dim w As Integer = page.Width, h As Integer = page.Height
+        Assert.True(Enumerable.Range(0, h).Any(Function(y) Enumerable.Range(0, w).Count(Function(x) ink(x, y)) > w / 2), "no x axis")
+        Assert.True(Enumerable.Range(0, w).Any(Function(x) Enumerable.Range(0, h).Count(Function(y) ink(x, y)) > h / 2), "no y axis")
+        Assert.True(Enumerable.Range(w \ 2, w \ 2 - 5).Sum(Function(x) Enumerable.Range(5, h \ 3).Count(Function(y) ink(x, y))) > 10, "no curve")
+    End Sub
+
+    ' Prints the plotted series on the path of tpfm: one page that shows the curve, its axes and its text.
+    Private Shared Sub AssertPrints(tpfm As Short)
+        Start.Once()
+        PRINCIPZ.tpfm = tpfm
+        Dim before As String() = IO.Directory.CreateDirectory(pdfdir).GetFiles("*.pdf").Select(Function(f) f.FullName).ToArray()
+        Try
+            Using a As New Answers(series), u As New User(a, True)
+                Plot()
+            End Using
+        Finally
+            PRINCIPZ.tpfm = 2 : PRINCIPZ.imprim = "n" 'as the start and the next plot have them
+        End Try
+        Dim pdf As String = Printed(before), png As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetFileName(pdf))
+        Assert.Contains("Pages:           1", Run("pdfinfo", pdf))
+        Dim text As String = Run("pdftotext", pdf & " -").Replace(" ", "").Replace(vbLf, "")
+        For Each s In {"Courbetest", "0.00", "Carres"} 'title, origin of the axes, name of the curve
+            Assert.Contains(s, text)
+        Next
+        Run("pdftoppm", "-r 40 -png -singlefile " & pdf & " " & png)
+        Using page As New Bitmap(png & ".png")
+            AssertGraph(page)
+        End Using
+        IO.File.Delete(png & ".png")
+    End Sub
+
+    <Fact>
+    Public Sub PrintsThroughPrintDocument()
+        AssertPrints(2)
+    End Sub
+
+    <Fact>
+    Public Sub PrintsThroughTheVb6Printer()
+        AssertPrints(1)
+    End Sub
+
+    <Fact>
+    Public Sub PrintsThroughPrinterclass()
+        AssertPrints(3)
+    End Sub
+
+    <Fact>
+    Public Sub PreviewShowsThePlottedSeries()
+        Start.Once()
+        Using a As New Answers(series), u As New User(a, False)
+            Plot()
+            Dim page As Bitmap = Nothing, name As String = ""
+            ' The window's document drawn again for a look at its page, as the window draws it.
+            u.Preview = Sub(d)
+                            Dim c As New Drawing.Printing.PreviewPrintController
+                            name = d.Document.DocumentName
+                            d.Document.PrintController = c
+                            d.Document.Print()
+                            page = c.GetPreviewPageInfo()(0).Image
+                            d.Close()
+                        End Sub
+            PRINCIPZ.launchmod("monaperçu")
+            Assert.Equal("IIax-Tracer preview", name)
+            AssertGraph(page)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NoPrinterGivesTheProgramsMessage()
+        Start.Once()
+        Run("lpadmin", "-x PDF")
+        Try
+            Using a As New Answers(series), u As New User(a, True)
+                Plot()
+                Assert.Contains(MESSAGIZ.mess(956, 0), u.Boxes)
+                Assert.NotEqual("o", PRINCIPZ.imprim)
+            End Using
+        Finally
+            Run("lpadmin", "-p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd -o PageSize=A4")
+            Run("lpadmin", "-d PDF")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PrinterTestTellsThePrintersMode()
+        Start.Once()
+        PRINCIPZ.tpfm = 1
+        Try
+            Using a As New Answers(), u As New User(a, False)
+                Trace313.My.MyProject.Forms.Feuille2.test_printer.PerformClick()
+                Assert.True(u.Boxes.Any(Function(s) s.Contains(If(PRINCIPZ.langue = "F", "paysage", "landscape"))), String.Join("|", u.Boxes))
+            End Using
+        Finally
+            PRINCIPZ.tpfm = 2
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DisplayModesAnswerForScreenAndPrinter()
+        Start.Once()
+        Using a As New Answers(), u As New User(a, False)
+            For Each c As String In {"dispmod_screen", "dispmod_printer", "dispscr_other", "dispptr_other"}
+                PRINCIPZ.launchmod(c)
+            Next
+            Dim b As List(Of String) = u.Boxes
+            Assert.Equal(4, b.Count)
+            Assert.Contains("(HORZRES)  Width in Pixels:" & Screen.PrimaryScreen.Bounds.Width, b(0))
+            Assert.Contains("Printer = PDF", b(1))
+            Assert.Contains("(HORZSIZE)  Width in millimeters:210", b(1)) 'A4
+            Assert.Contains("(COLORRES)  Actual color resolution:24", b(1))
+            Assert.Contains("RC_STRETCHBLTSupports StretchBlt:Yes", b(2))
+            Assert.Contains("Printer = PDF", b(3))
+            Assert.DoesNotContain("not available", b(3))
+        End Using
+    End Sub
+End Class
