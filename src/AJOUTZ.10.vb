@@ -474,15 +474,40 @@ sortie1:
         End Select
     End Sub
 
-    ' "progajout": the user picks the way the points are added, then dispajout starts it.
+    ' "progajout": the user picks the way the points are added and the file, opened as suppression
+    ' opens it (channels 1 to 5, the curves of file 2 counted), then dispajout starts it on the
+    ' listing screen.
     Sub progajout()
         Dim paj As Short
         If langue = "F" Then
-            paj = Val(InputBox("1 : insertion de points" & q & "2 : positionnement manuel ou automatique" & q & "3 : courbe par courbe" & q & "4 : en ordre croissant", mess(37, 0), "1"))
+            paj = Val(dinputbox("1 : insertion de points" & q & "2 : positionnement manuel ou automatique" & q & "3 : courbe par courbe" & q & "4 : en ordre croissant", mess(37, 0), "1"))
         Else
-            paj = Val(InputBox("1 : insert points" & q & "2 : manual or automatic positioning" & q & "3 : curve by curve" & q & "4 : in increasing order", mess(37, 0), "1"))
+            paj = Val(dinputbox("1 : insert points" & q & "2 : manual or automatic positioning" & q & "3 : curve by curve" & q & "4 : in increasing order", mess(37, 0), "1"))
         End If
-        If paj >= 1 And paj <= 4 Then dispajout(paj)
+        If paj < 1 Or paj > 4 Then Exit Sub
+        program = "ajout"
+        short3 = "o"
+        f1cde1()
+        mnufileopen3()
+        If testkit(1) Then Exit Sub
+        If fileopen_Renamed = "n/a" Then findsa()
+        If xcom <> "1" Then pocom = Len(fiche4) Else pocom = Len(fiche6)
+        popena(0, "111110", pocom)
+        If testkit(4) Then Exit Sub
+        numfic1()
+        nopi2 = rajou
+        FileGet(3, fiche3, 1)
+        nbc = fiche3.nbci
+        qdat = UCase(fiche3.qdati)
+        ReDim nom(nbc), nop(nbc), nopsumaj(nbc)
+        nopsum = 0
+        For f = 1 To nbc
+            FileGet(2, fiche2, f)
+            nop(f) = fiche2.nopi
+            nom(f) = fiche2.nomi
+            nopsum = nopsum + nop(f)
+        Next
+        dispajout(paj)
     End Sub
 
     Public Sub majcurv(ByRef f As Short, ByRef nump As Integer)

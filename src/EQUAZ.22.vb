@@ -170,6 +170,7 @@ suite:
 	''' </summary>
 	Public Function yfunc2(ByRef c As Short, ByRef x As Integer, ByRef x2 As Double) As Single
 		'polynomes relatives to all lines
+		' pa and pb are sized (nbc, nt2) by progsuitcp: x needs no shift (cpapb is progequa's)
 
 		'standard variables declaration
 		Dim j As Short
@@ -181,15 +182,15 @@ suite:
 10021:
 			For j = 0 To PRINCIPZ.numera(c)
 10101:
-                PRINCIPZ.pa(c, x + cpapb) = PRINCIPZ.conum(c, j) * x2 ^ j + PRINCIPZ.pa(c, x + cpapb)
+                PRINCIPZ.pa(c, x) = PRINCIPZ.conum(c, j) * x2 ^ j + PRINCIPZ.pa(c, x)
 10201:
 			Next j
 		Else
 			For j = PRINCIPZ.numera(c) To 0
 				If x2 <> 0 Then
-                    PRINCIPZ.pa(c, x + cpapb) = PRINCIPZ.conum(c, System.Math.Abs(j)) * x2 ^ j + PRINCIPZ.pa(c, x + cpapb)
+                    PRINCIPZ.pa(c, x) = PRINCIPZ.conum(c, System.Math.Abs(j)) * x2 ^ j + PRINCIPZ.pa(c, x)
 				Else
-                    PRINCIPZ.pa(c, x + cpapb) = 0
+                    PRINCIPZ.pa(c, x) = 0
 				End If
 			Next j
 		End If
@@ -197,20 +198,20 @@ suite:
 10301:
             For j = 0 To PRINCIPZ.denom(c)
 10401:
-                PRINCIPZ.pb(c, x + cpapb) = PRINCIPZ.codenom(c, j) * x2 ^ j + PRINCIPZ.pb(c, x + cpapb)
+                PRINCIPZ.pb(c, x) = PRINCIPZ.codenom(c, j) * x2 ^ j + PRINCIPZ.pb(c, x)
 10501:
 			Next j
 		Else
 			For j = PRINCIPZ.denom(c) To 0
 				If x2 <> 0 Then
-                    PRINCIPZ.pb(c, x + cpapb) = PRINCIPZ.codenom(c, System.Math.Abs(j)) * x2 ^ j + PRINCIPZ.pb(c, x + cpapb)
+                    PRINCIPZ.pb(c, x) = PRINCIPZ.codenom(c, System.Math.Abs(j)) * x2 ^ j + PRINCIPZ.pb(c, x)
 				Else
-                    PRINCIPZ.pb(c, x + cpapb) = 0
+                    PRINCIPZ.pb(c, x) = 0
 				End If
 			Next j
 		End If
 10901:
-        yfunc2 = PRINCIPZ.pa(c, x + cpapb) / PRINCIPZ.pb(c, x + cpapb)
+        yfunc2 = PRINCIPZ.pa(c, x) / PRINCIPZ.pb(c, x)
 		Exit Function
 
 15000:

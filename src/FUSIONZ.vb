@@ -68,6 +68,9 @@ Module FUSIONZ
             fichiers = ""
             npndimx = 0
             mnufileopen2(dialoc1)
+            ' The file taken is unpacked into its working files, which the merge reads and dokil
+            ' deletes at the end.
+            If fichiers <> "" Then Fichier1 = fichiers : openregroup()
             ReDim kilfil(5)
             filkil(nfus)
             jj = numpnd
@@ -152,6 +155,7 @@ Module FUSIONZ
                         pclose(0)
                         fichiers = ""
                         mnufileopen2(dialoc1)
+                        If fichiers <> "" Then Fichier1 = fichiers : openregroup()
                         ' kilfil grows by five slots per file. filkil(nfus) runs before nfus
                         ' is incremented, so file n fills slots 5n-4 to 5n, and dokil deletes
                         ' slots 1 to 5*nfus.

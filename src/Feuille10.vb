@@ -1016,6 +1016,8 @@ L4:
         On Error GoTo 0
         Me.Hide()
         prog2import()
+        ' The selection is written: the next import starts from the type menu.
+        finsel = ""
         Exit Sub
 ' Error 3426 is skipped and reading continues with the next statement. Errors 3070 or 3077 clear
 ' every criterion up to curve g, set sqlind to "new" and sele to 0. Every error then leaves

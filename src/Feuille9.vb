@@ -233,18 +233,18 @@ Partial Friend Class Feuille9
             ' running offset.
             ReDim Preserve xpos(i)
             xpos(i) = 0
-            If InStr(1, curpath1, "\") = 0 Then Exit Do
-            ' xpos(i) is the absolute position of the i-th backslash. For "C:\data\book.xls":
-            ' xpos(1)=3, xpos(2)=8, then no backslash remains in "book.xls" and the loop exits
+            If InStr(1, curpath1, IO.Path.DirectorySeparatorChar) = 0 Then Exit Do
+            ' xpos(i) is the absolute position of the i-th path separator. For "C:\data\book.xls":
+            ' xpos(1)=3, xpos(2)=8, then no separator remains in "book.xls" and the loop exits
             ' with i=3.
-            xpos(i) = xpos(i - 1) + InStr(1, curpath1, "\")
+            xpos(i) = xpos(i - 1) + InStr(1, curpath1, IO.Path.DirectorySeparatorChar)
             If xpos(i) > Len(curpath2) Then Exit Do
             curpath1 = VB.Right(curpath2, Len(curpath2) - xpos(i))
             i = i + 1
         Loop
 
 
-        ' restab(1) must hold at least one backslash, or xpos(1)-1 is negative and Left raises an
+        ' restab(1) must hold at least one separator, or xpos(1)-1 is negative and Left raises an
         ' error. In the example curdisk is "C:" and curbase is "C:\data".
         curdisk = VB.Left(curpath2, xpos(1) - 1)
         curbase = VB.Left(curpath2, xpos(i - 1) - 1)

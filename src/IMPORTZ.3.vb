@@ -50,6 +50,8 @@ Partial Module IMPORTZ
         PRINCIPZ.intermin = ""
         progre = ""
         debsel = ""
+        ' The end of the previous import is forgotten.
+        PRINCIPZ.final = ""
         jimp = 0
         table = ""
         table2 = ""

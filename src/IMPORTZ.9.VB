@@ -393,6 +393,8 @@ LBEXTSEL:
         Feuille4.Hide()
 
         progimport()
+        ' The selection is written: the next import starts from the type menu.
+        finsel = ""
         Exit Sub
 
 7500:

@@ -15,7 +15,7 @@ Partial Module LIENZ
     Function inputqueryu10(ByVal titre() As Short, ByVal texte() As Short, ByVal rep() As Short) As Short
         Dim s As String
         Dim i As Integer
-        s = InputBox(codes0(texte), codes0(titre), codes0(rep))
+        s = dinputbox(codes0(texte), codes0(titre), codes0(rep))
         If s = "" Then Return 0
         For i = 0 To UBound(rep) - 1
             If i < Len(s) Then rep(i) = Asc(Mid(s, i + 1, 1)) Else rep(i) = 0

@@ -54,6 +54,8 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
                 Return m_Path
             End Get
             Set(ByVal v As String)
+                ' An empty path (a folder not chosen yet) leaves the list on its folder.
+                If v = "" Then Return
                 If v.EndsWith(":") Then v &= "\"
                 v = IO.Path.GetFullPath(v)
                 If v.Length > IO.Path.GetPathRoot(v).Length Then v = v.TrimEnd(IO.Path.DirectorySeparatorChar)

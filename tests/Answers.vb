@@ -8,7 +8,7 @@ Friend Class Answers
     Private ReadOnly typed As New Queue(Of String)
     Private WithEvents clock As New Timer With {.Interval = 50}
     Public ReadOnly Seen As New List(Of String)
-    Private ReadOnly answered As New HashSet(Of Form)
+    Private ReadOnly answered, hooked As New HashSet(Of Form)
     ' The windows that the test itself works in, left open.
     Public ReadOnly keep As New List(Of Type)
 
@@ -19,11 +19,11 @@ Friend Class Answers
 
     Private Sub clock_Tick(sender As Object, e As EventArgs) Handles clock.Tick
         answered.RemoveWhere(Function(f) Not f.Visible)
-        If Environment.GetEnvironmentVariable("TRACE313_DEBUG") <> "" Then Console.WriteLine("tick " & Application.OpenForms.Count & " " & Form.ActiveForm?.Text)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If Environment.GetEnvironmentVariable("TRACE313_DEBUG") <> "" Then Console.WriteLine(f.GetType().Name & " " & f.Text & " " & f.Visible & " " & f.Modal)
             If Not f.Visible OrElse answered.Contains(f) OrElse TypeOf f Is Feuille1 OrElse TypeOf f Is Feuille2 OrElse keep.Contains(f.GetType()) Then Continue For
             answered.Add(f)
+            ' A window hidden and shown again between two ticks is a new question.
+            If hooked.Add(f) Then AddHandler f.VisibleChanged, Sub() If Not f.Visible Then answered.Remove(f)
             If TypeOf f Is Feuille3 Then
                 Dim p As Feuille3 = f
                 Seen.Add(p.RichText1p.Text)

@@ -1,0 +1,159 @@
+Imports System.Runtime.CompilerServices
+Imports System.Windows.Forms
+Imports Xunit
+Imports Trace313
+
+' The data-file jobs (grid, DDE link, add, delete, edit, list, detect, merge, save, unlock, parameters), run
+' from their menu code as a user answers them. mesures.xy (tests/data/data) holds the points of
+' tests/data/mesures.csv as the import writes them: one curve, (1, 2.5) (2, 3.5) (3, 4.25) (4, 6).
+Public Class DataTests
+    <Fact>
+    Public Sub GridShowsThePointsAndSavesAnUpdatedAnAddedAndADeletedPoint()
+        Dim f As String = Copie("data/mesures.xy"), shown As String = ""
+        Dim work As Action(Of Form) =
+            Sub(w)
+                Dim f8 As Feuille8 = w
+                shown = Cells(f8.Grid1)
+                ' Update: double-click on y of point 2, typed 9.5.
+                f8.List1.SelectedIndex = 1
+                f8.coche1.CheckState = CheckState.Checked
+                f8.Grid1.Row = 2 : f8.Grid1.Col = 2
+                GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f8.Grid1, {EventArgs.Empty})
+                ' Add (5, 7) to the curve, then delete point 1, then close (the file is saved).
+                f8.Commande1.PerformClick()
+                f8.Text5.Text = "5" : f8.Commande10.PerformClick()
+                f8.Text5.Text = "7" : f8.Commande10.PerformClick()
+                f8.Grid1.Row = 1
+                f8.Commande2.PerformClick()
+                f8.Commande3.PerformClick()
+            End Sub
+        Menu()
+        Using a As New Answers(), d As New Typist(a, Dialog, f), g As New Typist(a, GetType(Feuille8), work),
+              p As New Typist(a, GetType(feuille13), "9.5", ""), m As New Typist(a, MessageBoxes, "", "", "", "", "", "", "!No")
+            PRINCIPZ.launchmod("proggrille")
+        End Using
+        Assert.Equal("1 1 2.5 1 1|2 2 3.5 1 2|3 3 4.25 1 3|4 4 6 1 4", shown)
+        Assert.Equal({2, 9.5, 3, 4.25, 4, 6, 5, 7}, Points(f))
+    End Sub
+
+    <Fact>
+    Public Sub ParamfileListsTheTitleAndCurvesOfEachFileOfTheFolder()
+        Dim f As String = Copie("data/mesures.xy")
+        Menu()
+        Using a As New Answers(), d As New Typist(a, Dialog, f)
+            PRINCIPZ.launchmod("paramfile")
+        End Using
+        Assert.Matches("----- mesures.xy +" & vbTab & "data extracted from : mesures.csv +" & vbTab & "1", IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetDirectoryName(f), "paramfiles.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub UnlockDeletesTheLockOfAFileAndTellsWhenThereIsNone()
+        Dim f As String = Copie("data/mesures.xy"), lock As String = f.Replace(".xy", "0")
+        ' A file left open: its working files beside it, and the lock that counts its users.
+        Menu()
+        PRINCIPZ.fichiers = f : PRINCIPZ.Fichier1 = f : CENTERZ.openregroup() : PRINCIPZ.pclose(0)
+        IO.File.WriteAllText(lock, "*****")
+        For Each locked As Boolean In {True, False}
+            Menu()
+            Using a As New Answers(), d As New Typist(a, Dialog, f)
+                PRINCIPZ.launchmod("unlock")
+                Assert.False(IO.File.Exists(lock))
+                Assert.Equal(Not locked, a.Seen.Any(Function(s) s.Contains("The file was not locked")))
+            End Using
+        Next
+    End Sub
+
+    '----- helpers
+
+    ' Mono's common dialogs (file, font) and message boxes.
+    Friend Shared ReadOnly Dialog As Type = GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic)
+    Friend Shared ReadOnly MessageBoxes As Type = GetType(MessageBox).GetNestedType("MessageBoxForm", Reflection.BindingFlags.NonPublic)
+
+    ' A copy of a file of tests/data in a new folder.
+    Friend Shared Function Copie(name As String, <CallerFilePath> Optional here As String = "") As String
+        Dim d As String = IO.Path.Combine(IO.Path.GetTempPath(), "data" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        IO.Directory.CreateDirectory(d)
+        Dim f As String = IO.Path.Combine(d, IO.Path.GetFileName(name))
+        IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(here), "data", name), f)
+        Return f
+    End Function
+
+    ' What the main window sets as it loads again before each job: razvq, inibla; no file open.
+    Friend Shared Sub Menu()
+        Start.Once()
+        PRINCIPZ.razvq() : CENTERZ.inibla() : PRINCIPZ.pclose(0) : PRINCIPZ.fichiers = ""
+    End Sub
+
+    ' x1, y1, x2, y2... of a .xy file: header 103 bytes, 62 per curve, 2, then 30 per point (x, y, ...).
+    Friend Shared Function Points(f As String) As Double()
+        Dim b() As Byte = IO.File.ReadAllBytes(f), p As Integer = 103 + BitConverter.ToInt16(b, 5) * 62 + 2
+        Return Enumerable.Range(0, 2 * BitConverter.ToInt32(b, 103)).Select(Function(i) BitConverter.ToDouble(b, p + (i \ 2) * 30 + (i Mod 2) * 8)).ToArray()
+    End Function
+
+    ' The rows of the grid, cells of the columns 0 to 4 (record, x, y, curve, point).
+    Private Shared Function Cells(g As AxMSFlexGridLib.AxMSFlexGrid) As String
+        Return String.Join("|", Enumerable.Range(1, g.Rows - 1).Select(Function(r) String.Join(" ", Enumerable.Range(0, 5).Select(
+            Function(c)
+                g.Row = r : g.Col = c
+                Return g.Text
+            End Function))))
+    End Function
+End Class
+
+' Works one kind of window (Feuille4, Feuille8, Feuille10, feuille13, Mono's dialogs and message boxes) as a
+' user does: each time it shows (a font dialog aside), the next step runs: "text" goes into its box (Texte1, Text2 or a file name)
+' and OK is clicked, "" clicks OK as it is, "!name" clicks the button of that name or caption, an
+' Action(Of Form) does what it says; with no step left, OK is clicked.
+Friend Class Typist
+    Implements IDisposable
+    Private ReadOnly steps As New Queue(Of Object)
+    Private ReadOnly kind As Type
+    Private WithEvents clock As New Timer With {.Interval = 50}
+    Private answered, known As Form
+    ' The texts of the message boxes answered.
+    Public ReadOnly Seen As New List(Of String)
+
+    Sub New(a As Answers, kind As Type, ParamArray s() As Object)
+        Me.kind = kind
+        a.keep.Add(kind)
+        For Each x As Object In s : steps.Enqueue(x) : Next
+        clock.Start()
+    End Sub
+
+    Private Sub clock_Tick(sender As Object, e As EventArgs) Handles clock.Tick
+        Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType() Is kind AndAlso x.Visible)
+        If f Is Nothing Or f Is answered Then Exit Sub
+        ' A window hidden and shown again in one go is a new showing too.
+        If f IsNot known Then known = f : AddHandler f.VisibleChanged, Sub() If Not f.Visible Then answered = Nothing
+        answered = f
+        Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If text IsNot Nothing Then Seen.Add(CStr(text.GetValue(f)))
+        ' A font dialog takes no step: its font is kept.
+        Dim s As Object = If(f.Text = "Font" Or steps.Count = 0, "", steps.Dequeue())
+        f.BeginInvoke(New Action(
+            Sub()
+                If TypeOf s Is Action(Of Form) Then
+                    CType(s, Action(Of Form))(f)
+                ElseIf s.StartsWith("!") Then
+                    Buttons(f).First(Function(b) b.Name = s.Substring(1) Or b.Text = s.Substring(1)).PerformClick()
+                Else
+                    Dim box As Control = If(f.Controls.Find("Texte1", True).FirstOrDefault(), If(f.Controls.Find("Text2", True).FirstOrDefault(),
+                        Boxes(f).FirstOrDefault(Function(c) TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown)))
+                    If box IsNot Nothing And s <> "" Then box.Text = s
+                    CType(If(f.Controls.Find("Commande1", True).FirstOrDefault(), If(f.AcceptButton, Buttons(f).First())), IButtonControl).PerformClick()
+                End If
+            End Sub))
+    End Sub
+
+    Private Shared Function Boxes(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Boxes(x)))
+    End Function
+
+    Private Shared Function Buttons(c As Control) As IEnumerable(Of Button)
+        Return Boxes(c).OfType(Of Button)()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        clock.Stop()
+    End Sub
+End Class

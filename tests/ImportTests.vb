@@ -1,0 +1,76 @@
+Imports System.Data.Odbc
+Imports System.Windows.Forms
+Imports Xunit
+Imports Trace313
+
+' File > Import (progimport): a table of tests/data (x, y, nom: (1, 2.5) (2, 3.5) (3, 4.25) (4, 6)) read into a
+' .xy file, as a user answers Feuille4 (type, output name, fields x then y with all records) or, for ODBC,
+' the source and table prompts and Feuille10.
+Public Class ImportTests
+    Private Shared ReadOnly Selection() As Object = {"!sélectionner", "", "", "x", "!suivant", "!sélectionner", "y", "!finselect"}
+    Private Shared ReadOnly Mesures() As Double = {1, 2.5, 2, 3.5, 3, 4.25, 4, 6}
+
+    <Theory>
+    <InlineData("mesures.csv", "11")>
+    <InlineData("mesures.dbf", "4")>
+    Public Sub AFileImportsIntoAXyFile(source As String, type As String)
+        Dim f As String = DataTests.Copie(source)
+        Import(f, New Object() {type, ""}.Concat(Selection).ToArray(), {})
+        Assert.Equal(Mesures, DataTests.Points(IO.Path.ChangeExtension(f, ".xy")))
+    End Sub
+
+    ' An ODBC source whose name begins with "access": the tables of the file chosen are listed, one is typed.
+    <Fact>
+    Public Sub AnAccessFileImportsThroughItsOdbcSource()
+        Dim f As String = DataTests.Copie("mesures.mdb"), d As String = IO.Path.GetDirectoryName(f)
+        Dsn("access", "MDBTools", f)
+        Import(f, New Object() {"mesures", ""}.Concat(Selection).ToArray(), {"access", d})
+        Assert.Equal(Mesures, DataTests.Points(IO.Path.Combine(d, "mesures.xy")))
+    End Sub
+
+    <Fact>
+    Public Sub AnOdbcTableImportsAndAMissingOneGivesTheProgramsMessage()
+        Dim d As String = IO.Path.GetDirectoryName(DataTests.Copie("mesures.csv")), db As String = IO.Path.Combine(d, "mesures.db")
+        Dsn("trace", "SQLite3", db)
+        Using c As New OdbcConnection("DSN=trace"), k As New OdbcCommand("create table mesures (x double, y double, nom varchar(10))", c)
+            c.Open() : k.ExecuteNonQuery()
+            k.CommandText = "insert into mesures values (?, ?, 'a')"
+            For i As Integer = 0 To 6 Step 2
+                k.Parameters.Clear() : k.Parameters.AddWithValue("x", Mesures(i)) : k.Parameters.AddWithValue("y", Mesures(i + 1)) : k.ExecuteNonQuery()
+            Next
+        End Using
+        Import("", New Object() {""}.Concat(Selection).ToArray(), {"trace", "mesures", d})
+        Assert.Equal(Mesures, DataTests.Points(IO.Path.Combine(d, "mesures.xy")))
+        Assert.Contains("no such table: absent", Import("", {}, {"trace", "absent"}, "", "!Abort"))
+    End Sub
+
+    <Fact>
+    Public Sub AnEmptyTableShowsNoRecordAndWritesNoFile()
+        Dim f As String = DataTests.Copie("data/vide.csv"), shown As String = ""
+        Import(f, {"11", "", CType(Sub(w)
+                                        shown = CType(w, Feuille4).Texte1.Text
+                                        CType(w, Feuille4).Commande3.PerformClick()
+                                    End Sub, Action(Of Form))}, {})
+        Assert.EndsWith("record n°0", shown)
+        Assert.False(IO.File.Exists(IO.Path.ChangeExtension(f, ".xy")))
+    End Sub
+
+    ' Runs the import of a file, or with no file of an ODBC source: steps for Feuille4 (Feuille10 for ODBC),
+    ' typed for the prompts (source, table, folder), replies to the message boxes. Returns the texts seen.
+    Private Shared Function Import(f As String, steps() As Object, typed() As Object, ParamArray replies() As Object) As String
+        DataTests.Menu()
+        Using a As New Answers(), d As New Typist(a, DataTests.Dialog, f), t4 As New Typist(a, GetType(Feuille4), If(typed.Length > 0, {"12"}, steps)),
+              t10 As New Typist(a, GetType(Feuille10), steps), p As New Typist(a, GetType(feuille13), typed),
+              m As New Typist(a, DataTests.MessageBoxes, replies)
+            PRINCIPZ.launchmod("progimport")
+            Return String.Join("|", a.Seen.Concat(m.Seen))
+        End Using
+    End Function
+
+    ' An ODBC data source of its own: an odbc.ini beside the database that unixODBC reads (ODBCINI).
+    Private Shared Sub Dsn(name As String, driver As String, database As String)
+        Dim ini As String = IO.Path.Combine(IO.Path.GetDirectoryName(database), "odbc.ini")
+        IO.File.WriteAllText(ini, "[" & name & "]" & vbLf & "Driver=" & driver & vbLf & "Database=" & database & vbLf)
+        Environment.SetEnvironmentVariable("ODBCINI", ini)
+    End Sub
+End Class
