@@ -85,6 +85,7 @@ suite3:
             Case 1 'Unique point abscissa
                 If varrempl = 1 Then rep = showmess(0, mess(879), 64, mess(37))
 
+                udrzload()
                 Texte1 = concatext(1, mess(683, 1))
                 antwort = "o"
                 evalutext()
@@ -475,8 +476,8 @@ sortie1:
     End Sub
 
     ' "progajout": the user picks the way the points are added and the file, opened as suppression
-    ' opens it (channels 1 to 5, the curves of file 2 counted), then dispajout starts it on the
-    ' listing screen.
+    ' opens it (channels 1 to 4: 4 for majcurv; the curves of file 2 counted), then dispajout
+    ' starts it on the listing screen.
     Sub progajout()
         Dim paj As Short
         If langue = "F" Then
@@ -492,14 +493,14 @@ sortie1:
         If testkit(1) Then Exit Sub
         If fileopen_Renamed = "n/a" Then findsa()
         If xcom <> "1" Then pocom = Len(fiche4) Else pocom = Len(fiche6)
-        popena(0, "111110", pocom)
+        popena(0, "111100", pocom)
         If testkit(4) Then Exit Sub
         numfic1()
         nopi2 = rajou
         FileGet(3, fiche3, 1)
         nbc = fiche3.nbci
         qdat = UCase(fiche3.qdati)
-        ReDim nom(nbc), nop(nbc), nopsumaj(nbc)
+        ReDim nom(nbc), nop(nbc), nopcum(nbc)
         nopsum = 0
         For f = 1 To nbc
             FileGet(2, fiche2, f)

@@ -147,7 +147,7 @@ Partial Module PRINCIPZ
     End Function
 
     ' Choix d'un fichier sans l'ouvrir, à partir du répertoire rep (celui des données si vide) : fichiers, namefile
-    ' et titlefile reçoivent son nom, vide si la boîte est annulée.
+    ' et titlefile reçoivent son nom ; la boîte annulée, ils restent vides et varquit "O" arrête l'appelant (testkit(1)).
     Sub mnufileopen2(ByVal rep As String)
         Dim filtre As String
         If rep = "" Then rep = dinitial(0)
@@ -159,6 +159,7 @@ Partial Module PRINCIPZ
         fichiers = restab(1)
         namefile = restab(1)
         titlefile = restab(2)
+        If fichiers = "" Then varquit = "O"
     End Sub
 
     ' Densités des traits imprimés (Feuille7, cadre 4) : courbes tuncur et axes tunax entre 1 et maxtun.

@@ -63,6 +63,58 @@ Public Class DataTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub AjoutAddsAPointToTheChosenCurveThatTheSaveKeeps()
+        Dim f As String = Copie("data/mesures.xy")
+        Menu()
+        ' Mode 1 (insertion), curve 1, point (5, 7), no other point, no other curve; then the file is saved.
+        Using a As New Answers("1", "5", "7", "n", "n"), d As New Typist(a, Dialog, f), p As New Typist(a, GetType(feuille13), "1")
+            PRINCIPZ.launchmod("progajout")
+            PRINCIPZ.launchmod("sauvegarder")
+        End Using
+        Assert.Equal({1, 2.5, 2, 3.5, 3, 4.25, 4, 6, 5, 7}, Points(f))
+    End Sub
+
+    <Fact>
+    Public Sub SuppressionDeletesABlockOfRecords()
+        Dim f As String = Copie("data/mesures.xy")
+        Menu()
+        ' Data (1): 1 record from record 2, confirmed.
+        Using a As New Answers("1", "1", "2", "1"), d As New Typist(a, Dialog, f)
+            PRINCIPZ.launchmod("suppression")
+        End Using
+        Assert.Equal({1, 2.5, 3, 4.25, 4, 6}, Points(f))
+    End Sub
+
+    <Fact>
+    Public Sub DetectionFindsAWrongCurveNumberAndRenumbers()
+        ' anomalie.xy: mesures.xy whose record 3 says curve 5 (the file has one curve).
+        Dim f As String = Copie("data/anomalie.xy")
+        Menu()
+        ' The anomaly is found; 2 recalculates the curve and point numbers of every record.
+        Using a As New Answers("2"), d As New Typist(a, Dialog, f), g As New Typist(a, GetType(Feuille1))
+            PRINCIPZ.launchmod("détection")
+            Assert.Contains(a.Seen, Function(s) s.StartsWith("do you want to eliminate records in anomaly"))
+        End Using
+        ' The curve number of each record (after its x and y) is 1 again; the points stay.
+        Dim b() As Byte = IO.File.ReadAllBytes(f)
+        Assert.Equal({1S, 1S, 1S, 1S}, Enumerable.Range(0, 4).Select(Function(i) BitConverter.ToInt16(b, 167 + 16 + i * 30)).ToArray())
+        Assert.Equal({1, 2.5, 2, 3.5, 3, 4.25, 4, 6}, Points(f))
+    End Sub
+
+    <Fact>
+    Public Sub AjoutMode2PutsThePointAtTheRecordTyped()
+        Dim f As String = Copie("data/mesures.xy")
+        Menu()
+        ' Mode 2 (the evaluation edition asks the position): record 3, confirmed, point (2.5, 3), the count
+        ' raised, no other point.
+        Using a As New Answers("3", "1", "2.5", "3", "", "n", "n"), d As New Typist(a, Dialog, f), p As New Typist(a, GetType(feuille13), "2")
+            PRINCIPZ.launchmod("progajout")
+            PRINCIPZ.launchmod("sauvegarder")
+        End Using
+        Assert.Equal({1, 2.5, 2, 3.5, 2.5, 3, 3, 4.25, 4, 6}, Points(f))
+    End Sub
+
     '----- helpers
 
     ' Mono's common dialogs (file, font) and message boxes.

@@ -1,0 +1,75 @@
+Imports System.Windows.Forms
+Imports Xunit
+Imports Trace313
+
+' The data-file jobs edit (B.21), list (B.22), merge (B.25) and save (B.26), run from their menu code as a user
+' answers them, on copies of tests/data/data/mesures.xy (one curve, (1, 2.5) (2, 3.5) (3, 4.25) (4, 6)) and
+' tests/data/files/autre.xy (the same with y 7, 8, 9.5, 11).
+Public Class FilesTests
+    <Fact>
+    Public Sub EditedColourTitleAndCommentReachTheFileWhenSaved()
+        Dim f As String = DataTests.Copie("data/mesures.xy"), before() As Byte = IO.File.ReadAllBytes(f)
+        ' The colour box: colour 5 clicked, then OK.
+        Dim colour As Action(Of Form) =
+            Sub(w)
+                GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w.Controls.OfType(Of Panel)().ElementAt(4), {EventArgs.Empty})
+                w.AcceptButton.PerformClick()
+            End Sub
+        DataTests.Menu()
+        ' Colours (F) of curve 1, then other parameters (1, yes in either language): not a curve's (n), item 22 the
+        ' title; then comments, one line (No to "a lines area"), line 3.
+        Using a As New Answers("", "F", "1", "", "1", "n", "22", "Nouveau titre", "", "n", "n", "1", "", "3", "Un commentaire"),
+              d As New Typist(a, DataTests.Dialog, f), c As New Typist(a, GetType(Form), colour), m As New Typist(a, DataTests.MessageBoxes, "", "", "!No")
+            PRINCIPZ.launchmod("programme")
+            ' The edits wait in the working files until saved.
+            Assert.Equal(before, IO.File.ReadAllBytes(f))
+            PRINCIPZ.launchmod("sauvegarder")
+        End Using
+        Dim b() As Byte = IO.File.ReadAllBytes(f), text As String = System.Text.Encoding.GetEncoding(28591).GetString(b)
+        Assert.Contains("Nouveau titre", text)
+        Assert.Contains("Un commentaire", text)
+        Assert.DoesNotContain("data extracted from", text)
+        ' Colours by curve (header byte 17), colour 5 for curve 1 (byte 52 of its record).
+        Assert.Equal({1S, 5S}, {BitConverter.ToInt16(b, 17), BitConverter.ToInt16(b, 103 + 52)})
+        Assert.Equal({1, 2.5, 2, 3.5, 3, 4.25, 4, 6}, DataTests.Points(f))
+    End Sub
+
+    <Fact>
+    Public Sub ListingShowsTheTitleAndCurvesOfTheFile()
+        Dim f As String = DataTests.Copie("data/mesures.xy")
+        DataTests.Menu()
+        Using a As New Answers(), d As New Typist(a, DataTests.Dialog, f)
+            PRINCIPZ.launchmod("progintero")
+            Assert.Contains("end of data", a.Seen.Last())
+        End Using
+        Assert.Equal("data extracted from : mesures.csv", RTrim(PRINCIPZ.titro))
+        Assert.StartsWith("curve 1...", PRINCIPZ.nom(1))
+    End Sub
+
+    <Fact>
+    Public Sub MergeWritesTheCurvesOfBothFilesAndDeletesTheirWorkingFiles()
+        Dim f As String = DataTests.Copie("data/mesures.xy"), g As String = DataTests.Copie("files/autre.xy")
+        Dim m As String = IO.Path.Combine(IO.Path.GetDirectoryName(f), "fusion.xy")
+        DataTests.Menu()
+        ' The merge's window waits for its button; "no other file" is confirmed with 1 (yes in either language); a file
+        ' not read ("go back to the file selection?") is answered No.
+        Using a As New Answers(), d As New Typist(a, DataTests.Dialog, f, g, m), w As New Typist(a, GetType(Feuille1)), i As New Typist(a, GetType(feuille13), "1"),
+              b As New Typist(a, DataTests.MessageBoxes, "", "!No")
+            PRINCIPZ.launchmod("fusion")
+        End Using
+        Assert.Equal({1, 1, 2.5, 1, 2, 3.5, 1, 3, 4.25, 1, 4, 6, 2, 1, 7, 2, 2, 8, 2, 3, 9.5, 2, 4, 11}, Courbes(m))
+        ' The working files of both files are deleted (their locks, name & "0", are left as an open file leaves its own).
+        For Each x As String In {f, g}
+            Assert.Empty(IO.Directory.GetFiles(IO.Path.GetDirectoryName(x), IO.Path.GetFileNameWithoutExtension(x) & "?").Where(Function(y) Not y.EndsWith("0")))
+        Next
+    End Sub
+
+    ' Curve, x and y of each point of a .xy file of several curves (DataTests.Points reads the first curve's): header
+    ' 103 bytes, per curve 62 (point count first), 2, then 30 per point (x, y, curve).
+    Private Shared Function Courbes(f As String) As Double()
+        Dim b() As Byte = IO.File.ReadAllBytes(f), nbc As Short = BitConverter.ToInt16(b, 5)
+        Dim n As Integer = Enumerable.Range(0, nbc).Sum(Function(k) BitConverter.ToInt32(b, 103 + 62 * k))
+        Return Enumerable.Range(0, n).Select(Function(i) 105 + 62 * nbc + 30 * i).SelectMany(
+            Function(o) {BitConverter.ToInt16(b, o + 16), BitConverter.ToDouble(b, o), BitConverter.ToDouble(b, o + 8)}).ToArray()
+    End Function
+End Class
