@@ -204,7 +204,8 @@ Module DDEMLAPI
 	Public Declare Function DdeUninitialize Lib "user32" (ByVal idInst As Integer) As Integer
 	Public Function DdeConnect(ByVal idInst As Integer, ByVal hszService As Integer, ByVal hszTopic As Integer, ByRef pcc As CONVCONTEXT) As Integer
 		Return Ddeml.DdeConnect(idInst, hszService, hszTopic) : End Function
-	Public Declare Function DdeDisconnect Lib "user32" (ByVal hConv As Integer) As Integer
+	Public Function DdeDisconnect(ByVal hConv As Integer) As Integer
+		Return Ddeml.DdeDisconnect(hConv) : End Function
 	''' <summary>
 	''' The ANSI entry point is used, matching the CP_WINANSI code page passed with every handle.
 	''' </summary>

@@ -596,7 +596,7 @@ Retour:
                             Case 0
                                 ler = showmess(0, mess(1449, 0), 16, mess(98, 0))
                                 repet = repet + 1
-                                varquit = "0"
+                                varquit = "O"
                                 Exit Sub
                             Case 5390
                                 GoTo Retour
@@ -1861,6 +1861,8 @@ Deb:
             Case eddemethod.ddevb3
 
             Case eddemethod.ddeml
+                ' une nouvelle liaison met fin à la conversation de la précédente
+                DDE_Disconnect()
                 ddetopic = param2
         End Select
     End Sub
@@ -1962,10 +1964,10 @@ Deb:
         legend(11782754, 494, "", 0)
         Feuille9.check1.CheckState = CheckState.Unchecked
         If Not Feuille9.Visible Then
-            Feuille9.ShowDialog()
+            drz_showmodal(9)
         Else
             Feuille9.Hide()
-            Feuille9.ShowDialog()
+            drz_showmodal(9)
         End If
         If testkit(1) Then
             exitf9()

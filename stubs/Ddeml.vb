@@ -1,5 +1,5 @@
 ' Stand-in for the DDEML client calls of user32, which can't be had here: DdeInitialize, DdeCreateStringHandle,
-' DdeFreeStringHandle, DdeConnect, DdeClientTransaction (requests), DdeGetData, DdeFreeDataHandle and
+' DdeFreeStringHandle, DdeConnect, DdeDisconnect, DdeClientTransaction (requests), DdeGetData, DdeFreeDataHandle and
 ' DdeGetLastError. As DDEML does, each conversation is a window that speaks the WM_DDE_* messages of
 ' DdeWindows.vb with the server, string handles are global atoms, and a request waits for its answer.
 Imports System.Runtime.InteropServices
@@ -83,6 +83,18 @@ Public Module Ddeml
         dernier += 1
         conversations(dernier) = c
         Return dernier
+    End Function
+
+    ' Ends a conversation: its window goes.
+    Public Function DdeDisconnect(ByVal hConv As Integer) As Integer
+        Dim c As Conversation = Nothing
+        If Not conversations.TryGetValue(hConv, c) Then
+            erreur = DMLERR_NO_CONV_ESTABLISHED
+            Return 0
+        End If
+        conversations.Remove(hConv)
+        c.Dispose()
+        Return 1
     End Function
 
     ' A request: posts WM_DDE_REQUEST and runs the message loop until the answer or the timeout (ms).
