@@ -30,17 +30,13 @@ Friend Class Answers
                 p.Texte2.Text = If(typed.Count > 0, typed.Dequeue(), "")
                 p.BeginInvoke(New Action(Sub() If p.Texte2.Text = "annul" Then p.Commande2.PerformClick() Else p.Commande1.PerformClick()))
             Else
-                Dim boxtext = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                Seen.Add(f.Text & ": " & boxtext?.GetValue(f) & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
-                Dim ok As IButtonControl = If(f.AcceptButton, If(Buttons(f).FirstOrDefault(Function(b) b.Text.Trim().ToUpper() = "OK"), Buttons(f).FirstOrDefault()))
+                Seen.Add(f.Text & ": " & If(f.GetType() Is MessageBoxes, BoxText(f), "") & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                Dim bs As List(Of Button) = Flat(f).OfType(Of Button)().ToList()
+                Dim ok As IButtonControl = If(f.AcceptButton, If(bs.FirstOrDefault(Function(b) b.Text.Trim().ToUpper() = "OK"), bs.FirstOrDefault()))
                 f.BeginInvoke(New Action(Sub() If ok IsNot Nothing Then ok.PerformClick() Else f.DialogResult = DialogResult.OK : f.Close()))
             End If
         Next
     End Sub
-
-    Private Function Buttons(c As Control) As IEnumerable(Of Button)
-        Return c.Controls.OfType(Of Button)().Concat(c.Controls.Cast(Of Control)().SelectMany(Function(x) Buttons(x)))
-    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         clock.Stop()
@@ -56,5 +52,25 @@ Friend Module Start
             PRINCIPZ.initmain()
         End Using
         started = True
+    End Sub
+End Module
+
+' What the tests reach inside Mono's Windows Forms: its file dialog and message box windows, the text of a message
+' box, the controls inside a window, and the protected raisers of the events a user's mouse makes.
+Friend Module Ui
+    Private ReadOnly hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+    Friend ReadOnly Dialog As Type = GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic)
+    Friend ReadOnly MessageBoxes As Type = GetType(MessageBox).GetNestedType("MessageBoxForm", Reflection.BindingFlags.NonPublic)
+
+    Function BoxText(f As Form) As String
+        Return CStr(MessageBoxes.GetField("msgbox_text", hidden).GetValue(f))
+    End Function
+
+    Function Flat(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Flat(x)))
+    End Function
+
+    Sub Raise(c As Control, name As String, e As EventArgs)
+        c.GetType().GetMethod(name, hidden).Invoke(c, {e})
     End Sub
 End Module

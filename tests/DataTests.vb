@@ -18,7 +18,7 @@ Public Class DataTests
                 f8.List1.SelectedIndex = 1
                 f8.coche1.CheckState = CheckState.Checked
                 f8.Grid1.Row = 2 : f8.Grid1.Col = 2
-                GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f8.Grid1, {EventArgs.Empty})
+                Raise(f8.Grid1, "OnDoubleClick", EventArgs.Empty)
                 ' Add (5, 7) to the curve, then delete point 1, then close (the file is saved).
                 f8.Commande1.PerformClick()
                 f8.Text5.Text = "5" : f8.Commande10.PerformClick()
@@ -117,10 +117,6 @@ Public Class DataTests
 
     '----- helpers
 
-    ' Mono's common dialogs (file, font) and message boxes.
-    Friend Shared ReadOnly Dialog As Type = GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic)
-    Friend Shared ReadOnly MessageBoxes As Type = GetType(MessageBox).GetNestedType("MessageBoxForm", Reflection.BindingFlags.NonPublic)
-
     ' A copy of a file of tests/data in a new folder.
     Friend Shared Function Copie(name As String, <CallerFilePath> Optional here As String = "") As String
         Dim d As String = IO.Path.Combine(IO.Path.GetTempPath(), "data" & Guid.NewGuid().ToString("N").Substring(0, 8))
@@ -178,8 +174,7 @@ Friend Class Typist
         ' A window hidden and shown again in one go is a new showing too.
         If f IsNot known Then known = f : AddHandler f.VisibleChanged, Sub() If Not f.Visible Then answered = Nothing
         answered = f
-        Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        If text IsNot Nothing Then Seen.Add(CStr(text.GetValue(f)))
+        If kind Is MessageBoxes Then Seen.Add(BoxText(f))
         ' A font dialog takes no step: its font is kept.
         Dim s As Object = If(f.Text = "Font" Or steps.Count = 0, "", steps.Dequeue())
         f.BeginInvoke(New Action(
@@ -187,23 +182,15 @@ Friend Class Typist
                 If TypeOf s Is Action(Of Form) Then
                     CType(s, Action(Of Form))(f)
                 ElseIf s.StartsWith("!") Then
-                    Buttons(f).First(Function(b) b.Name = s.Substring(1) Or b.Text = s.Substring(1)).PerformClick()
+                    Flat(f).OfType(Of Button)().First(Function(b) b.Name = s.Substring(1) Or b.Text = s.Substring(1)).PerformClick()
                 Else
                     Dim box As Control = If(f.Controls.Find("Texte1", True).FirstOrDefault(), If(f.Controls.Find("Text2", True).FirstOrDefault(),
-                        Boxes(f).FirstOrDefault(Function(c) TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown)))
+                        Flat(f).FirstOrDefault(Function(c) TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown)))
                     If box IsNot Nothing And s <> "" Then box.Text = s
-                    CType(If(f.Controls.Find("Commande1", True).FirstOrDefault(), If(f.AcceptButton, Buttons(f).First())), IButtonControl).PerformClick()
+                    CType(If(f.Controls.Find("Commande1", True).FirstOrDefault(), If(f.AcceptButton, Flat(f).OfType(Of Button)().First())), IButtonControl).PerformClick()
                 End If
             End Sub))
     End Sub
-
-    Private Shared Function Boxes(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Boxes(x)))
-    End Function
-
-    Private Shared Function Buttons(c As Control) As IEnumerable(Of Button)
-        Return Boxes(c).OfType(Of Button)()
-    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         clock.Stop()

@@ -48,9 +48,9 @@ Public Class DdeTests
             End Sub
         Dim cancel As Action(Of Form) = Sub(w) If CType(w, Feuille9).Commande2.Enabled Then CType(w, Feuille9).Commande2.PerformClick()
         DataTests.Menu()
-        Using a As New Answers("O"), d As New Typist(a, DataTests.Dialog, IO.Path.ChangeExtension(IO.Path.Combine(IO.Path.GetDirectoryName(Sheet), book), ".xy")),
+        Using a As New Answers("O"), d As New Typist(a, Dialog, IO.Path.ChangeExtension(IO.Path.Combine(IO.Path.GetDirectoryName(Sheet), book), ".xy")),
               f As New Typist(a, GetType(Feuille9), choose, cancel, cancel), p As New Typist(a, GetType(feuille13), "excel", "1", "4", "2", "5", "titre", "courbe"),
-              m As New Typist(a, DataTests.MessageBoxes, If(repet2 = 0, New Object() {""}.Concat(replies), replies).ToArray())
+              m As New Typist(a, MessageBoxes, If(repet2 = 0, New Object() {""}.Concat(replies), replies).ToArray())
             PRINCIPZ.launchmod("proglink")
             Return m.Seen
         End Using

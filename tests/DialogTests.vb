@@ -100,10 +100,6 @@ Public Class DialogTests
                       End Sub)
     End Sub
 
-    Private Shared Sub Raise(c As Control, name As String, e As EventArgs)
-        GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
-    End Sub
-
     ' Job 1 on a weighted file: once drawn, the weighted values are offered; in the evaluation edition the file has no
     ' weights per point, so the histogram of weights can't be chosen. The final weighted values are drawn next, in a new instance.
     <Fact>
@@ -134,7 +130,7 @@ Public Class DialogTests
                                           f8.Commande3.PerformClick()
                                       End Sub
         DataTests.Menu()
-        Using a As New Answers(), d As New Typist(a, DataTests.Dialog, f), g As New Typist(a, GetType(Feuille8), work),
+        Using a As New Answers(), d As New Typist(a, Dialog, f), g As New Typist(a, GetType(Feuille8), work),
               b As Timer = Box(a, "Search criteria", Sub(s)
                                                            Dim op() As ComboBox = s.Controls.OfType(Of ComboBox)().ToArray()
                                                            op(0).SelectedItem = ">" : op(1).SelectedItem = "between"
@@ -153,7 +149,7 @@ Public Class DialogTests
         b(77) = AscW("1") : b(103 + 2 * 62 + 2 + 3 * 30 + 22) = AscW("7")
         IO.File.WriteAllBytes(f, b)
         DataTests.Menu()
-        Using a As New Answers(), d As New Typist(a, DataTests.Dialog, f), i As New Typist(a, GetType(feuille13), "y", "1", "2")
+        Using a As New Answers(), d As New Typist(a, Dialog, f), i As New Typist(a, GetType(feuille13), "y", "1", "2")
             a.keep.Add(GetType(Form))
             PRINCIPZ.launchmod("filter")
             Assert.Equal("Tracer : anomaly of the filter program", center6.zboxfen.Controls(0).Text)

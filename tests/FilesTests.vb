@@ -12,14 +12,14 @@ Public Class FilesTests
         ' The colour box: colour 5 clicked, then OK.
         Dim colour As Action(Of Form) =
             Sub(w)
-                GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(w.Controls.OfType(Of Panel)().ElementAt(4), {EventArgs.Empty})
+                Raise(w.Controls.OfType(Of Panel)().ElementAt(4), "OnClick", EventArgs.Empty)
                 w.AcceptButton.PerformClick()
             End Sub
         DataTests.Menu()
         ' Colours (F) of curve 1, then other parameters (1, yes in either language): not a curve's (n), item 22 the
         ' title; then comments, one line (No to "a lines area"), line 3.
         Using a As New Answers("", "F", "1", "", "1", "n", "22", "Nouveau titre", "", "n", "n", "1", "", "3", "Un commentaire"),
-              d As New Typist(a, DataTests.Dialog, f), c As New Typist(a, GetType(Form), colour), m As New Typist(a, DataTests.MessageBoxes, "", "", "!No")
+              d As New Typist(a, Dialog, f), c As New Typist(a, GetType(Form), colour), m As New Typist(a, MessageBoxes, "", "", "!No")
             PRINCIPZ.launchmod("programme")
             ' The edits wait in the working files until saved.
             Assert.Equal(before, IO.File.ReadAllBytes(f))
@@ -38,7 +38,7 @@ Public Class FilesTests
     Public Sub ListingShowsTheTitleAndCurvesOfTheFile()
         Dim f As String = DataTests.Copie("data/mesures.xy")
         DataTests.Menu()
-        Using a As New Answers(), d As New Typist(a, DataTests.Dialog, f)
+        Using a As New Answers(), d As New Typist(a, Dialog, f)
             PRINCIPZ.launchmod("progintero")
             Assert.Contains("end of data", a.Seen.Last())
         End Using
@@ -53,8 +53,8 @@ Public Class FilesTests
         DataTests.Menu()
         ' The merge's window waits for its button; "no other file" is confirmed with 1 (yes in either language); a file
         ' not read ("go back to the file selection?") is answered No.
-        Using a As New Answers(), d As New Typist(a, DataTests.Dialog, f, g, m), w As New Typist(a, GetType(Feuille1)), i As New Typist(a, GetType(feuille13), "1"),
-              b As New Typist(a, DataTests.MessageBoxes, "", "!No")
+        Using a As New Answers(), d As New Typist(a, Dialog, f, g, m), w As New Typist(a, GetType(Feuille1)), i As New Typist(a, GetType(feuille13), "1"),
+              b As New Typist(a, MessageBoxes, "", "!No")
             PRINCIPZ.launchmod("fusion")
         End Using
         Assert.Equal({1, 1, 2.5, 1, 2, 3.5, 1, 3, 4.25, 1, 4, 6, 2, 1, 7, 2, 2, 8, 2, 3, 9.5, 2, 4, 11}, Courbes(m))

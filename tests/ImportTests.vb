@@ -59,9 +59,9 @@ Public Class ImportTests
     ' typed for the prompts (source, table, folder), replies to the message boxes. Returns the texts seen.
     Private Shared Function Import(f As String, steps() As Object, typed() As Object, ParamArray replies() As Object) As String
         DataTests.Menu()
-        Using a As New Answers(), d As New Typist(a, DataTests.Dialog, f), t4 As New Typist(a, GetType(Feuille4), If(typed.Length > 0, {"12"}, steps)),
+        Using a As New Answers(), d As New Typist(a, Dialog, f), t4 As New Typist(a, GetType(Feuille4), If(typed.Length > 0, {"12"}, steps)),
               t10 As New Typist(a, GetType(Feuille10), steps), p As New Typist(a, GetType(feuille13), typed),
-              m As New Typist(a, DataTests.MessageBoxes, replies)
+              m As New Typist(a, MessageBoxes, replies)
             PRINCIPZ.launchmod("progimport")
             Return String.Join("|", a.Seen.Concat(m.Seen))
         End Using

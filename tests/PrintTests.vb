@@ -20,24 +20,20 @@ Public Class PrintTests
         Public Preview As Action(Of PrintPreviewDialog)
         Private ReadOnly clock As New Timer With {.Interval = 50}, done As New HashSet(Of Form)
         Private ReadOnly file As String = IO.Path.Combine(IO.Path.GetTempPath(), "t313print" & Environment.TickCount & "s") 'a name may not end in 2 to 5
-        Private Shared ReadOnly priv As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-        Private Shared ReadOnly swf As Reflection.Assembly = GetType(Form).Assembly
-        Private Shared ReadOnly boxtype As Type = swf.GetType("System.Windows.Forms.MessageBox+MessageBoxForm")
-        Private Shared ReadOnly dlgtype As Type = swf.GetTypes().First(Function(t) t.Name = "DialogForm")
 
         Sub New(a As Answers, print As Boolean)
-            a.keep.AddRange({boxtype, dlgtype, GetType(Feuille7), GetType(PrintPreviewDialog), swf.GetType("System.Windows.Forms.PrintControllerWithStatusDialog+PrintingDialog")})
+            a.keep.AddRange({MessageBoxes, Dialog, GetType(Feuille7), GetType(PrintPreviewDialog), GetType(Form).Assembly.GetType("System.Windows.Forms.PrintControllerWithStatusDialog+PrintingDialog")})
             AddHandler clock.Tick,
                 Sub()
                     done.RemoveWhere(Function(f) Not f.Visible)
                     For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible And Not done.Contains(x)).ToList()
                         done.Add(f)
-                        If f.GetType() Is boxtype Then
-                            Boxes.Add(boxtype.GetField("msgbox_text", priv).GetValue(f))
-                            Dim ok As IButtonControl = If(f.AcceptButton, All(f).OfType(Of Button)().First())
+                        If f.GetType() Is MessageBoxes Then
+                            Boxes.Add(BoxText(f))
+                            Dim ok As IButtonControl = If(f.AcceptButton, Flat(f).OfType(Of Button)().First())
                             f.BeginInvoke(New Action(Sub() ok.PerformClick()))
-                        ElseIf f.GetType() Is dlgtype Then
-                            Dim c As List(Of Control) = All(f)
+                        ElseIf f.GetType() Is Dialog Then
+                            Dim c As List(Of Control) = Flat(f).ToList()
                             If f.Text.Contains("Save") Then c.OfType(Of ComboBox)().First(Function(x) x.GetType() Is GetType(ComboBox) And x.DropDownStyle = ComboBoxStyle.DropDown).Text = file & ".xy"
                             f.BeginInvoke(New Action(Sub() c.OfType(Of Button)().First(Function(b) b.Text = "Save" Or b.Text = "OK").PerformClick()))
                         ElseIf TypeOf f Is Feuille7 Then
@@ -49,8 +45,8 @@ Public Class PrintTests
                         ElseIf TypeOf f Is Feuille1 Then 'the notice shown first, then the drawing
                             Dim img As Control = CType(f, Feuille1).Image1, m As New MouseEventArgs(MouseButtons.Left, 1, 100, 100, 0)
                             For Each ev As String In {"OnMouseDown", "OnMouseUp", "OnClick"}
-                                Dim arg As EventArgs = If(ev = "OnClick", EventArgs.Empty, m), h As Reflection.MethodInfo = GetType(Control).GetMethod(ev, priv)
-                                f.BeginInvoke(New Action(Sub() h.Invoke(img, {arg})))
+                                Dim arg As EventArgs = If(ev = "OnClick", EventArgs.Empty, m), name As String = ev
+                                f.BeginInvoke(New Action(Sub() Raise(img, name, arg)))
                             Next
                         ElseIf TypeOf f Is PrintPreviewDialog Then
                             f.BeginInvoke(New Action(Sub() Preview(f)))
@@ -59,11 +55,6 @@ Public Class PrintTests
                 End Sub
             clock.Start()
         End Sub
-
-        Private Shared Function All(c As Control) As List(Of Control)
-            All = c.Controls.Cast(Of Control)().ToList()
-            For Each k As Control In All.ToList() : All.AddRange(All(k)) : Next
-        End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
             clock.Stop()

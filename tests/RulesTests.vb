@@ -147,7 +147,7 @@ Public Class RulesTests
     Public Sub CancelledFileChoiceEndsTheJob()
         For Each job As String In {"bmc", "paramfile"}
             DataTests.Menu()
-            Using a As New Answers(), d As New Typist(a, DataTests.Dialog, "!Cancel"), m As New Typist(a, DataTests.MessageBoxes)
+            Using a As New Answers(), d As New Typist(a, Dialog, "!Cancel"), m As New Typist(a, MessageBoxes)
                 If job = "bmc" Then Trace313.My.MyProject.Forms.Feuille2.bmcbmp_Click(Nothing, Nothing) Else PRINCIPZ.launchmod(job)
                 Assert.Equal("", String.Join("|", m.Seen.Skip(If(job = "bmc", 0, 1))))
             End Using

@@ -296,7 +296,7 @@ Public Class SettingsTests
                                             WhenShown(Sub() F2.Close())
                                         End Sub,
                                         Sub() If PRINCIPZ.langue = "F" Then F2.mnuquit.PerformClick() Else F2.mnuquit1.PerformClick(),
-                                        Sub() GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F2.mainToolBar, {New ToolBarButtonClickEventArgs(F2.mainToolBar.Buttons(14))})}
+                                        Sub() Raise(F2.mainToolBar, "OnButtonClick", New ToolBarButtonClickEventArgs(F2.mainToolBar.Buttons(14)))}
                 PRINCIPZ.compatclose(2) = ""
                 KeepingSettings(Sub()
                                     Using a As New Answers()

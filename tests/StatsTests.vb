@@ -178,13 +178,10 @@ Public Class StatsTests
         Private WithEvents clock As New Timer With {.Interval = 20}
         Private ReadOnly done As New HashSet(Of Form)
         Public ReadOnly Seen As New List(Of String)
-        Private Shared ReadOnly hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-        Private Shared ReadOnly msgbox As Type = GetType(MessageBox).GetNestedType("MessageBoxForm", Reflection.BindingFlags.NonPublic)
-        Private Shared ReadOnly filebox As Type = GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic)
 
         Sub New(a As Answers, ParamArray replies() As String)
             For Each r As String In replies : typed.Enqueue(r) : Next
-            a.keep.AddRange({GetType(feuille13), GetType(Feuille5), msgbox, filebox, GetType(Form)})
+            a.keep.AddRange({GetType(feuille13), GetType(Feuille5), MessageBoxes, Dialog, GetType(Form)})
             clock.Start()
         End Sub
 
@@ -203,15 +200,15 @@ Public Class StatsTests
                     Dim d As feuille13 = f
                     r = Reply() : Seen.Add(d.Text1.Text) : d.Text2.Text = r
                     b = If(r = "annul", d.commande2, d.commande1)
-                ElseIf f.GetType() Is msgbox Then
-                    Seen.Add(CStr(msgbox.GetField("msgbox_text", hidden).GetValue(f)))
+                ElseIf f.GetType() Is MessageBoxes Then
+                    Seen.Add(BoxText(f))
                     r = If(buttons.Count > 1, Reply(), "")
                     b = If(r = "no" Or r = "annul", buttons(1), buttons(0))
-                ElseIf f.GetType() Is filebox AndAlso f.Controls.OfType(Of Label)().Any(Function(l) l.Text = "File name:") Then
+                ElseIf f.GetType() Is Dialog AndAlso f.Controls.OfType(Of Label)().Any(Function(l) l.Text = "File name:") Then
                     r = Reply() : Seen.Add(f.Text & ": " & r)
                     f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = r
                     b = If(r = "annul", f.CancelButton, f.AcceptButton)
-                ElseIf f.GetType() Is filebox Then
+                ElseIf f.GetType() Is Dialog Then
                     b = f.AcceptButton
                 ElseIf f.GetType() Is GetType(Form) AndAlso boxes.Count = 1 AndAlso f.CancelButton IsNot Nothing Then
                     r = Reply() : Seen.Add(String.Join(" ", f.Controls.OfType(Of Label)().Select(Function(l) l.Text))) : boxes(0).Text = r
