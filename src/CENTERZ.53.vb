@@ -592,6 +592,8 @@ L2:
 		If InStr(1, oprin.PrinterSettings.PrinterName, "pdf", CompareMethod.Text) > 0 Then
             corecp = 25
 		End If
+		' The printer test reports the orientation that the dialog leaves (1 portrait, 2 landscape).
+		If program = "testprint" And resultopen Then testprint(IIf(oprin.PrinterSettings.DefaultPageSettings.Landscape, 2, 1))
 		Exit Sub
 L0: 
 999: 

@@ -1319,11 +1319,14 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
 
                 If nogopobj() = True Then affect_pog(dpj0, dst0)
 
-                ' The text is drawn at the tracked position held in curptb2.
+                ' The text is drawn at the tracked position held in curptb2, at the x scale alone: Mono
+                ' spreads the letters of a text drawn at unequal x and y scales.
                 v_ = curptb2(1)
                 C = curptb2(2)
-
-                gop.DrawString(stra, pcurfont, pcurbrush, v_, C)
+                Dim m As Drawing2D.Matrix = gop.Transform, r As Single = m.Elements(3) / m.Elements(0)
+                gop.ScaleTransform(1.0F, 1 / r)
+                gop.DrawString(stra, pcurfont, pcurbrush, v_, C * r)
+                gop.Transform = m
 
                 ' curxy for mesuring text length
                 Dim hdr As Short

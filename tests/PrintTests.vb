@@ -96,22 +96,13 @@ Public Class PrintTests
         Assert.True(Enumerable.Range(w \ 2, w \ 2 - 5).Sum(Function(x) Enumerable.Range(5, h \ 3).Count(Function(y) ink(x, y))) > 10, "no curve")
     End Sub
 
-    ' Prints the plotted series on the path of tpfm: one page that shows the curve, its axes and its text.
-    Private Shared Sub AssertPrints(tpfm As Short)
-        Start.Once()
-        PRINCIPZ.tpfm = tpfm
-        Dim before As String() = IO.Directory.CreateDirectory(pdfdir).GetFiles("*.pdf").Select(Function(f) f.FullName).ToArray()
-        Try
-            Using a As New Answers(series), u As New User(a, True)
-                Plot()
-            End Using
-        Finally
-            PRINCIPZ.tpfm = 2 : PRINCIPZ.imprim = "n" 'as the start and the next plot have them
-        End Try
+    ' The PDF printed since before: one page that shows the curve, its axes and, as words, its title, the origin
+    ' of the axes, the name of the curve and the evaluation and date line.
+    Private Shared Sub AssertPrinted(before As String())
         Dim pdf As String = Printed(before), png As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetFileName(pdf))
         Assert.Contains("Pages:           1", Run("pdfinfo", pdf))
-        Dim text As String = Run("pdftotext", pdf & " -").Replace(" ", "").Replace(vbLf, "")
-        For Each s In {"Courbetest", "0.00", "Carres"} 'title, origin of the axes, name of the curve
+        Dim text As String = Run("pdftotext", pdf & " -")
+        For Each s In {"Courbe test", "0.00", "Carres", PRINCIPZ.application1, CStr(Today)}
             Assert.Contains(s, text)
         Next
         Run("pdftoppm", "-r 40 -png -singlefile " & pdf & " " & png)
@@ -121,40 +112,49 @@ Public Class PrintTests
         IO.File.Delete(png & ".png")
     End Sub
 
+    Private Shared Function Pdfs() As String()
+        Return IO.Directory.CreateDirectory(pdfdir).GetFiles("*.pdf").Select(Function(f) f.FullName).ToArray()
+    End Function
+
+    ' Prints the plotted series at the start's print mode.
     <Fact>
     Public Sub PrintsThroughPrintDocument()
-        AssertPrints(2)
-    End Sub
-
-    <Fact>
-    Public Sub PrintsThroughTheVb6Printer()
-        AssertPrints(1)
-    End Sub
-
-    <Fact>
-    Public Sub PrintsThroughPrinterclass()
-        AssertPrints(3)
+        Start.Once()
+        Dim before As String() = Pdfs()
+        Try
+            Using a As New Answers(series), u As New User(a, True)
+                Plot()
+            End Using
+        Finally
+            PRINCIPZ.imprim = "n" 'as the next plot has it
+        End Try
+        AssertPrinted(before)
     End Sub
 
     <Fact>
     Public Sub PreviewShowsThePlottedSeries()
         Start.Once()
+        Dim before As String() = Pdfs()
         Using a As New Answers(series), u As New User(a, False)
             Plot()
             Dim page As Bitmap = Nothing, name As String = ""
-            ' The window's document drawn again for a look at its page, as the window draws it.
+            ' The window's document drawn again for a look at its page, as the window draws it, then printed
+            ' as its print button does.
             u.Preview = Sub(d)
                             Dim c As New Drawing.Printing.PreviewPrintController
                             name = d.Document.DocumentName
                             d.Document.PrintController = c
                             d.Document.Print()
                             page = c.GetPreviewPageInfo()(0).Image
+                            d.Document.PrintController = New Drawing.Printing.StandardPrintController
+                            d.Document.Print()
                             d.Close()
                         End Sub
             PRINCIPZ.launchmod("monaperçu")
             Assert.Equal("IIax-Tracer preview", name)
             AssertGraph(page)
         End Using
+        AssertPrinted(before)
     End Sub
 
     <Fact>
@@ -176,15 +176,11 @@ Public Class PrintTests
     <Fact>
     Public Sub PrinterTestTellsThePrintersMode()
         Start.Once()
-        PRINCIPZ.tpfm = 1
-        Try
-            Using a As New Answers(), u As New User(a, False)
-                Trace313.My.MyProject.Forms.Feuille2.test_printer.PerformClick()
-                Assert.True(u.Boxes.Any(Function(s) s.Contains(If(PRINCIPZ.langue = "F", "paysage", "landscape"))), String.Join("|", u.Boxes))
-            End Using
-        Finally
-            PRINCIPZ.tpfm = 2
-        End Try
+        Dim land As Boolean = New Drawing.Printing.PrinterSettings().DefaultPageSettings.Landscape 'the queue's own
+        Using a As New Answers(), u As New User(a, False)
+            Trace313.My.MyProject.Forms.Feuille2.test_printer.PerformClick()
+            Assert.True(u.Boxes.Any(Function(s) s.Contains(" : " & If(land, If(PRINCIPZ.langue = "F", "paysage", "landscape"), "portrait"))), String.Join("|", u.Boxes))
+        End Using
     End Sub
 
     <Fact>

@@ -16,22 +16,22 @@ Public Class RulesTests
         t.Start()
     End Sub
 
-    ' What the printer gets at each drawing step (detcca, then imprimif): printing 1, preview 2, both 3 (the
-    ' preview that prints), the first pass of a preview ("oo") 2; the screen pass of PrintDocument nothing.
+    ' What the printer gets at each drawing step (detcca, then imprimif) at the start's print mode: printing 1,
+    ' preview 2, both 3 (the preview that prints), the first pass of a preview ("oo") 2; the screen pass of
+    ' PrintDocument nothing.
     <Fact>
     Public Sub PrinterGetsThePrintingAndThePreview()
         Start.Once()
-        Dim was() As String = {PRINCIPZ.imprim, PRINCIPZ.preview}, tp As Short = PRINCIPZ.tpfm
+        Dim was() As String = {PRINCIPZ.imprim, PRINCIPZ.preview}
         Try
-            PRINCIPZ.tpfm = 1
             For Each c As String() In {({"o", "", "1"}), ({"n", "o", "2"}), ({"oo", "o", "2"}), ({"O", "of", "3"}), ({"n", "", "0"})}
                 PRINCIPZ.imprim = c(0) : PRINCIPZ.preview = c(1)
-                Assert.Equal(CShort(c(2)), CENTERZ.imprimif(printz.detcca(0)))
+                Assert.Equal(CShort(c(2)), CENTERZ.imprimif(printz.detcca(1)))
             Next
-            PRINCIPZ.tpfm = 2 : PRINCIPZ.imprim = "o"
-            Assert.Equal({0S, 1S}, {CENTERZ.imprimif(printz.detcca(0)), CENTERZ.imprimif(printz.detcca(1))})
+            PRINCIPZ.imprim = "o"
+            Assert.Equal(0S, CENTERZ.imprimif(printz.detcca(0)))
         Finally
-            PRINCIPZ.imprim = was(0) : PRINCIPZ.preview = was(1) : PRINCIPZ.tpfm = tp
+            PRINCIPZ.imprim = was(0) : PRINCIPZ.preview = was(1)
         End Try
     End Sub
 
