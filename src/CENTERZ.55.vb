@@ -17,7 +17,7 @@ Partial Module CENTERZ
 
     ''' <summary>
     ''' Surfaces et graphiques polaires de la feuille snst : chaque courbe f a son polygone dans tabpnt(snst, f, 1..n)
-    ''' (n, son dernier point non nul), rempli de sa couleur col3(snst, f) (color2 à défaut) selon le motif courant et
+    ''' (n, son dernier point non nul), rempli de sa couleur col3(snst, f) (color2 à défaut) selon son motif motivl(snst)
     ''' bordé de color1. hdc (dc1(snst)) est le contexte de la même image. Rend le nombre de polygones tracés.
     ''' </summary>
     Public Function polygona(ByVal snst As Short, ByVal hdc As Integer, ByVal c1 As Integer, ByVal c2 As Integer, ByVal tab(,,,) As Short) As Short
@@ -37,7 +37,9 @@ Partial Module CENTERZ
             Next i
             gc.front = c1
             If col3 IsNot Nothing AndAlso f <= UBound(col3, 2) AndAlso col3(snst, f) <> 0 Then gc.back = col3(snst, f) Else gc.back = c2
+            If motivl(snst) > 1 And bkhcol0 <> 0 Then gc.back = bkhcol0 'fond des hachures choisi (kboxk)
             drz_fillcolor(img, snst, gc) 'choisit l'image de snst et la brosse (curbrush)
+            drz_fillstyle(img, snst, motivl(snst), 0) 'le motif de la feuille (Feuille7)
             If nogoobj() Or nogovar(img, snst) Then affect_og(img, snst) 'go y dessine
             If trans_til(fillobj.curstyle, 0) > -2 Then go.FillPolygon(curbrush, pts)
             go.DrawPolygon(New Pen(ColorTranslator.FromWin32(c1)), pts)

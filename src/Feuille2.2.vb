@@ -417,9 +417,10 @@ assoerr:
     frm_ausladen(2)
     program = "hcolor"
     modlaunch = ""
-    bkhcol0 = kboxk(ascp(langue), calvers())
-    ' A zero result from kboxk is replaced by a fixed default colour.
-    If bkhcol0 = 0 Then bkhcol0 = 12615935
+    Dim kcol As Integer = kboxk(ascp(langue), calvers())
+    ' A cancelled box (0) changes nothing and says nothing.
+    If kcol = 0 Then program = "" : repet = repet + 1 : Exit Sub
+    bkhcol0 = kcol
     program = ""
     valu = showmess(0, mess(1064, 0) & bkhcol0, 64, "information")
     repet = repet + 1

@@ -303,8 +303,11 @@ fichierok:
             If resel = "O" Then GoTo 21235
             detec = 1
             pclose(0)
-            reponse = popen(0, fichiers, 1, "b", 0, 0)
-            If testkit(4) Then Exit Sub
+            ' The file is split into its working parts as on a normal open, so that the quit rebuilds
+            ' it from them with the tuning added.
+            Fichier1 = fichiers
+            openregroup()
+            If testkit(1) Then Exit Sub
             ' The settings file takes the data file's base name plus "5", and loading restarts at
             ' 21231.
             nomreg = Fichier1 & "5"

@@ -537,9 +537,10 @@ tga:    Resume Next
     End Sub
     Public Sub environfonte()
         Dim lbl As Short
+        Dim glofont0 As String = glofont, glofontsz0 As Single = glofontsz
 
-        ' The defaults are set before the dialog opens. If the user cancels, arial 8 stays in
-        ' place with dialoc "o", and dialoc becomes "n" only when a font is taken from the dialog.
+        ' The defaults are set before the dialog opens. If the user cancels, the font chosen before
+        ' is put back with dialoc "o", and dialoc becomes "n" only when a font is taken from the dialog.
         dialoc = "o"
         glofontsz = 8
         glofont = "arial"
@@ -552,7 +553,7 @@ tga:    Resume Next
         Feuille6.Dialogue1Font.Font = Microsoft.VisualBasic.Compatibility.VB6.Support.FontChangeName(Feuille6.Dialogue1Font.Font, "arial")
         Feuille6.Dialogue1Font.Font = Microsoft.VisualBasic.Compatibility.VB6.Support.FontChangeSize(Feuille6.Dialogue1Font.Font, 8)
 
-        Feuille6.Dialogue1Font.ShowDialog()
+        If Feuille6.Dialogue1Font.ShowDialog() <> DialogResult.OK Then glofont = glofont0 : glofontsz = glofontsz0 : Exit Sub
         If Feuille6.Dialogue1Font.Font.Name = "" Then
             Feuille6.Dialogue1Font.Font = Microsoft.VisualBasic.Compatibility.VB6.Support.FontChangeSize(Feuille6.Dialogue1Font.Font, 8)
             vbcompat.printer_fontsize(8)

@@ -62,11 +62,11 @@ Public Class SettingsTests
         t.Start()
     End Sub
 
-    ' Does something with a window of type T once it shows.
-    Private Shared Sub WhenShownForm(Of T As Form)(act As Action(Of T))
+    ' Does something with a window of type T (of the type kind only, if given) once it shows.
+    Private Shared Sub WhenShownForm(Of T As Form)(act As Action(Of T), Optional kind As Type = Nothing)
         Dim tm As New Timer With {.Interval = 100}
         AddHandler tm.Tick, Sub()
-                                Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso (kind Is Nothing OrElse x.GetType() Is kind))
                                 If f Is Nothing Then Exit Sub
                                 tm.Stop()
                                 act(f)
@@ -140,7 +140,13 @@ Public Class SettingsTests
             Assert.Equal("n", PRINCIPZ.dialoc)
             Assert.Equal(F6.Dialogue1Font.Font.Name, PRINCIPZ.glofont)
             Assert.Equal(8.0F, PRINCIPZ.glofontsz)
-            PRINCIPZ.glofont = "" : PRINCIPZ.glofontsz = 0
+            ' Cancel keeps the font chosen before
+            PRINCIPZ.glofont = "DejaVu Serif" : PRINCIPZ.glofontsz = 10
+            a.keep.Add(Dialog)
+            WhenShownForm(Of Form)(Sub(f) f.CancelButton.PerformClick(), Dialog)
+            PRINCIPZ.environfonte()
+            Assert.Equal({"o", "DejaVu Serif", "10"}, {PRINCIPZ.dialoc, PRINCIPZ.glofont, CStr(PRINCIPZ.glofontsz)})
+            PRINCIPZ.glofont = "" : PRINCIPZ.glofontsz = 0 : PRINCIPZ.dialoc = "n"
         End Using
     End Sub
 
@@ -203,11 +209,32 @@ Public Class SettingsTests
             PRINCIPZ.bkhcol0 = &H654321
             F2.mnuhcolor_Click(Nothing, Nothing)
             Assert.Equal(&H654321, PRINCIPZ.bkhcol0)
-            PRINCIPZ.bkhcol0 = 0 ' no colour: the default one
+            ' a cancelled box keeps the colour and says nothing
+            Dim seen As Integer = a.Seen.Count
+            a.keep.Add(GetType(Form))
+            WhenShownForm(Of Form)(Sub(f) f.CancelButton.PerformClick(), GetType(Form))
             F2.mnuhcolor_Click(Nothing, Nothing)
-            Assert.Equal(12615935, PRINCIPZ.bkhcol0)
-            PRINCIPZ.bkcol0 = 0 : PRINCIPZ.bkhcol0 = 0
+            Assert.Equal(&H654321, PRINCIPZ.bkhcol0)
+            Assert.Equal(seen, a.Seen.Count)
+            PRINCIPZ.bkcol0 = 0
         End Using
+        ' a hatched drawing (surface, crossed) shows it behind the hatches
+        Dim xy As String = DataTests.Copie("curves/trois.xy"), bm As Drawing.Bitmap, c As Integer = Drawing.ColorTranslator.FromOle(&H654321).ToArgb()
+        DataTests.Menu()
+        PRINCIPZ.introduc = "OOO"
+        Using a As New Answers(), u As New CurvesTests.User(a, {})
+            a.keep.Add(GetType(Feuille7))
+            WhenShownForm(Of Feuille7)(Sub(f)
+                                           f.Option6.Checked = True
+                                           f.Liste1.SelectedIndex = 6
+                                           f.Commande1.PerformClick()
+                                       End Sub)
+            ENTRYZ.progentry(xy)
+            bm = u.Drawn.Last()
+        End Using
+        PRINCIPZ.bkhcol0 = 0 : PRINCIPZ.surface = "N" : PRINCIPZ.motivl(PRINCIPZ.inst) = 0
+        Dim n As Func(Of Integer, Integer) = Function(argb) Enumerable.Range(0, bm.Width * bm.Height).Count(Function(i) bm.GetPixel(i Mod bm.Width, i \ bm.Width).ToArgb() = argb)
+        Assert.True(n(c) > 10000 And n(Drawing.Color.Black.ToArgb()) > 30000) ' black hatches on the colour
     End Sub
 
     <Fact>
@@ -226,24 +253,35 @@ Public Class SettingsTests
         End Using
     End Sub
 
+    ' The tuning, with no file plotted first, asks for a data file: at the quit the file keeps its points and gains
+    ' the tuning (axis y screen, horizontal, 2) as its last record.
     <Fact>
     Public Sub FineTuningOpensTheTuningsOnly()
-        Start.Once()
-        Using a As New Answers()
-            a.keep.Add(GetType(Feuille7))
-            Dim tuning, others As Boolean, txt As String = ""
-            WhenShownForm(Of Feuille7)(Sub(f)
-                                           tuning = f.Cadre2.Enabled And f.ListeModifiable1.Enabled
-                                           txt = f.Texte1.Text
-                                           others = f.Option1.Enabled Or f.Option7.Enabled
-                                           f.Commande1.PerformClick()
-                                       End Sub)
-            PRINCIPZ.langue = "A"
-            PRINCIPZ.launchmod("reglage")
-            Assert.True(tuning)
-            Assert.False(others)
-            Assert.Contains("tuning module", txt)
-        End Using
+        Dim xy As String = DataTests.Copie("stats/deux.xy"), pts() As Double = DataTests.Points(xy)
+        DataTests.Menu()
+        PRINCIPZ.nomreg = ""
+        KeepingSettings(Sub()
+                            Using a As New Answers(), u As New CurvesTests.User(a, {xy})
+                                a.keep.Add(GetType(Feuille7))
+                                Dim tuning, others As Boolean, txt As String = ""
+                                WhenShownForm(Of Feuille7)(Sub(f)
+                                                               tuning = f.Cadre2.Enabled And f.ListeModifiable1.Enabled
+                                                               txt = f.Texte1.Text
+                                                               others = f.Option1.Enabled Or f.Option7.Enabled
+                                                               Raise(f.Coche1, "OnClick", EventArgs.Empty) : Raise(f.Coche5, "OnClick", EventArgs.Empty) : f.ListeModifiable1.Text = "2"
+                                                               f.Commande1.PerformClick()
+                                                           End Sub)
+                                PRINCIPZ.langue = "A"
+                                PRINCIPZ.launchmod("reglage")
+                                Assert.True(tuning)
+                                Assert.False(others)
+                                Assert.Contains("tuning module", txt)
+                                PRINCIPZ.proxbye()
+                            End Using
+                        End Sub)
+        Dim b() As Byte = IO.File.ReadAllBytes(xy)
+        Assert.Equal(pts, DataTests.Points(xy))
+        Assert.Equal(2.0F, BitConverter.ToSingle(b, b.Length - 46 + 10))
     End Sub
 
     <Fact>
