@@ -82,6 +82,7 @@ Partial Module EQUAZ
         sqrc = ";" & PRINCIPZ.q
         modbord = 1
         ftitl = ""
+        equanul = endsign
 
         datad = PRINCIPZ.dinitial(7)
 40:
@@ -161,10 +162,11 @@ Partial Module EQUAZ
             statinit1 = 0
             typX = 0
             precis = 0
-            ' The header's line count replaces the percentage typed earlier. The arrays below are
-            ' sized from it and used from index 1.
-            linprpt = loadheaderlines(ntf, precis)
+            ' The header's line count, when it has one, replaces the count typed earlier. The
+            ' arrays below are sized from it and used from index 1.
+            ier = loadheaderlines(ntf, precis)
             If testkit(2) Then Exit Sub
+            If ier > 0 Then linprpt = ier
 
             ReDim copoints(linprpt)
             ReDim equac(linprpt)
