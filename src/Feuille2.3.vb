@@ -495,6 +495,7 @@ fintest:
             ' Open and the language buttons exit early. Every other case sets modlaunch and then
             ' reaches frm_ausladen(2) after End Select.
             Case 0 ' OUVRIR
+                razvq()
                 progopen()
                 Exit Sub
             Case 1 'tracer
