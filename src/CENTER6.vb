@@ -70,12 +70,15 @@ Module center6
         Return f
     End Function
 
-    ' Montre la boîte ; elle ne se ferme autrement que par Annuler que si valide() accepte.
+    ' Montre la boîte ; elle ne se ferme autrement que par Annuler que si valide() accepte. Elle est
+    ' libérée au retour (ses contrôles gardent ce qui y a été saisi, que l'appelant lit ensuite).
     Private Function montre(ByVal f As Form, ByVal valide As Func(Of Boolean)) As DialogResult
         AddHandler f.FormClosing, Sub(o, e)
                                       If f.DialogResult <> DialogResult.Cancel AndAlso Not valide() Then e.Cancel = True
                                   End Sub
-        Return f.ShowDialog()
+        Using f
+            Return f.ShowDialog()
+        End Using
     End Function
 
     ' Lit les zones tb dans v ; signale la première qui n'est pas un nombre entre mini et maxi.

@@ -272,11 +272,11 @@ derligni: rang = InputBox(mess(291, 0), mess(289, 0), 25)
         ' The default title depends on which program filled the data.
         Select Case program
             Case "fusion" : titre = titre & "fusion/merging"
-            Case "equation" : titre = titre & "equation"
+            Case "équation" : titre = titre & "equation"
             Case "progsuitberno" : If langue <> "A" Then titre = "Suite de Bernouilli de " & nn & " nombres" Else titre = "Bernouilli series of " & nn & " numbers"
             Case "progsuit1" : If langue <> "A" Then titre = "Suite de " & nn & " vecteurs, de 1° terme :" & Microsoft.VisualBasic.Compatibility.VB6.Format(nt1, "0.###") & Space(1) & Microsoft.VisualBasic.Compatibility.VB6.Format(nt2, "0.###") Else titre = "Series of " & nn & " vectors having for 1° term :" & Microsoft.VisualBasic.Compatibility.VB6.Format(nt1, "0.###") & Space(1) & Microsoft.VisualBasic.Compatibility.VB6.Format(nt2, "0.###")
             Case "progsuitb2", "progsuitc2" : titre = deftitl(program, nt1, rt, nt2)
-            Case "progsuit3" : titre = deftitl(program, nt1, 0, 0)
+            Case "progsuit3" : titre = deftitl(program, nt1, nn, 0)
             Case "progsuit4" : titre = deftitl(program, nt1, 1 / nn, 1)
             Case "calcad" : titre = "Données DAO/CAD Data : " & Now
             Case "progbalg" : titre = titre & "Calcul soufflet"

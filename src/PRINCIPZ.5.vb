@@ -114,13 +114,16 @@ For b = 0 To UBound(mymdl)
  mymdl(b) = 0
 Next b
 If way = "delfi" Or way = "" Then mymdl(1) = 1 Else mymdl(1) = False
+If mdlprn = "o" Then mymdl(2) = 1
 If inmemdl = "o1" Or pixel1j = "o" Then mymdl(3) = 1 Else mymdl(3) = False
+If mline = "o" Then mymdl(4) = 1
 mymdl(6) = searmdlu()
 If ponand(condensed, pondens, "n") = 1 Then mymdl(8) = False Else mymdl(8) = 1
 If ponand(stdcol, ptdcol, "n") = 1 Then mymdl(9) = False Else mymdl(9) = 1
 If ponand(oribmp, pribmp, "o") = 1 Then mymdl(10) = False Else mymdl(10) = 1
 If dirfigur < mymdl(6) Then mymdl(7) = dirfigur
 a = rboxr(ascp(langue), calvers(), mymdl)
+If a = 2 Then Exit Sub
 If mymdl(0) = 1 Then
  mdlfree = 0
  searmdls(mymdl(7))

@@ -27,7 +27,7 @@ Module SUITSZ
     Dim paramdb As String
 
     ''' <summary>
-    ''' Title for a curve set. progsuit3 uses the polynomial form with nt2 cycles, and every
+    ''' Title for a curve set. progsuit3 uses the polynomial form with n2 cycles, and every
     ''' other program uses the logistic form with n1, rs and n2. Unknown programs get variant X.
     ''' </summary>
     Function deftitl(ByVal prg As String, ByVal n1 As Single, ByVal n2 As Single, ByVal rs As Single) As String
@@ -48,9 +48,9 @@ Module SUITSZ
         Select Case prg
             Case "progsuit3"
                 If langue = "F" Then
-                    suit = "Suite polynomiale" & [variant] & " 1° terme :" & VB6.Format(n1, "0.###") & " ; " & "Nombre de cycles : " & nt2
+                    suit = "Suite polynomiale" & [variant] & " 1° terme :" & VB6.Format(n1, "0.###") & " ; " & "Nombre de cycles : " & n2
                 Else
-                    suit = "Polynomial series " & [variant] & " 1° term :" & VB6.Format(n1, "0.###") & " ; " & "Number of cycles : " & nt2
+                    suit = "Polynomial series " & [variant] & " 1° term :" & VB6.Format(n1, "0.###") & " ; " & "Number of cycles : " & n2
                 End If
             Case Else
                 If langue = "F" Then
@@ -1458,6 +1458,8 @@ L10:
                 Else
                     pcol = pcol4
                 End If
+            Else
+                pcol = pcol5
             End If
         End If
 
