@@ -625,6 +625,8 @@ L4:
         Dim locuse As System.Windows.Forms.CloseReason
 
         locuse = eventArgs.CloseReason
+        ' Mono ends ShowDialog on a form hidden by its code with UserClosing, where Windows gives None.
+        If Me.Modal And Not Me.Visible Then locuse = System.Windows.Forms.CloseReason.None
 
         Dim iop As String
 

@@ -87,7 +87,8 @@ Public Class StatsTests
         Start.Once()
         Dim report As String = Replace(PRINCIPZ.director & "\statistics.txt", "\", "/")
         Dim before As Long = If(IO.File.Exists(report), New IO.FileInfo(report).Length, 0)
-        Job("critere", {"", "", "1", "1", "2", "5"}, "", Copie(), "", "no")
+        ' The result window's button ends its ShowDialog without asking to leave the program.
+        Assert.DoesNotContain("leave the program", Job("critere", {"", "", "1", "1", "2", "5"}, "", Copie(), "", "no"))
         Dim added As String = IO.File.ReadAllText(report).Substring(CInt(before))
         Assert.Contains("curve:1clasx:1:1.0-3.0:--clasy:1:1.0-6.0 = 4", added)
         Assert.Contains("curve:1clasx:2:3.0-5.0:--clasy:2:6.0-11.0 = 3", added)
