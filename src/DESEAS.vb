@@ -69,7 +69,7 @@ Module DESEAS
         kin1 = kieapx(n - 2, 2)
         kin2 = kieapx(n - 2, 3)
 50300:
-        fe = fisapx(n - 2, 1)
+        fe = fisapx(1, n - 2)
         Dim ic1 As Double
         Dim ic2 As Double
         Dim demib As Double

@@ -794,8 +794,8 @@ L8:     '6370:
         Dim ap, ax, ay, ax3, ay3 As Single
         '10:
         modulo = "regression"
-        ' "statistic0" makes tabstat skip the Fisher file; only "statistic2" and "tabstatwi" read
-        ' it.
+        ' "statistic0" makes tabstat skip the Fisher file; only "statistic2", "statistic3" and
+        ' "tabstatwi" read it.
         short3 = "o"
         program = "statistic0"
         Call drz_autoredraw(11, 0, -1)
@@ -1423,7 +1423,7 @@ L6:     '6530:
 
     ''' <summary>
     ''' Loads the Student (channel 2) and chi-square (channel 3) tables, plus Fisher (channel 1) for
-    ''' "statistic2" and "tabstatwi". hl and hm are Static, so loaded row counts carry over to the
+    ''' "statistic2", "statistic3" and "tabstatwi". hl and hm are Static, so loaded row counts carry over to the
     ''' next call and allow the reload to be skipped.
     ''' </summary>
     Public Sub tabstat()
@@ -1465,7 +1465,7 @@ L6:     '6530:
         rep = showmess(0, mess(709, 0), 32, mess(37, 0))
         On Error GoTo L2
 
-        If program = "statistic2" Or program = "tabstatwi" Then
+        If program = "statistic2" Or program = "statistic3" Or program = "tabstatwi" Then
             '90:
 L11:        msg3 = "Fisher"
             ' rep3 holds the label to return to if the error handler retries this step.
@@ -1638,7 +1638,7 @@ L20:        '118:
         yser = hm
         '120:
         For n = 1 To xser
-            If program = "statistic2" Or program = "tabstatwi" Then
+            If program = "statistic2" Or program = "statistic3" Or program = "tabstatwi" Then
                 For m = 1 To yser
                     ' The Fisher file is stored row by row with dl2 values per row, and record i =
                     ' (n−1)·dl2 + m. Example: with dl2 = 30, n = 2 and m = 3 gives record 33. The

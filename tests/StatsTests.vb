@@ -99,13 +99,15 @@ Public Class StatsTests
     Public Sub DeseasonWritesTheSeriesAndItsSeasonalComponents()
         Dim tms As String = IO.Path.Combine(IO.Path.GetDirectoryName(Copie()), "ventes.tms")
         Dim seen As String = Job("deseason", {}, "no", "", tms, "", "no", "t", "12", "",
-                                 "10", "20", "30", "20", "12", "22", "32", "22", "14", "24", "34", "24", "+", "20", "5")
+                                 "10", "20", "30", "20", "12", "22", "32", "22", "14", "24", "34", "24", "+", "20", "5", "yes", "1", "1", "13")
         Dim b() As Byte = IO.File.ReadAllBytes(tms)
         Assert.Equal(13 + 12 * 8, b.Length)
         Assert.Equal("deas", Text.Encoding.ASCII.GetString(b, 8, 4))
         Assert.Equal(34.0F, BitConverter.ToSingle(b, 13 + 10 * 8))
         Assert.Contains("n° de term  1     seasonnal component   -9.250", seen)
         Assert.Contains("datum  12  périod  4    24.750", seen)
+        ' The forecast for period 13: the trend 18.75 + 0.5 * 13 with the first term's -9.25; F(1, 10) read from the tables.
+        Assert.Equal({16.0, 4.96}, {REGRESSI.v2(1), Math.Round(REGRESSI.fe, 2)})
     End Sub
 
     <Fact>
