@@ -147,7 +147,7 @@ ident20:
             Case "statistic1"
 700360:
                 ' Yes reopens the dialog at ident20 and keeps the current initial directory.
-                ' No counts a repeat and marks varquit.
+                ' No counts a repeat, marks varquit and leaves no file loaded.
                 If UCase(Right(fichiers, 4)) <> ".LIN" And UCase(Right(fichiers, 3)) <> ".XY" Then
 700370:
                     If showmess(1, mess(851), 36, mess(37)) = vbYes Then
@@ -158,6 +158,7 @@ ident20:
                         repet = repet + 1
 700410:
                         varquit = "O"
+                        fichiers = ""
 700420:
                         Exit Sub
 700440:
@@ -176,6 +177,7 @@ ident20:
                         repet = repet + 1
 700510:
                         varquit = "O"
+                        fichiers = ""
 700520:
                         Exit Sub
 700540:
@@ -194,6 +196,7 @@ ident20:
                         repet = repet + 1
 700610:
                         varquit = "O"
+                        fichiers = ""
 700620:
                         Exit Sub
 700750:
@@ -211,6 +214,7 @@ ident20:
                         repet = repet + 1
 700810:
                         varquit = "O"
+                        fichiers = ""
 700820:
                         Exit Sub
                     End If

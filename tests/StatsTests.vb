@@ -38,6 +38,10 @@ Public Class StatsTests
         Dim f As String = Copie()
         Dim b() As Byte = IO.File.ReadAllBytes(f)
         b(10) = AscW("O") : IO.File.WriteAllBytes(f, b)
+        ' A file refused for its extension is not left as the loaded file, which the next job would offer again.
+        Dim notes As String = IO.Path.ChangeExtension(f, ".txt") : IO.File.WriteAllText(notes, "")
+        Job("symxy", {}, notes, "no")
+        Assert.Equal("", PRINCIPZ.fichiers)
         Dim seen As String = Job("symxy", {}, f, "no")
         b = IO.File.ReadAllBytes(f)
         Assert.Equal({3.0, 1.0, 5.0, 5.0}, {BitConverter.ToDouble(b, Pos(1)), BitConverter.ToDouble(b, Pos(1) + 8), BitConverter.ToDouble(b, Pos(10)), BitConverter.ToDouble(b, Pos(10) + 8)})
