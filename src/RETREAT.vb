@@ -1252,10 +1252,9 @@ errorhand:
 			PRINCIPZ.antwort = "o"
 			MESSAGIZ.evalutext()
 			If PRINCIPZ.testkit(1) Then Exit Sub
-			If PRINCIPZ.intermed = "annul" Then
-				PRINCIPZ.sortie()
-				Exit Sub
-			End If
+			' The points of this pass are already written: Cancel ends the loop as 0 does, so the
+			' headers are stored with them.
+			If PRINCIPZ.intermed = "annul" Then PRINCIPZ.intermed = "0"
 			If PRINCIPZ.chekinteger(PRINCIPZ.intermed, 0, 2) <> "ok" Then
 				If PRINCIPZ.showmess(1, MESSAGIZ.mess(9), 36, MESSAGIZ.mess(118)) = 6 Then GoTo 3220
 				reply = 0
@@ -1293,10 +1292,10 @@ errorhand:
 		PRINCIPZ.intermin = PRINCIPZ.fiche3.titri
 		PRINCIPZ.Texte2 = PRINCIPZ.intermin
 		MESSAGIZ.evalutext()
-		' An empty title falls back to a fixed bilingual name.
+		' An empty title falls back to a fixed bilingual name; Cancel keeps the old title.
 		If PRINCIPZ.intermed = "" Then
 			PRINCIPZ.fiche3.titri = "Nouveau graphique/New graph"
-		Else
+		ElseIf PRINCIPZ.intermed <> "annul" Then
 			PRINCIPZ.fiche3.titri = PRINCIPZ.intermed
 		End If
 		FilePut(3, PRINCIPZ.fiche3, 1) 'ajoute

@@ -60,9 +60,14 @@ Public Class StatsTests
     <Fact>
     Public Sub MultiAddsOneCurveToAnother()
         Dim f As String = Copie()
-        Job("traitement-multi", {"2", "c1-c2", "c1", "", "0"}, f, "no", "no", "1", "")
+        ' c1 becomes c1 + c2, then a third curve c1 + c2 is added; Cancel at "other transformations?" ends the job as 0
+        ' does, with the three headers stored, and Cancel at the title keeps the old one.
+        Job("traitement-multi", {"2", "c1-c2", "c1", "", "2", "c1-c2", "", "annul", "annul"}, f, "no", "no", "1", "", "1", "")
         Dim b() As Byte = IO.File.ReadAllBytes(f)
-        Assert.Equal({4.0, 16.0, 1.0}, {BitConverter.ToDouble(b, Pos(1) + 8), BitConverter.ToDouble(b, Pos(5) + 8), BitConverter.ToDouble(b, Pos(6) + 8)})
+        Assert.Equal(3S, BitConverter.ToInt16(b, 5))
+        Assert.Equal("deux courbes", Text.Encoding.ASCII.GetString(b, 27, 12))
+        ' With a third curve header, the points lie 62 bytes further.
+        Assert.Equal({4.0, 16.0, 1.0, 5.0, 21.0}, {1, 5, 6, 11, 15}.Select(Function(k) BitConverter.ToDouble(b, Pos(k) + 62 + 8)))
     End Sub
 
     <Fact>
