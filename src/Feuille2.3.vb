@@ -400,7 +400,7 @@ erreurfin:
             Else
                 ' For bases up to 10 every letter code is above j+48, so letters are rejected
                 ' here.
-                If k > j + 48 Then
+                If k > j + 47 Then
                     If showmess(1, mess(1045), vbExclamation + vbRetryCancel + vbDefaultButton2, mess(98)) = vbRetry Then GoTo 205 Else GoTo erreurfin
                 End If
             End If

@@ -145,12 +145,13 @@ Public Class StatsTests
     <Fact>
     Public Sub BasesConvertBothWays()
         Menu()
-        Using a As New Answers(), r As New Replies(a, "255", "16", "2", "1011")
+        ' In base 7, "2676" holds the digit 7 and is refused; the number is asked again.
+        Using a As New Answers(), r As New Replies(a, "255", "16", "7", "2676", "", "2656")
             Trace313.My.MyProject.Forms.Feuille2.testbin_Click(Nothing, Nothing)
             Trace313.My.MyProject.Forms.Feuille2.testbin2_Click(Nothing, Nothing)
             Dim seen As String = String.Join("|", r.Seen)
             Assert.Contains("255 in base : 16 = " & vbCrLf & "0FF", seen)
-            Assert.Contains("1011 in base : 2 to decimal = " & vbCrLf & "11", seen)
+            Assert.Contains("2656 in base : 7 to decimal = " & vbCrLf & "1021", seen)
         End Using
     End Sub
 
