@@ -38,6 +38,10 @@ Public Class StatsTests
         Dim f As String = Copie()
         Dim b() As Byte = IO.File.ReadAllBytes(f)
         b(10) = AscW("O") : IO.File.WriteAllBytes(f, b)
+        ' A file refused for its extension is not left as the loaded file, which the next job would offer again.
+        Dim notes As String = IO.Path.ChangeExtension(f, ".txt") : IO.File.WriteAllText(notes, "")
+        Job("symxy", {}, notes, "no")
+        Assert.Equal("", PRINCIPZ.fichiers)
         Dim seen As String = Job("symxy", {}, f, "no")
         b = IO.File.ReadAllBytes(f)
         Assert.Equal({3.0, 1.0, 5.0, 5.0}, {BitConverter.ToDouble(b, Pos(1)), BitConverter.ToDouble(b, Pos(1) + 8), BitConverter.ToDouble(b, Pos(10)), BitConverter.ToDouble(b, Pos(10) + 8)})
@@ -56,9 +60,14 @@ Public Class StatsTests
     <Fact>
     Public Sub MultiAddsOneCurveToAnother()
         Dim f As String = Copie()
-        Job("traitement-multi", {"2", "c1-c2", "c1", "", "0"}, f, "no", "no", "1", "")
+        ' c1 becomes c1 + c2, then a third curve c1 + c2 is added; Cancel at "other transformations?" ends the job as 0
+        ' does, with the three headers stored, and Cancel at the title keeps the old one.
+        Job("traitement-multi", {"2", "c1-c2", "c1", "", "2", "c1-c2", "", "annul", "annul"}, f, "no", "no", "1", "", "1", "")
         Dim b() As Byte = IO.File.ReadAllBytes(f)
-        Assert.Equal({4.0, 16.0, 1.0}, {BitConverter.ToDouble(b, Pos(1) + 8), BitConverter.ToDouble(b, Pos(5) + 8), BitConverter.ToDouble(b, Pos(6) + 8)})
+        Assert.Equal(3S, BitConverter.ToInt16(b, 5))
+        Assert.Equal("deux courbes", Text.Encoding.ASCII.GetString(b, 27, 12))
+        ' With a third curve header, the points lie 62 bytes further.
+        Assert.Equal({4.0, 16.0, 1.0, 5.0, 21.0}, {1, 5, 6, 11, 15}.Select(Function(k) BitConverter.ToDouble(b, Pos(k) + 62 + 8)))
     End Sub
 
     <Fact>
@@ -87,7 +96,8 @@ Public Class StatsTests
         Start.Once()
         Dim report As String = Replace(PRINCIPZ.director & "\statistics.txt", "\", "/")
         Dim before As Long = If(IO.File.Exists(report), New IO.FileInfo(report).Length, 0)
-        Job("critere", {"", "", "1", "1", "2", "5"}, "", Copie(), "", "no")
+        ' The result window's button ends its ShowDialog without asking to leave the program.
+        Assert.DoesNotContain("leave the program", Job("critere", {"", "", "1", "1", "2", "5"}, "", Copie(), "", "no"))
         Dim added As String = IO.File.ReadAllText(report).Substring(CInt(before))
         Assert.Contains("curve:1clasx:1:1.0-3.0:--clasy:1:1.0-6.0 = 4", added)
         Assert.Contains("curve:1clasx:2:3.0-5.0:--clasy:2:6.0-11.0 = 3", added)
@@ -98,13 +108,15 @@ Public Class StatsTests
     Public Sub DeseasonWritesTheSeriesAndItsSeasonalComponents()
         Dim tms As String = IO.Path.Combine(IO.Path.GetDirectoryName(Copie()), "ventes.tms")
         Dim seen As String = Job("deseason", {}, "no", "", tms, "", "no", "t", "12", "",
-                                 "10", "20", "30", "20", "12", "22", "32", "22", "14", "24", "34", "24", "+", "20", "5")
+                                 "10", "20", "30", "20", "12", "22", "32", "22", "14", "24", "34", "24", "+", "20", "5", "yes", "1", "1", "13")
         Dim b() As Byte = IO.File.ReadAllBytes(tms)
         Assert.Equal(13 + 12 * 8, b.Length)
         Assert.Equal("deas", Text.Encoding.ASCII.GetString(b, 8, 4))
         Assert.Equal(34.0F, BitConverter.ToSingle(b, 13 + 10 * 8))
         Assert.Contains("n° de term  1     seasonnal component   -9.250", seen)
         Assert.Contains("datum  12  périod  4    24.750", seen)
+        ' The forecast for period 13: the trend 18.75 + 0.5 * 13 with the first term's -9.25; F(1, 10) read from the tables.
+        Assert.Equal({16.0, 4.96}, {REGRESSI.v2(1), Math.Round(REGRESSI.fe, 2)})
     End Sub
 
     <Fact>
@@ -133,12 +145,13 @@ Public Class StatsTests
     <Fact>
     Public Sub BasesConvertBothWays()
         Menu()
-        Using a As New Answers(), r As New Replies(a, "255", "16", "2", "1011")
+        ' In base 7, "2676" holds the digit 7 and is refused; the number is asked again.
+        Using a As New Answers(), r As New Replies(a, "255", "16", "7", "2676", "", "2656")
             Trace313.My.MyProject.Forms.Feuille2.testbin_Click(Nothing, Nothing)
             Trace313.My.MyProject.Forms.Feuille2.testbin2_Click(Nothing, Nothing)
             Dim seen As String = String.Join("|", r.Seen)
             Assert.Contains("255 in base : 16 = " & vbCrLf & "0FF", seen)
-            Assert.Contains("1011 in base : 2 to decimal = " & vbCrLf & "11", seen)
+            Assert.Contains("2656 in base : 7 to decimal = " & vbCrLf & "1021", seen)
         End Using
     End Sub
 
