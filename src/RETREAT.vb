@@ -838,6 +838,13 @@ errorhand:
 
 	End Sub
 
+	' Cancel within the passes: the file goes back to the copy taken before them.
+	Private Sub annulmulti()
+		PRINCIPZ.sortie()
+		FileCopy(PRINCIPZ.fichiers & "~", PRINCIPZ.fichiers)
+		Kill(PRINCIPZ.fichiers & "~")
+	End Sub
+
 	Public Sub sortie6()
 		PRINCIPZ.repet = PRINCIPZ.repet + 1
 		frm_ausladen(3)
@@ -977,6 +984,8 @@ errorhand:
 		' Each pass combines one pair of curves. The answer at label 3220 sets the mode of the
 		' next pass or ends the loop.
 		iter = 1
+		' A copy of the file as it was, put back if a later Cancel abandons the passes already written.
+		PRINCIPZ.pclose(1) : FileCopy(PRINCIPZ.fichiers, PRINCIPZ.fichiers & "~") : ouvre = PRINCIPZ.popena(0, "100000", 0)
 180:	Do While iter > 0
 190:		MESSAGIZ.udrzload()
 			PRINCIPZ.Texte1 = MESSAGIZ.concatext(1, MESSAGIZ.mess(1368) & PRINCIPZ.q & MESSAGIZ.mess(1369) & "c1-c2 ; " & PRINCIPZ.q & MESSAGIZ.mess(1373, 1))
@@ -984,7 +993,7 @@ errorhand:
 			MESSAGIZ.evalutext()
 			If PRINCIPZ.testkit(1) Then Exit Sub
 			If PRINCIPZ.intermed = "annul" Then
-				PRINCIPZ.sortie()
+				annulmulti()
 				Exit Sub
 			End If
 			' Input has the form c1-c2, and "c" is added when missing. The two numbers must differ
@@ -1252,9 +1261,10 @@ errorhand:
 			PRINCIPZ.antwort = "o"
 			MESSAGIZ.evalutext()
 			If PRINCIPZ.testkit(1) Then Exit Sub
-			' The points of this pass are already written: Cancel ends the loop as 0 does, so the
-			' headers are stored with them.
-			If PRINCIPZ.intermed = "annul" Then PRINCIPZ.intermed = "0"
+			If PRINCIPZ.intermed = "annul" Then
+				annulmulti()
+				Exit Sub
+			End If
 			If PRINCIPZ.chekinteger(PRINCIPZ.intermed, 0, 2) <> "ok" Then
 				If PRINCIPZ.showmess(1, MESSAGIZ.mess(9), 36, MESSAGIZ.mess(118)) = 6 Then GoTo 3220
 				reply = 0
@@ -1305,6 +1315,7 @@ errorhand:
 		DECLIZ.ef_update(3, -1)
 
 		CENTERZ.regroupall3()
+		Kill(PRINCIPZ.fichiers & "~")
 		displayz.drz_mousepointer(0, 0, 0)
 		supprimer = MESSAGIZ.mess(487)
 		sta = PRINCIPZ.showmess(0, supprimer, 64, MESSAGIZ.mess(37))

@@ -18,10 +18,11 @@ Public Class StatsTests
         Return 103 + 2 * 62 + 2 + (k - 1) * 30
     End Function
 
-    ' What the main window does as it shows again before a job (razvq, files closed), with no message window left.
+    ' What the main window does as it shows again before a job (razvq, the section marks, files closed), with no
+    ' message window left.
     Private Shared Sub Menu()
         Start.Once()
-        PRINCIPZ.razvq() : PRINCIPZ.pclose(0) : vbcompat.frm_ausladen(3)
+        PRINCIPZ.razvq() : CENTERZ.inibla() : PRINCIPZ.pclose(0) : vbcompat.frm_ausladen(3)
     End Sub
 
     ' Runs the job of a menu code with no file loaded; typed goes to Feuille3, replies to the other windows.
@@ -60,14 +61,16 @@ Public Class StatsTests
     <Fact>
     Public Sub MultiAddsOneCurveToAnother()
         Dim f As String = Copie()
-        ' c1 becomes c1 + c2, then a third curve c1 + c2 is added; Cancel at "other transformations?" ends the job as 0
-        ' does, with the three headers stored, and Cancel at the title keeps the old one.
-        Job("traitement-multi", {"2", "c1-c2", "c1", "", "2", "c1-c2", "", "annul", "annul"}, f, "no", "no", "1", "", "1", "")
+        ' c1 becomes c1 + c2, then a third curve c1 + c2 is added; Cancel at "other transformations?" puts the file back
+        ' as it was.
+        Dim before() As Byte = IO.File.ReadAllBytes(f)
+        Job("traitement-multi", {"2", "c1-c2", "c1", "", "2", "c1-c2", "", "annul"}, f, "no", "no", "1", "", "1", "")
+        Assert.Equal(before, IO.File.ReadAllBytes(f))
+        ' c1 becomes c1 + c2 and the job ends; Cancel at the title keeps the old one.
+        Job("traitement-multi", {"2", "c1-c2", "c1", "", "0", "annul"}, f, "no", "no", "1", "")
         Dim b() As Byte = IO.File.ReadAllBytes(f)
-        Assert.Equal(3S, BitConverter.ToInt16(b, 5))
         Assert.Equal("deux courbes", Text.Encoding.ASCII.GetString(b, 27, 12))
-        ' With a third curve header, the points lie 62 bytes further.
-        Assert.Equal({4.0, 16.0, 1.0, 5.0, 21.0}, {1, 5, 6, 11, 15}.Select(Function(k) BitConverter.ToDouble(b, Pos(k) + 62 + 8)))
+        Assert.Equal({4.0, 16.0, 1.0}, {BitConverter.ToDouble(b, Pos(1) + 8), BitConverter.ToDouble(b, Pos(5) + 8), BitConverter.ToDouble(b, Pos(6) + 8)})
     End Sub
 
     <Fact>
