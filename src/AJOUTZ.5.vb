@@ -779,6 +779,9 @@ indice = indice + 1
 Next ixDecal
 '17380:
 r3 = r3 + 1 : decalage = decalage - 1
+' The curve whose place the record held (nopsumaj, as the check found it) loses one point.
+For f = 1 To nbc : If numRec <= nopsumaj(f) Then nop(f) = nop(f) - 1 : Exit For
+Next f
 
 '17390:
 Else
@@ -787,9 +790,10 @@ End If
 '17410:
 Next numRec
 
-' Both counters lose the number of purged records. Positions beyond the new nopi2 keep stale
-' records until the file is rewritten.
+' Both counters lose the number of purged records, and file 2 the lowered count of each curve.
+' Positions beyond the new nopi2 keep stale records until the file is rewritten.
 nopi2 = nopi2 - r3 : rajou = rajou - r3
+For f = 1 To nbc : FileGet(2, fiche2, f) : fiche2.nopi = nop(f) : FilePut(2, fiche2, f) : Next f
 
 Call ef_update(1, -1)
 Call drz_mousepointer(0, 0, 0)
@@ -865,7 +869,7 @@ End If
 codeOuv = popen(0, "transit", 4, "r", Len(fiche), 0)
 If testkit(4) Then Exit Sub
 '17650:
-For indice = 1 To nopi2 - r3
+For indice = 1 To nopi2
 
 '17660:
 posRec = calcnumpos1(nbc, indice) : FileGet(1, fiche, posRec)

@@ -167,29 +167,29 @@ Partial Module IMPORTZ
         l = Len(v)
 
         ' The table name is the file title without its extension. "sales.db" loses 3 characters
-        ' and "sales.dbf" or "sales.mdb" lose 4. A text file keeps its full name as the table, and
-        ' only table2 drops the ".txt".
+        ' and the others their extension, whatever its length ("sales.xlsx" gives "sales"). A text
+        ' file keeps its full name as the table, and only table2 drops the ".txt".
         Select Case typ
             Case 7 : table = Left(v, l - 3) '    pour paradox sans .db
                 table2 = table
             Case 11 : table = v '                pour nom long de texte
                 table2 = Left(table, l - 4)
             Case Else
-                table = Left(v, l - 4)
+                table = IO.Path.GetFileNameWithoutExtension(v)
                 table2 = table
         End Select
 
         PRINCIPZ.dialoc = "n"
 
 75:
-        ' Access and Btrieve files can hold several tables, so their names are listed and the user
-        ' types the one to import.
+        ' Access and Btrieve files can hold several tables, so the engine opens the file, its
+        ' table names are listed and the user types the one to import.
         If typ = 1 Or typ = 8 Then
 80:
             Do
 81:
                 h = 0
-                dbrefresh()
+                db = daodbengine_definst.OpenDatabase(PRINCIPZ.fichier)
                 drz_autoredraw(41, 0, -1)
                 drz_scalemode(41, 0, 4)
 85:
@@ -492,8 +492,8 @@ suite:
         ReDim PRINCIPZ.nom(PRINCIPZ.nbc)
         ReDim PRINCIPZ.pond(PRINCIPZ.nbc)
 460:
-        ' The date question is asked only when ofdatap returns 1. Otherwise the flow jumps to
-        ' label 475 and qdat keeps its previous value.
+        ' The date question is asked only when ofdatap returns 1, "n" by default. Otherwise qdat
+        ' is "N" (no dates) and the flow jumps to label 475.
         m = ofdatap(CStr(PRINCIPZ.koord(1, 1, 1, 1)))
 
         Do
@@ -502,6 +502,7 @@ suite:
                 Feuille4.Texte1.Text = ""
                 drz_cls(41, 0)
                 drz_print(41, 0, MESSAGIZ.mess(425, 0), 0, 0)
+                PRINCIPZ.intermin = "n" ' paramètrage par défaut
 464:
                 drz_showmodal(4, 0, 1)
                 If testkit(2) Then frm_ausladen(4) : Exit Sub '  Return '{BREAKKEY}
@@ -512,6 +513,7 @@ suite:
                     Exit Do
                 End If
             Else
+                PRINCIPZ.qdat = "N"
                 GoTo 475
             End If
         Loop

@@ -91,9 +91,9 @@ Partial Module IMPORTZ
                 Case "dao" 'dbase
                     intabcount = dao_db.TableDefs.Count
                 Case "ado" 'excel
-                    ' On the ADO path this counts the fields of rs, which intabname then names by
-                    ' position.
-                    intabcount = rs.Fields.Count
+                    ' On the ADO path these are the tables of db, the file that the engine opened
+                    ' for the listing, which intabname then names by position.
+                    intabcount = db.TableDefs.Count
             End Select
         End If
     End Function
@@ -106,7 +106,7 @@ Partial Module IMPORTZ
                     ' i is 1-based, so i = 1 names the first entry.
                     intabname = dao_db.TableDefs(i - 1).Name
                 Case "ado" 'excel
-                    intabname = rs.Fields(i - 1).Name
+                    intabname = db.TableDefs(i - 1).Name
             End Select
         End If
     End Function
@@ -534,10 +534,13 @@ fin:    dbclose = 0
                     Dim ss As String
                     s1 = "Provider= Microsoft.Jet.OLEDB.4.0"
                     Select Case typ
+                        Case 1
+                            ss = "Data Source = " & str2 & "\" & str1
                         Case 2, 3, 4, 5, 6, 7
-                            ' For typ 2 to 7, str2 is the whole data source. For 9, 10 and 11,
+                            ' For typ 2 to 7, str2 is the whole data source. For 1, 9, 10 and 11,
                             ' str2 is a folder and str1 the file name, joined with a backslash:
-                            ' str2 "C:\data" and str1 "a.csv" give "C:\data\a.csv".
+                            ' str2 "C:\data" and str1 "a.csv" give "C:\data\a.csv". An Access
+                            ' file (1) takes no extended properties.
                             ss = "Data Source = " & str2 & ";Extended Properties=" & ado_connect
                         Case 9, 10
                             ss = "Data Source = " & str2 & "\" & str1 & ";Extended Properties=" & ado_connect
@@ -570,7 +573,7 @@ fin:    dbclose = 0
                     ' above.
                     rs.CursorLocation = CursorLocationEnum.adUseClient
                     Select Case typ
-                        Case 2, 3, 4, 5, 6, 7, 11
+                        Case 1, 2, 3, 4, 5, 6, 7, 11
                             ' Option 2 is adCmdTable, so table is opened as a table or sheet name,
                             ' while the data control gets the equivalent select.
                             rs.Open(table, cn, , , 2)
