@@ -103,6 +103,20 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub DetectionEliminatesTheMarkedRecords()
+        ' mesures.xy whose records 2 and 4 say curve 5 (the file has one curve).
+        Dim f As String = Copie("data/mesures.xy"), b() As Byte = IO.File.ReadAllBytes(f)
+        For Each r As Integer In {2, 4} : b(167 + (r - 1) * 30 + 16) = 5 : Next
+        IO.File.WriteAllBytes(f, b)
+        Menu()
+        ' 1 eliminates the records in anomaly; no backup (No), no listing of the records left.
+        Using a As New Answers("1", "n"), d As New Typist(a, Dialog, f), g As New Typist(a, GetType(Feuille1)), m As New Typist(a, MessageBoxes, "!No")
+            PRINCIPZ.launchmod("détection")
+        End Using
+        Assert.Equal({1, 2.5, 3, 4.25}, Points(f))
+    End Sub
+
+    <Fact>
     Public Sub AjoutMode2PutsThePointAtTheRecordTyped()
         Dim f As String = Copie("data/mesures.xy")
         Menu()

@@ -3,8 +3,8 @@ Imports Xunit
 Imports Trace313
 
 ' The data-file jobs edit (B.21), list (B.22), merge (B.25) and save (B.26), run from their menu code as a user
-' answers them, on copies of tests/data/data/mesures.xy (one curve, (1, 2.5) (2, 3.5) (3, 4.25) (4, 6)) and
-' tests/data/files/autre.xy (the same with y 7, 8, 9.5, 11).
+' answers them, on copies of tests/data/data/mesures.xy (one curve, (1, 2.5) (2, 3.5) (3, 4.25) (4, 6)) or on
+' files that the import writes.
 Public Class FilesTests
     <Fact>
     Public Sub EditedColourTitleAndCommentReachTheFileWhenSaved()
@@ -46,9 +46,13 @@ Public Class FilesTests
         Assert.StartsWith("curve 1...", PRINCIPZ.nom(1))
     End Sub
 
+    ' The files merged are imports of plain numbers: a dBase file, and a CSV file whose first x, 1.5, looks like a
+    ' date, so that the import asks and takes its default (no dates).
     <Fact>
     Public Sub MergeWritesTheCurvesOfBothFilesAndDeletesTheirWorkingFiles()
-        Dim f As String = DataTests.Copie("data/mesures.xy"), g As String = DataTests.Copie("files/autre.xy")
+        Dim f As String = ImportTests.Importe(DataTests.Copie("mesures.dbf"), "4"), g As String = IO.Path.Combine(IO.Path.GetDirectoryName(f), "autre.csv")
+        IO.File.WriteAllText(g, "x,y,nom" & vbLf & "1.5,7,a" & vbLf & "2,8,b" & vbLf & "3,9.5,c" & vbLf & "4,11,d" & vbLf)
+        g = ImportTests.Importe(g, "11")
         Dim m As String = IO.Path.Combine(IO.Path.GetDirectoryName(f), "fusion.xy")
         DataTests.Menu()
         ' The merge's window waits for its button; "no other file" is confirmed with 1 (yes in either language); a file
@@ -57,7 +61,7 @@ Public Class FilesTests
               b As New Typist(a, MessageBoxes, "", "!No")
             PRINCIPZ.launchmod("fusion")
         End Using
-        Assert.Equal({1, 1, 2.5, 1, 2, 3.5, 1, 3, 4.25, 1, 4, 6, 2, 1, 7, 2, 2, 8, 2, 3, 9.5, 2, 4, 11}, Courbes(m))
+        Assert.Equal({1, 1, 2.5, 1, 2, 3.5, 1, 3, 4.25, 1, 4, 6, 2, 1.5, 7, 2, 2, 8, 2, 3, 9.5, 2, 4, 11}, Courbes(m))
         ' The working files of both files are deleted (their locks, name & "0", are left as an open file leaves its own).
         For Each x As String In {f, g}
             Assert.Empty(IO.Directory.GetFiles(IO.Path.GetDirectoryName(x), IO.Path.GetFileNameWithoutExtension(x) & "?").Where(Function(y) Not y.EndsWith("0")))

@@ -10,13 +10,14 @@ Public Class ImportTests
     Private Shared ReadOnly Selection() As Object = {"!sélectionner", "", "", "x", "!suivant", "!sélectionner", "y", "!finselect"}
     Private Shared ReadOnly Mesures() As Double = {1, 2.5, 2, 3.5, 3, 4.25, 4, 6}
 
+    ' The type, then for Access the table typed from the list of the file's tables.
     <Theory>
     <InlineData("mesures.csv", "11")>
     <InlineData("mesures.dbf", "4")>
-    Public Sub AFileImportsIntoAXyFile(source As String, type As String)
-        Dim f As String = DataTests.Copie(source)
-        Import(f, New Object() {type, ""}.Concat(Selection).ToArray(), {})
-        Assert.Equal(Mesures, DataTests.Points(IO.Path.ChangeExtension(f, ".xy")))
+    <InlineData("mesures.mdb", "1", "mesures")>
+    <InlineData("mesures.xlsx", "9")>
+    Public Sub AFileImportsIntoAXyFile(source As String, ParamArray typed() As String)
+        Assert.Equal(Mesures, DataTests.Points(Importe(DataTests.Copie(source), typed)))
     End Sub
 
     ' An ODBC source whose name begins with "access": the tables of the file chosen are listed, one is typed.
@@ -44,6 +45,17 @@ Public Class ImportTests
         Assert.Contains("no such table: absent", Import("", {}, {"trace", "absent"}, "", "!Abort"))
     End Sub
 
+    ' A Btrieve file (.dat, in a folder of its own) that no reader here reads: opening it gives the program's own
+    ' import error, answered No (stop).
+    <Fact>
+    Public Sub ABtrieveFileGivesTheImportError()
+        Dim f As String = IO.Path.ChangeExtension(DataTests.Copie("mesures.dbf"), ".dat")
+        IO.File.WriteAllBytes(f, New Byte(99) {})
+        Dim shown As String = Import(f, {"8"}, {}, "", "!No")
+        Assert.Contains("Unrecognized database format", shown)
+        Assert.Contains(MESSAGIZ.mess(469, 0), shown)
+    End Sub
+
     <Fact>
     Public Sub AnEmptyTableShowsNoRecordAndWritesNoFile()
         Dim f As String = DataTests.Copie("data/vide.csv"), shown As String = ""
@@ -54,6 +66,12 @@ Public Class ImportTests
         Assert.EndsWith("record n°0", shown)
         Assert.False(IO.File.Exists(IO.Path.ChangeExtension(f, ".xy")))
     End Sub
+
+    ' The .xy file beside f that the import of its fields x and y writes, the type (and table) typed first.
+    Friend Shared Function Importe(f As String, ParamArray typed() As String) As String
+        Import(f, typed.Append("").Concat(Selection.Cast(Of String)).ToArray(), {})
+        Return IO.Path.ChangeExtension(f, ".xy")
+    End Function
 
     ' Runs the import of a file, or with no file of an ODBC source: steps for Feuille4 (Feuille10 for ODBC),
     ' typed for the prompts (source, table, folder), replies to the message boxes. Returns the texts seen.
