@@ -222,6 +222,8 @@ Partial Module IMPORTZ
 470: 			ReDim jour(nbc, limi, maxpt), mois(nbc, limi, maxpt), an(nbc, limi, maxpt)
 				
 472: 		End If
+		Else
+			qdat = "N"
 		End If
 		
 475: 	nopil = 0

@@ -40,8 +40,11 @@ Public Class ImportTests
                 k.Parameters.Clear() : k.Parameters.AddWithValue("x", Mesures(i)) : k.Parameters.AddWithValue("y", Mesures(i + 1)) : k.ExecuteNonQuery()
             Next
         End Using
+        ' qdat as a start leaves it: abscissae that are no dates are stored as such ("N"), as the merge compares them.
+        PRINCIPZ.qdat = ""
         Import("", New Object() {""}.Concat(Selection).ToArray(), {"trace", "mesures", d})
         Assert.Equal(Mesures, DataTests.Points(IO.Path.Combine(d, "mesures.xy")))
+        Assert.Equal(AscW("N"), CInt(IO.File.ReadAllBytes(IO.Path.Combine(d, "mesures.xy"))(10)))
         Assert.Contains("no such table: absent", Import("", {}, {"trace", "absent"}, "", "!Abort"))
     End Sub
 
