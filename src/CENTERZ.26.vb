@@ -378,6 +378,7 @@ L15:
 119400: 
 			If t50 = "X" Then
 				Call proxbye()
+				Exit Sub
 			End If
 119410: 
 			If t50 = "P" Then

@@ -352,7 +352,7 @@ savpath = Right$(fich, Len(fich) - 2)
 701420:
  If absaved <> "" Then
  bab = FreeFile()
- baby = popen(1, abs2, 1, "b", 0, 1)
+ baby = popen(1, abs2, bab, "b", 0, 1)
  Else
  GoTo 701450
  End If
@@ -364,8 +364,8 @@ savpath = Right$(fich, Len(fich) - 2)
  premier = Space(1)
  ' Rewriting the first byte checks for write access. A backup left read-only makes this fail, and
  ' the handler then moves to the prefixes A#, B#, ... and retries.
- FileGet(1, premier, 1, False)
- FilePut(1, premier, 1, False)
+ FileGet(bab, premier, 1, False)
+ FilePut(bab, premier, 1, False)
  pclose(0)
 701430: Kill(abs2)
 701440:

@@ -109,9 +109,10 @@ Public Class DataTests
         For Each r As Integer In {2, 4} : b(167 + (r - 1) * 30 + 16) = 5 : Next
         IO.File.WriteAllBytes(f, b)
         Menu()
-        ' 1 eliminates the records in anomaly; no backup (No), no listing of the records left.
-        Using a As New Answers("1", "n"), d As New Typist(a, Dialog, f), g As New Typist(a, GetType(Feuille1)), m As New Typist(a, MessageBoxes, "!No")
+        ' 1 eliminates the records in anomaly; backups confirmed, no listing of the records left.
+        Using a As New Answers("1", "n"), d As New Typist(a, Dialog, f), g As New Typist(a, GetType(Feuille1)), m As New Typist(a, MessageBoxes, "!Yes", "!Yes")
             PRINCIPZ.launchmod("détection")
+            Assert.Equal(2, m.Seen.Count)
         End Using
         Assert.Equal({1, 2.5, 3, 4.25}, Points(f))
     End Sub
