@@ -291,6 +291,7 @@ Label7:
                         valajour = CShort(valajlog2)
                         valajlog3 = Left(valajlog1, InStr(valajlog1, sidat) - 1)
                         If Not isi13numerik(valajlog3) Then
+                            GoTo Label4
                         End If
                         If CShort(valajlog3) = CSng(valajlog3) Then
                             valajour2 = CShort(valajlog3)
@@ -331,6 +332,7 @@ Label8:
                         valajour2 = CShort(valajlog3)
                         valajlog2 = Left(valajlog1, InStr(valajlog1, sidat) - 1)
                         If Not isi13numerik(valajlog2) Then
+                            GoTo Label4
                         End If
                         If CShort(valajlog2) = CSng(valajlog2) Then
                             valajour = CShort(valajlog2)
