@@ -59,7 +59,7 @@ Partial Module AJOUTZ
 
 632:
 
-        ' Only entries with "=" count in limi, so limi is the number of filled parameters and is
+        ' Only entries with "=" set limi, so limi is the highest filled index and is
         ' the upper bound accepted for both indices.
         For index = 0 To 20
             ' attention index 0 parametre notorang
@@ -69,7 +69,7 @@ Partial Module AJOUTZ
                 '                         |           |                                 |
                 titvar1 = Left(resoaptab(index, j), posit - 1)
                 anew = Right(resoaptab(index, j), Len(resoaptab(index, j)) - posit)
-                limi = limi + 1
+                limi = index
             Else
                 titvar1 = "n/a"
                 anew = "n/a"
@@ -136,6 +136,7 @@ Partial Module AJOUTZ
             aq = intermed
         End If
 660:
+        varquit2 = ""
 
         If am >= 0 Then
 
