@@ -62,7 +62,7 @@ jumpg:
 02493:         If PRINCIPZ.fiche3.opdati = 3 Then
 jumpz:            MESSAGIZ.udrzload() : Texte1 = MESSAGIZ.concatext(1, MESSAGIZ.mess(31, 1)) : antwort = "o" : guessme(1) : evalutext()
 02495:            If testkit(1) Then Exit Sub
-02496:            If intermed = "annul" Then GoTo jumpe
+02496:            If intermed = "annul" Then varquit2 = "O" : rmess = showmess(0, MESSAGIZ.mess(29, 0), 64, MESSAGIZ.mess(99, 0)) : varcont = "O" : Exit Sub
 02497:            If chekinteger(intermed) <> "ok" Then If showmess(1, MESSAGIZ.mess(337, 0), 36, MESSAGIZ.mess(98, 0)) = 7 Then repet += 1 : Exit Sub Else GoTo jumpz
 02498:            an(f, limi1, inum) = intermed
 02499:            mois(f, limi1, inum) = 6
