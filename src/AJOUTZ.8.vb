@@ -7,8 +7,8 @@ Partial Module AJOUTZ
 	Dim ai As Short
 	Dim ah As Short
 	Public Sub progajout3(ByRef clstr As String, ByRef ajfrm As String)
-        ReDim ficabs(10)
-		ReDim ficord(10)
+        If Not (intermed = "annul" And clstr = "disp") Then ReDim ficabs(10)
+		If Not (intermed = "annul" And clstr = "disp") Then ReDim ficord(10)
         dpj = 11
 		Dim f1 As Short
         Dim rep As Short
@@ -47,9 +47,9 @@ Partial Module AJOUTZ
                         repet = repet + 1 : Call sortie() : Exit Sub
                     End If
                 Else
-                    ' The count is accepted only when it is a whole number, meaning the Short and
-                    ' Single conversions agree.
-                    If CShort(intermed) = CSng(intermed) Then Exit Do
+                    ' The count is accepted only when it is a positive whole number, meaning the
+                    ' Short and Single conversions agree and the value is above zero.
+                    If CShort(intermed) = CSng(intermed) And CShort(intermed) > 0 Then Exit Do
                     rep = showmess((0), mess(30, 0), 16, mess(98, 0))
                 End If
             Loop
@@ -217,6 +217,11 @@ NEXTpa44:
                             wi = "O"
                         Else
                             numpo = numpo + 1
+                            If (numpo > 10 * ai) Then
+                                ReDim Preserve ficabs(10 * (ai + 1))
+                                ReDim Preserve ficord(10 * (ai + 1))
+                                ai = ai + 1
+                            End If
                             ficabs(numpo) = newabs
                             ficord(numpo) = newordo
                         End If
