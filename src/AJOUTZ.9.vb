@@ -244,7 +244,6 @@ insertion1:     '***************
         ef_update(2, -1)
         '
 cc:
-        exa = "" ' ajouté le 01/09/2011 pour ne faire le test qu'une seule fois.
 
         If ajfrm = "" Then
             udrzload()
@@ -255,6 +254,7 @@ cc:
             Else
                 Texte1 = concatext(1, mess(680, 1) & Space(1) & CStr(aj)) 'nbre of subsequent points to be created for the curve
             End If
+            exa = "" ' ajouté le 01/09/2011 pour ne faire le test qu'une seule fois.
 
             Texte1 = concatext(1, q & mess(63, 1))
             multilin = "o"
@@ -325,7 +325,7 @@ cc:
 
         If ajfrm = "frmsoap" Or ajfrm = "crtime" Then
             foreg = drs_forecolor(11, 0)
-            drz_forecolor(cpsy, numx, 8388613)
+            drz_forecolor(11, 0, 8388613)
             drz_print(11, 0, mess(1234, 0) & fichiers, 0, 0)
             drz_forecolor(11, 0, foreg)
             drz_print(11, 0, b, 0, 0)
