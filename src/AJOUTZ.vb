@@ -69,7 +69,7 @@ Partial Module AJOUTZ
 				drz_print(11, 0, " ce sont les points numéro" & vbTab & nombrer(deb) & vbTab & "à" & vbTab & nombrer(fin) & vbTab & "de cette courbe", 0, 0)
 				drz_print(11, 0, "le nombre de points de la courbe  " & vbTab & f & vbTab & "sera diminué de  " & vbTab & nombre3(f), 0, 0)
 			End If
-			If nombre2 > 0 Then deb = deb + fin
+			If nombre2 > 0 Then deb = fin + 1
 			' Stop once every selected point is assigned; nopcum of later curves is then not
 			' recomputed in this call.
 			If nombre2 >= nombre Then Exit For
