@@ -162,7 +162,10 @@ Partial Module CENTERZ
 							ifprgri(limita, i, j, f)
 						End If
 						' Cancelling here leaves y1, y2 and ey partly updated.
-						If testkit(1) = True Then Exit Sub
+						If testkit(1) = True Then
+							If echelle = "semilog" Then echelle = ""
+							Exit Sub
+						End If
 						If i > 32766 Then
 							limi1 = modnlg(limi1, i, ijl)
 						Else
@@ -327,6 +330,7 @@ Partial Module CENTERZ
 						echelle = d
 					Case 9
 						varquit = "O"
+						If echelle = "semilog" Then echelle = ""
 						Exit Sub
 				End Select
 				shosel4 = "o"
