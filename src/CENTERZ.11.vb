@@ -40,7 +40,7 @@ Partial Module CENTERZ
         signy2 = 0
         quel = testvu(0)
         pnbycb((quel))
-        For f = m To n
+        For f = 1 To nbc
             If quel = 1 Then
                 ponder(f) = 1
             Else
