@@ -59,16 +59,17 @@ Partial Module CENTERZ
         Next
         ' Stored values are logs while semilog is active, so they are turned back into plain
         ' values before the extremes are searched. A point marked -1 comes back negative and its
-        ' mark is cleared. Zeros are skipped both here and at 215, so a zero stays zero.
+        ' mark is cleared. Unmarked zeros are skipped both here and at 215, so a zero stays zero.
         If echelle = "semilog" Then '*** côté
             signy1 = 0 : signy2 = 0
             For f = cb1 To cb2
                 limi1 = 1
                 For ki = 1 To fil(f) - varlim
                     If ki > 32766 Then limi1 = modnlg(limi1, ki, ijl) Else ijl = ki
-                    If coord(f, limi1, ijl, 2) <> 0 Then
+                    If coord(f, limi1, ijl, 2) <> 0 Or sign(f, limi1, ijl) <> 0 Then
                         If sign(f, limi1, ijl) <> -1 Then
                             coord(f, limi1, ijl, 2) = Math.Exp(coord(f, limi1, ijl, 2))
+                            sign(f, limi1, ijl) = 0
                         Else
                             coord(f, limi1, ijl, 2) = -Math.Exp(coord(f, limi1, ijl, 2))
                             sign(f, limi1, ijl) = 0
@@ -237,6 +238,7 @@ suid:
                     ' the form undone at 62.
                     If coord(i, limi1, ijl, 2) > 0 Then
                         coord(i, limi1, ijl, 2) = Math.Log(coord(i, limi1, ijl, 2))
+                        If coord(i, limi1, ijl, 2) = 0 Then sign(i, limi1, ijl) = 1
                     Else
                         coord(i, limi1, ijl, 2) = Math.Log(Math.Abs(coord(i, limi1, ijl, 2)))
                         sign(i, limi1, ijl) = -1
