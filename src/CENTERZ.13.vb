@@ -361,31 +361,31 @@ lab2:
                             formax = VB6.Format(value, "#\.##")
                         End If
                     Case 3
-                        If Len(VB6.Format(value, "#\.##")) > 4 Then
+                        If Len(VB6.Format(value, "#.##")) > 4 Then
                             formax = expo
                         Else
                             formax = VB6.Format(value, "#.##")
                         End If
                     Case 4
-                        If Len(VB6.Format(value, "##\.##")) > 5 Then
+                        If Len(VB6.Format(value, "##.##")) > 5 Then
                             formax = expo
                         Else
                             formax = VB6.Format(value, "##.##")
                         End If
                     Case 5
-                        If Len(VB6.Format(value, "###\.##")) > 6 Then
+                        If Len(VB6.Format(value, "###.##")) > 6 Then
                             formax = expo
                         Else
                             formax = VB6.Format(value, "###.##")
                         End If
                     Case 6
-                        If Len(VB6.Format(value, "####\.##")) > 7 Then
+                        If Len(VB6.Format(value, "####.##")) > 7 Then
                             formax = expo
                         Else
                             formax = VB6.Format(value, "####.##")
                         End If
                     Case 7, 8
-                        If Len(VB6.Format(value, "#####\.##")) > 8 Then
+                        If Len(VB6.Format(value, "#####.##")) > 8 Then
                             formax = expo
                         Else
                             formax = VB6.Format(value, "#####.##")
@@ -452,7 +452,7 @@ lab2:
             ' twice, each time from point ijl - 1 and with the same alfa.
             If Math.Abs(sy(f, limi1, ijl)) > resov Then
                 compospherey = resov - sy(f, limi1, ijl - 1) ''en Y
-                If Math.Abs(alfa - PI / 2) > lmbtolr And Math.Abs(alfa - 3 * PI / 2) > lmbtolr Then
+                If Math.Abs(alfa - PI / 2) > lmbtolr And Math.Abs(alfa - 3 * PI / 2) > lmbtolr And Math.Abs(Math.Sin(alfa)) > lmbtolr Then
 
                     trix = compospherey / Math.Sin(alfa)
                 Else
