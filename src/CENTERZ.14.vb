@@ -205,7 +205,7 @@ Partial Module CENTERZ
                                 socoord(crb, limi1, ijl, idc) = socoord(crb, limi1, ijl, idc) + coord(cra2, cra, idi, idc) * waz
                                 ' Slot 3 ends up holding the stacked value of the last earlier
                                 ' curve that matched.
-                                socoord(crb, limi1, ijl, 3) = socoord(cra2, limi1, idi, idc)
+                                socoord(crb, limi1, ijl, 3) = socoord(cra2, cra, idi, idc)
                                 Exit For
                             End If
                         Next idcr
@@ -219,6 +219,7 @@ Partial Module CENTERZ
         mmax = socoord(1, 1, 1, idc)
         limi1 = 1
         For crb = 1 To nbc
+            limi1 = 1
             For pnt = 1 To maxxpt
                 If pnt > 32766 Then
                     limi1 = modnlg(limi1, pnt, ijl)
