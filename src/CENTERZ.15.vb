@@ -124,9 +124,9 @@ Partial Module CENTERZ
                     hbarrehp(2, pasect, sy(f, limi1, ijl), ph2, couleur2)
                 Else
                     If (sy(f, limi1, ijl) - sy(1, limi1, ijl)) <= (0.1 * sy(1, limi1, ijl)) Then
-                        hbarreh(2, pasect, sy(1, limi1, ijl), sx2(f - 1, limi1, ijl), couleur2)
+                        hbarrehp(2, pasect, sy(1, limi1, ijl), sx2(f - 1, limi1, ijl), couleur2)
                     Else
-                        hbarreh(2, pasect, sy(f, limi1, ijl), sx2(f - 1, limi1, ijl), couleur2)
+                        hbarrehp(2, pasect, sy(f, limi1, ijl), sx2(f - 1, limi1, ijl), couleur2)
                     End If
                 End If
             End If
