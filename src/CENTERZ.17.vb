@@ -155,7 +155,7 @@ Partial Module CENTERZ
                 Else
                     zh2 = Math.Abs(Math.Exp(y1) - zh1)
                 End If
-                Call drz_print(191, snst, "y1,2=" & VB6.Format(zh2, "0.00e+000") & "," & VB6.Format(Math.Abs(Math.Exp(y2) - zh1), "0.00e+000") & ",eps=" & VB6.Format(zh1, "00.0+000") & Space(1), 1, 0)
+                Call drz_print(191, snst, "y1,2=" & VB6.Format(zh2, "0.00e+000") & "," & VB6.Format(Math.Abs(Math.Exp(y2) - zh1), "0.00e+000") & ",eps=" & VB6.Format(zh1, "0.00e+000") & Space(1), 1, 0)
                 cursox = drs_currentx(191, snst)
             End If
 114530:     Call drz_currenty(191, snst, curposy, 0, 0)
@@ -185,7 +185,7 @@ Partial Module CENTERZ
                 Else
                     zh1 = Math.Exp(Math.Abs(epslon(snst)))
                 End If
-                Call drz_print(191, snst, "eps=" & VB6.Format(zh1, "00.0+000") & Space(1), 1, 0)
+                Call drz_print(191, snst, "eps=" & VB6.Format(zh1, "0.00e+000") & Space(1), 1, 0)
                 cursox = drs_currentx(191, snst)
             End If
 114610:     Call drz_currenty(191, snst, curposy, 0, 0)
@@ -313,6 +313,9 @@ Partial Module CENTERZ
                                 'XXXXXXXXXXX*****on affiche la date*****************XXXXXXXXXXXXXXXX
 115670:                         Call drz_currenty(191, snst, curposy, 0, 0)
                                 Call curposx(3, place, colcur)
+                                Call drz_print(191, snst, "Lx=" & Space(1), 1, 0)
+                                Call drz_print(191, snst, cformat(a1, "##\ ") & cformat(a2, "&&&\.") & Space(1), 1, 0)
+                                cursox = drs_currentx(191, snst)
 115680:
                             End If
                         End If
