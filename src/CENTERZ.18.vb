@@ -111,6 +111,9 @@ Partial Module CENTERZ
                     cmp5c = epsilon
                     prz_print(cmp5c, 1)
                 Else
+                    ' As on screen: eps is shown as Exp(|epsilon|), or 0 for a zero epsilon.
+                    If epsilon <> 0 Then cmperr = Math.Exp(Math.Abs(epsilon))
+                    cmpd = Math.Abs(Math.Exp(CDbl(y1)) - cmperr)
                     cmp5c = "y1,2="
                     prz_print(cmp5c, 1)
                     cmp5c = VB6.Format(cmpd, "0.00e+000")
@@ -123,7 +126,7 @@ Partial Module CENTERZ
                     prz_print(cmp5c, 1)
                     cmp5c = "eps="
                     prz_print(cmp5c, 1)
-                    cmp5c = VB6.Format(cmperr, "00.0+000")
+                    cmp5c = VB6.Format(cmperr, "0.00e+000")
                     prz_print(cmp5c, 1)
                 End If
                 lastlinpcy((cmp2))
