@@ -17,9 +17,9 @@ Partial Module CENTERZ
 116990:
         g = 25 - lbl
         Dim v(25) As String
-        ' ReDim without Preserve empties both arrays on every call. Indices used run from 1 to lbl
+        ' ReDim Preserve keeps the entries made by an earlier call. Indices used run from 1 to lbl
         ' and from 1 to g, and slot 0 is never used.
-        ReDim ligne(lbl), colon(g)
+        ReDim Preserve ligne(lbl), colon(g)
         Dim insertion As Boolean : insertion = False
 
 117005:
