@@ -60,8 +60,9 @@ Partial Module CENTERZ
             Case 2
                 xx = x1 - rayon
                 zz = y1 - rayon
-                x2 = x1 + 2 * rayon
-                y2 = y1 + 2 * rayon
+                ' With dp 1 the end point is an offset from the start, so it is 2 * rayon.
+                x2 = x1 + rayon * (1 + dp)
+                y2 = y1 + rayon * (1 + dp)
                 printz.prz_line(xx, zz, x2, y2, dp, dp, PRINCIPZ.couleur2, "B", "marquesp")
             Case 3
                 printz.prz_circle(x1, y1, rayon, PRINCIPZ.couleur2, 0, 6.283, 1, 2 + dp)
