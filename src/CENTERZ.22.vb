@@ -81,6 +81,8 @@ Partial Module CENTERZ
         ' fiche6; pocom is the size of the 25-segment block, 25 * 82 = 2050 or 25 * 212 = 5300.
         If vadt = "X" Then
             pocom = 5300
+            si4s = 212
+            xcom = "1"
         Else
             xcom = extxco(ascp(vadt), 1)
             If xcom <> "1" Then
@@ -156,6 +158,7 @@ Partial Module CENTERZ
             If showmess(1, mess(863, 0), 36, mess(58, 0)) = 7 Then
                 repet = repet + 1
                 varquit = "O"
+                pclose(1)
                 Exit Sub
             End If
         End If
@@ -261,7 +264,7 @@ Partial Module CENTERZ
             ' read as a Single at the start of its 8-byte slot.
             pfc2 = 13 + (nopoints * 8)
             If LOF(1) <> pfc2 Then
-                If showmess(1, mess(877, 0) & LOF(1) - pfc2 & Space(1) & mess(755, 0) & fichiers, 36, mess(37, 0)) = 7 Then filopsuc = "n" : Exit Sub
+                If showmess(1, mess(877, 0) & LOF(1) - pfc2 & Space(1) & mess(755, 0) & fichiers, 36, mess(37, 0)) = 7 Then pclose(0) : filopsuc = "n" : Exit Sub
             End If
             pointeur = 14
             For debug = 1 To nopoints
@@ -278,6 +281,7 @@ Partial Module CENTERZ
             GoTo 80000
         Else
             retour = showmess(0, mess(36, 0), 16, mess(37, 0))
+            pclose(0)
             filopsuc = "n"
             Exit Sub
         End If
@@ -303,7 +307,7 @@ Partial Module CENTERZ
         ' + 8 * 11 = 102.
         pdep = 14 + ((fic + pnk + (fic * pnk)) * 8)
         If LOF(1) <> pdep Then
-            If showmess(1, mess(877, 0) & LOF(1) - pdep & Space(1) & mess(755, 0) & fichiers, 36, mess(37, 0)) = 7 Then filopsuc = "n" : Exit Sub
+            If showmess(1, mess(877, 0) & LOF(1) - pdep & Space(1) & mess(755, 0) & fichiers, 36, mess(37, 0)) = 7 Then pclose(0) : filopsuc = "n" : Exit Sub
         End If
         For i2 = 1 To fic
             FileGet(1, fiche11, laenr2)
@@ -382,6 +386,7 @@ Partial Module CENTERZ
                 ChDrive("c:")
                 On Error Resume Next
                 MkDir("c:\mimenex")
+                On Error GoTo 100001
                 prefix = "c:\mimenex\"
                 If usrs <= 0 Then usrs = chkusrs()
                 GoTo 315
