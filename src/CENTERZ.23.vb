@@ -320,13 +320,13 @@ quitter:
 
         If perfprofile > 0 Then
 
-            cart = perfprofile * 1000 : a = x2 - x1
+            cart = perfprofile * 1000 : a = x0 - bu
 
             ' The skip test runs only once both bu and bv are nonzero, so the first point, or one
             ' after a point with either coordinate at zero, is always drawn.
             If bu <> 0 And bv <> 0 Then
                 If Abs(a) < cart Then a = 0
-                a1 = y1 - y2 '     y2 - y1
+                a1 = bv - y0 '     y2 - y1
                 If Abs(a1) < cart Then a1 = 0
                 If a = 0 And a1 = 0 Then perfprod += 1 : Exit Sub
                 perfnoprod += 1
@@ -357,11 +357,11 @@ quitter:
 
         If perfprofile > 0 Then
 
-            cart = perfprofile * 1000 : a = x2 - x1
+            cart = perfprofile * 1000 : a = x0 - bw
 
             If bw <> 0 And bx <> 0 Then
                 If Abs(a) < cart Then a = 0
-                a1 = y1 - y2 '' y2 - y1
+                a1 = bx - y0 '' y2 - y1
                 If Abs(a1) < cart Then a1 = 0
                 If a = 0 And a1 = 0 Then perfprod += 1 : Exit Sub
                 perfnoprod += 1
