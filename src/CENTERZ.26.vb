@@ -535,7 +535,9 @@ L6:
 			Call prz_print(Space(2), 1)
 			Call prz_print(CStr(Today), 1)
 			If tpfm = 0 Then
+				Call prz_print(Space(2), 1)
 				Call prz_print(CStr(Hour(Now)), 1)
+				Call prz_print(":", 1)
 				Call prz_print(CStr(Minute(Now)), 0)
 			Else
 				Call prz_print(Space(2), 1)
