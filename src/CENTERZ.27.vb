@@ -271,7 +271,7 @@ Partial Module CENTERZ
                     ' graduation value closest to zero in migry, which is passed to expolog for
                     ' every label.
                     gry = (hliu - secn) * (16 * cores) / eyy(snst) + liu2
-                    migry = Math.Abs(gry)
+                    migry = gry
 31200:
                     For secn = sgrad1 To hliu Step sgrad1
 31202:
@@ -283,7 +283,7 @@ Partial Module CENTERZ
                                 migry = -Math.Abs(gry)
                             End If
 31208:
-                            If gry > 0 Then
+                            If gry >= 0 Then
                                 migry = Math.Abs(gry)
                             End If
 31210:
