@@ -315,6 +315,7 @@ Partial Module CENTERZ
                 Else
 33218:
                     m = 0
+                    g = hliu
 33220:
                 End If
 
