@@ -234,6 +234,7 @@ Partial Module CENTERZ
                     coord(f, limi1, ijl, 2) = CSng(Math.Log(coord(f, limi1, ijl, 2)))
                 Else
                     '** phase preparatoire PVXALXALD
+                    logCoord = 0
                     If epsilon = 0 Then
                         sy(f, limi1, ijl) = pve + 0
                         If llcimp > 0 Then sy2(f, limi1, ijl) = pve + 0
