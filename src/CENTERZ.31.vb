@@ -283,7 +283,7 @@ Partial Module CENTERZ
 45214:
                     End If
 45218:
-                    If (PRINCIPZ.y1 < 0 Or PRINCIPZ.signy1 = -1) And (PRINCIPZ.y2 > 0 And Not PRINCIPZ.signy2 = 1) Then
+                    If (PRINCIPZ.y1 < 0 Or PRINCIPZ.signy1 = -1) And (PRINCIPZ.y2 > 0 And Not PRINCIPZ.signy2 = -1) Then
 45220:
                         z1 = PRINCIPZ.y1
 45222:
