@@ -30,6 +30,8 @@ Partial Module CENTERZ
         Dim z As Short
         Dim aa As Short
         Dim ac As Integer
+        Dim ph1s As Double
+        Dim ph2s As Double
 
         'center_more_2.bas
         ' chiamata da program1c,program8c,program9c,program14c
@@ -200,9 +202,12 @@ Partial Module CENTERZ
                 ' sizes, ratios and offsets (-12 and -24), so they differ.
                 ph1 = lecr - 5 - (sigf(sigy) + 2) * 8 * screenv2 / rscr + cblanc * 8 * screenv2 / rscr - 12
                 ph2 = lecr - 5 - (sigf(sigy) + imod) * 8 * printerv2 / rptr + cblanc * 8 * printerv2 / rptr - 24
+                ph1s = ph1
+                ph2s = ph2
                 Do
 46014:
-                    ' The loop ends only once the fractional part of ph1 * co exceeds 0.5. For
+                    ' The loop ends once the fractional part of ph1 * co exceeds 0.5, or keeps the
+                    ' starting ph1 when the steps return to the starting fraction. For
                     ' example, with co = 0.3 and ph1 = 10, it steps through 3.0 and 3.3 and stops
                     ' at 12, where the product is 3.6.
                     If -(Int(ph1 * co) - ph1 * co) > 0.5 Then
@@ -211,6 +216,10 @@ Partial Module CENTERZ
                     End If
 46017:
                     ph1 = ph1 + 1
+                    If Math.Abs((Int(ph1 * co) - ph1 * co) - (Int(ph1s * co) - ph1s * co)) < 0.001 Then
+                        ph1 = ph1s
+                        Exit Do
+                    End If
 46018:
                 Loop
                 Do
@@ -222,6 +231,10 @@ Partial Module CENTERZ
                         Exit Do
                     End If
                     ph2 = ph2 + 1
+                    If Math.Abs((Int(ph2 * co) - ph2 * co) - (Int(ph2s * co) - ph2s * co)) < 0.001 Then
+                        ph2 = ph2s
+                        Exit Do
+                    End If
                 Loop
             Else
                 ph1 = 0
