@@ -199,7 +199,7 @@ Partial Module CENTERZ
             End If
             If sigx < 90 Then
                 If sigx = 80 Then
-                    txim = VB6.Format(hg, "######0.0") : prz_print(txim, 0) : Exit Sub
+                    txim = VB6.Format(hg, "######0") : prz_print(txim, 0) : Exit Sub
 
                 End If
             End If
