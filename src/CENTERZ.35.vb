@@ -223,6 +223,7 @@ jumpin3:
 57230:                  Else
 57232:                  End If
 57234:              Next n
+                    h = hliu
 57236:          Else
 57238:              firsty = 0
                     migry = 0
