@@ -132,6 +132,7 @@ Partial Module CENTERZ
                 End If
             End If
         Else
+            tata = System.Math.Abs(gry)
             xxx = VB6.Format(tata, "0.00e+000")
             GoTo fin
         End If
