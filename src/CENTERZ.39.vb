@@ -80,7 +80,7 @@ Partial Module CENTERZ
 50090: If testkit(3) Then Exit Sub
 50100: If fichiers = "" Then
 50110: If showmess(1, MESSAGIZ.mess(18, 0) & Space(1) & MESSAGIZ.mess(196, 0), 36, MESSAGIZ.mess(11, 0)) = 6 Then
-50120: GoTo 50090
+50120: GoTo 50080
 50130:
 					Else
 50140: repet = repet + 1
