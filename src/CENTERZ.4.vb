@@ -41,7 +41,7 @@ Partial Module CENTERZ
 			sy(f, 1, ijl) = (pc16(snst, 2) - coord(f, 1, ijl, 2) * ponder(f) * eyy(snst) * Sin(angle(ijl)))
 			
 			If imprimif(imp) > 0 Then
-				sx2(f, 1, ijl) = (coord(f, 1, ijl, 2) * eyp * Cos(angle(ijl)))
+				sx2(f, 1, ijl) = (coord(f, 1, ijl, 2) * ponder(f) * eyp * Cos(angle(ijl)))
 				sy2(f, 1, ijl) = (-coord(f, 1, ijl, 2) * ponder(f) * eyp * Sin(angle(ijl)))
 			End If
 			
