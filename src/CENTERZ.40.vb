@@ -279,6 +279,7 @@ listerr:
                         Else
                             qquoi = "n"
                             erreur = showmess(0, mess(227, 0), 64, mess(11, 0))
+                            Exit For
                         End If
                     Else
                         qquoi = "n/a"
@@ -287,6 +288,7 @@ listerr:
 
                 Select Case qquoi
                     Case "n"
+                        pclose(5)
                         Exit Sub
                     Case "o"
                         'New
