@@ -98,7 +98,7 @@ Partial Module CENTERZ
                     If PRINCIPZ.t3d <> "O" Then
                         prz_line(1, PRINCIPZ.pve, PRINCIPZ.lecr, PRINCIPZ.pve, 0, 0, -1, "", "prefix1-axe Ox")
                     Else
-                        line3pe(1, PRINCIPZ.margey, PRINCIPZ.lecr, PRINCIPZ.margey, 0.785375, 10, QBColor(0), prit)
+                        line3pe(1, PRINCIPZ.margey, PRINCIPZ.lecr2, PRINCIPZ.margey, 0.785375, 10, QBColor(0), prit)
                         line3pe(1, PRINCIPZ.pve, PRINCIPZ.lecr2, PRINCIPZ.pve, 0.785375, 10, QBColor(0), prit)
 
                     End If
@@ -147,7 +147,7 @@ Partial Module CENTERZ
                     Else
 
                         If PRINCIPZ.barpic <> "o" And PRINCIPZ.dpixtab <> "O" Then
-                            drz_line(CShort(191), snst, 1, PRINCIPZ.pve + Int(0), PRINCIPZ.resohs, -PRINCIPZ.pve, 0, 1, 12632256, "BF")
+                            drz_line(CShort(191), snst, 0, PRINCIPZ.pve + Int(0), PRINCIPZ.resohs, -PRINCIPZ.pve, 0, 1, 12632256, "BF")
                             drz_line(CShort(191), snst, 0, PRINCIPZ.hecr + PRINCIPZ.margey, PRINCIPZ.resohs, PRINCIPZ.resovs _
                                      - (PRINCIPZ.hecr + PRINCIPZ.margey), 0, 1, 12632256, "BF")
                         End If
