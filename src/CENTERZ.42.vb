@@ -418,7 +418,7 @@ Partial Module CENTERZ
 					ri2 = ph2
 				Case "prog2b"
 					ha2 = CShort(pve)
-					ba2 = CShort(hecr)
+					ba2 = CShort(hecr) - ha2
 					le2 = 0
 					ri2 = ph2
 				Case "prog2c"
