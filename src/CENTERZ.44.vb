@@ -60,7 +60,7 @@ Partial Module CENTERZ
 
                     haut1(snst) = margey 'Decalage en y du cadre dans margey la variable est gardee systematiquement
                     bas1(snst) = hecr
-                    left1(snst) = cblanc * 8 * screenv2 / 12
+                    left1(snst) = cblanc * 8 * screenv2 / rscr
                     right1(snst) = CShort(phii(snst)) - left1(snst) 'xmin de la source origine decalee a gauche
 
                 Case "prog3a"
@@ -418,14 +418,14 @@ erexc:
         Select Case CShort(Err.Number)
 
 
-            ' For these access and device errors execution resumes after the failing statement, so
-            ' the copy can go on without the step that failed.
-            Case 75, 76 'path file access error device unavailable
+            ' For these access and device errors the cut is abandoned through ext, so the temporary
+            ' copy is kept.
+            Case 75, 76, 57, 61, 68, 70, 71 'path file access error device unavailable
 
                 a1 = showmess(0, mess(1314, 0), 16, mess(98, 0))
-                Resume Next
+                Resume ext
 
-            Case 53, 57, 61, 67, 68, 70, 71
+            Case 53, 67
 
                 a1 = showmess(0, mess(1314, 0), 16, mess(98, 0))
                 Resume Next
