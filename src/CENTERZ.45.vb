@@ -61,7 +61,7 @@ Partial Module CENTERZ
         Dim rept As Short
         If nf0 = 0 Then : l = 1 : Else : l = nf0 : End If
         '20010:
-        If pos > 0 Then : Seek(1, pos) : End If
+        If pos > 0 Then : Seek(l, pos) : End If
         '20020:
         FilePut(l, blanc(3))
         Dim iol As Integer
@@ -136,6 +136,8 @@ Partial Module CENTERZ
         Dim f As Short
         Dim pos As Integer
         Dim ony, onyp As Integer
+        Dim numpnd0, nopi20, numrec20 As Integer
+        numpnd0 = numpnd : nopi20 = nopi2 : numrec20 = numrec2
 199:
         Select Case fi
             Case 1
@@ -181,6 +183,7 @@ Partial Module CENTERZ
             ' Error 9 means the arrays are too small. They are resized to nbc and the read
             ' restarts.
             Case 9 : ReDim npndc(nbc), npnd(nbc)
+                numpnd = numpnd0 : nopi2 = nopi20 : numrec2 = numrec20
                 Resume 199
         End Select
         ' A return of 6 (Yes) continues. Any other answer quits.
