@@ -210,6 +210,7 @@ Public Sub grax1(ByRef snst As Short, ByVal lop As Single, ByVal pr As String, B
             ' Day index for the date label, offset by 1 on screen.
             datint = CInt(i / 1 / exx(snst) - delta)
             datint = datint + 1
+            a = CShort(pr = "1a" And colon1 < 60)
             ' The StringBuilder is shared, so it is cleared before each month name.
             s.Remove(0, s.Length)
             s.Append(calcul.moslit(calcul.month2(datint), langue))
