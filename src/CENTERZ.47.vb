@@ -122,9 +122,10 @@ careful:
                                 Case "2a"
                                     prz_line(dprintg, xgrx2p, dprintg, margey, 0, 0, QBColor(8), "", "grax2")
                                 Case "2b"
-                                    prz_line(dprintg, xgrx2p, dprintg, hecr + k, 0, 0, QBColor(8), "", "grax2")
+                                    prz_line(dprintg, xgrx2p, dprintg, hecr + margey2, 0, 0, QBColor(8), "", "grax2")
                                 Case "2c"
-                                    line3pe(dprintg, xgrx2p, dprintg, hecr + k, 0.785375F, 10, QBColor(8), prit)
+                                    prz_line(dprintg, xgrx2p, dprintg, margey, 0, 0, QBColor(8), "", "grax2")
+                                    prz_line(dprintg, xgrx2p, dprintg, hecr + margey, 0, 0, QBColor(8), "", "grax2")
                             End Select
                             prz_drawwidth(tunax)
                             prz_drawstyle(0)
@@ -205,7 +206,7 @@ jumpg:
                     End If
                 End If
 
-                If imprimif(y2) > 0 And ph2 * co - dev / 8 > cblanc * printerv2 / rptr Then
+                If imprimif(y2) > 0 And ph2 * co - dev > cblanc * printerv2 / rptr Then
                     loprx(dev, adj0yp, lop)
                     prog2pritx(sigx, y, prit)
                 End If
