@@ -444,6 +444,7 @@ Partial Module CENTERZ
             prnY = prs_currenty(pzcase)
             prz_drawwidth(1)
             prz_line(prnX, prnY, prnX, prnY - 8, 0, 0, -1, "", "grax3")
+            prz_drawwidth(CShort(tunax))
         End If
     End Sub
 
