@@ -89,7 +89,7 @@ Partial Module CENTERZ
             resoh_w = (Abs(x1) - delta) / reso_x
         End If
         If (x1 < 0 And x2 > 0) Then
-            resoh_w = x2 + (x1 / reso_x)
+            resoh_w = (x2 - x1) / reso_x
         End If
         'C
         If (y2 <= 0) Then
@@ -541,6 +541,7 @@ Partial Module CENTERZ
                     ' Clearing fichier0 keeps sweepall from deleting the shared counter file when
                     ' the user declines.
                     fichier0 = ""
+                    pclose(fich)
                     Exit Function
                 End If
                 'C
@@ -565,6 +566,8 @@ Partial Module CENTERZ
         If (j > 0) Then Resume L1
         '
 L1:
+        On Error Resume Next
+        pclose(fich)
         Return -j
     End Function
 
