@@ -48,7 +48,7 @@ Partial Module CENTERZ
             ' Both values are OLE Automation dates, so their difference is a count of days, the
             ' form the h:mm:ss format reads.
             duration = sfa - debu
-            If duration > 30 Then msgbox = showmess(0, mess(1063, 0) & VB6.Format(duration, "h:mm:ss"), 64, "information")
+            If duration * 86400 > 30 Then msgbox = showmess(0, mess(1063, 0) & VB6.Format(duration, "h:mm:ss"), 64, "information")
             appel = f
             Exit Sub
         End If
@@ -57,7 +57,7 @@ Partial Module CENTERZ
 113530: If dpixtab <> "O" Then gtitre(snst, unst, disp, prit)
         ' Preserve keeps the totals of other windows while growing the array to reach snst. This
         ' window's total restarts at 0.
-        ReDim Preserve cmylen(snst)
+        If cmylen Is Nothing OrElse UBound(cmylen) < snst Then ReDim Preserve cmylen(snst)
         preservadimcolem(snst)
         cmylen(snst) = 0
 113570: For f = 1 To nbc
@@ -198,6 +198,7 @@ Partial Module CENTERZ
                     printz.prz_forecolor(couleur)
                 End If
                 '******************
+                limi1 = 1
                 For ipt = 1 To (fil(f) - varlim)
                     ' Points past 32766 are addressed as a block limi1 and an offset ijl inside
                     ' it, both worked out by modnlg. Up to 32766 the block stays as it is and the
