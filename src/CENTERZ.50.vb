@@ -89,7 +89,7 @@ l8:
                     Else
                         ' Changing the loop counter snaps later offsets to multiples of sht. For
                         ' example, with sht = 5 the values are 1, 6→5, 10, 15.
-                        If i = sht + 1 Then i -= 1
+                        If i = sht + 1 And sht > 1 Then i -= 1
                         drz_line(191, inst, grdl, sy(f, limi1, ijl), grdl + drc * i, sy(f, limi1, ijl) - drc2 * i, 0, 0, colr, "")
                         ' The x term is always zero, so this goes straight back along the bar by
                         ' grds minus the far end.
@@ -197,7 +197,7 @@ l8:
                     Else
                         ' This snaps the offsets to multiples of sht, the same as in the screen
                         ' version.
-                        If i = sht + 1 Then i -= 1
+                        If i = sht + 1 And sht > 1 Then i -= 1
                         prz_line(grdl, sy2(f, limi1, ijl), grdl + drc * i, sy2(f, limi1, ijl) - drc2 * i, 0, 0, colr, "", "hbarrevp")
                         prz_line(0, 0, -((grdl) - grdl), -((sy2(f, limi1, ijl)) - grds), 1, 1, colr, "", "hbarrevp")
                         prz_line(0, 0, -drc * i, drc2 * i, 1, 1, colr, "", "hbarrevp")
@@ -297,7 +297,7 @@ l8:
                     If i = 1 Then
                         drz_line(191, inst, grdl, grds, sx(f, limi1, ijl), grds, 0, 0, colr, "")
                     Else
-                        If i = sht + 1 Then i -= 1
+                        If i = sht + 1 And sht > 1 Then i -= 1
                         drz_line(191, inst, sx(f, limi1, ijl), grds, sx(f, limi1, ijl) + drc2 * i, grds - drc * i, 0, 0, couleur, "")
                         drz_line(191, inst, 0, 0, -longl, 0, 1, 1, colr, "")
                         drz_line(191, inst, 0, 0, -drc2 * i, drc * i, 1, 1, colr, "")
@@ -316,7 +316,7 @@ l8:
                         grds + drc2 * -i2 - drc * dicval, 0, 0, colr, "")
                 Next
                 'trait de fond
-                drz_line(191, inst, grdl, grds, grdl, grds + drc2 * dicval, 0, 0, colr, "")
+                drz_line(191, inst, grdl, grds, grdl, grds - drc * dicval, 0, 0, colr, "")
                 drz_line(191, inst, grdl, grds - drc * dicval, sx(f, limi1, ijl) + drc2 * dicval,
                     grds - drc * dicval, 0, 0, colr, "")
         End Select
