@@ -70,7 +70,7 @@ Partial Module CENTERZ
                 For k = sht To CShort(grdh) Step sht
                     Call printz.prz_line(PRINCIPZ.sx2(PRINCIPZ.f, PRINCIPZ.limi1, PRINCIPZ.ijl) + sgn * -k, grds + sgd * -k, PRINCIPZ.sx2(PRINCIPZ.f, PRINCIPZ.limi1, PRINCIPZ.ijl) + sgn * -k + sgd * PRINCIPZ.dicval, grds + sgd * -k - sgn * PRINCIPZ.dicval, 0, 0, colr, "", "hbarrehp")
                 Next k
-                Call printz.prz_line(grdl, grds, grdl, grds + sgd * PRINCIPZ.dicval, 0, 0, colr, "", "hbarrehp")
+                Call printz.prz_line(grdl, grds, grdl, grds - sgn * PRINCIPZ.dicval, 0, 0, colr, "", "hbarrehp")
                 Call printz.prz_line(grdl, grds - sgn * PRINCIPZ.dicval, PRINCIPZ.sx2(PRINCIPZ.f, PRINCIPZ.limi1, PRINCIPZ.ijl) + sgd * PRINCIPZ.dicval, grds - sgn * PRINCIPZ.dicval, 0, 0, colr, "", "hbarrehp")
         End Select
     End Sub
