@@ -138,6 +138,8 @@ Partial Module CENTERZ
 			printdialog()
 			If PRINCIPZ.testkit(1) Then
 				PRINCIPZ.preview = ""
+				myPrintdoc.Dispose()
+				myPD.Dispose()
 				Exit Sub
 			End If
 			PRINCIPZ.printcol = "O"
@@ -146,7 +148,7 @@ Partial Module CENTERZ
 				cur = "O"
 			End If
 		End If
-		If PRINCIPZ.preview = "of" And PRINCIPZ.imprim = "O" Then Exit Sub
+		If PRINCIPZ.preview = "of" And PRINCIPZ.imprim = "O" Then myPrintdoc.Dispose() : myPD.Dispose() : Exit Sub
 		'>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>>
 		' Nouvelle gestion du printer
 		checktun()
@@ -159,6 +161,7 @@ Partial Module CENTERZ
 		myPD.ShowDialog(feuille0)
 		printinprogres = 0
 		myPrintdoc.Dispose()
+		myPD.Dispose()
 		If imprimif(0) = 2 Then 'for aper .dll definitely filling the output file 
 			PRINCIPZ.printcol = ""
 			' cur is "O" only when this call filled r, so r is cleared only in that case.
@@ -241,7 +244,7 @@ aperclo:
 			ReDim warray(nbc, snst)
 			ReDim warraym(nbc, snst)
 			For ix = 1 To i1
-				For iz = 1 To i2
+				For iz = 1 To Math.Min(i2, snst)
 					warray(ix, iz) = PRINCIPZ.mycols(ix, iz)
                     warraym(ix, iz) = PRINCIPZ.mylenames(ix, iz)
                 Next
