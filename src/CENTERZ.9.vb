@@ -156,8 +156,8 @@ Partial Module CENTERZ
         Dim fx3, fx4 As Single
 
         ' Both bounds start from the same point, so each one only narrows toward the true extreme.
-        x1 = coord(1, 1, 1, 1)
-        x2 = coord(1, 1, 1, 1)
+        x1 = coord(cb1, 1, 1, 1)
+        x2 = coord(cb1, 1, 1, 1)
         Dim ms As String = mess(919, 0)
         Dim col1 As String = ""
 
