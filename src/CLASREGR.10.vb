@@ -32,6 +32,8 @@ Partial Module CLASREGR
         Dim q As Integer
         Dim pj As Integer
 
+        On Error GoTo Erreur
+
         '***  Pour eviter que le RdTw soit modifie par redimensionnement de la forme Feuille1  ***
         PRINCIPZ.tailleFense()
 
@@ -115,6 +117,9 @@ Partial Module CLASREGR
                 Else
 
                 End If
+
+                y1i = pha + (xs1 - dcha) * PRINCIPZ.ex
+                y2i = pha + (xs2 - dcha) * PRINCIPZ.ex
 
                 If ymin >= 0 Then displayz.drz_line(11, 0, 1.0#, (PRINCIPZ.hecr - PRINCIPZ.resov / 5), PRINCIPZ.lecr, PRINCIPZ.hecr - PRINCIPZ.resov / 5, 0, 0, 0, "")
                 ' pve is always set here first; the next two steps overwrite it when ymax is not
@@ -235,6 +240,7 @@ Partial Module CLASREGR
 
         Exit Sub
 
+Erreur:
         Call PRINCIPZ.errorplus()
         If PRINCIPZ.showmess(1, ErrorToString() & PRINCIPZ.msgplus & Space(1) & ". " & MESSAGIZ.mess(698, 0), 20, MESSAGIZ.mess(98, 0)) = 6 Then
 4519:
