@@ -158,7 +158,7 @@ BABA:
         Call drz_currenty(11, 0, y, 0, 0)
         Call drz_forecolor(11, 0, QBColor(12)) 'trace du rose
         Call drz_print(11, 0, "-" & maxclasn, 0, 0)
-        x = x0 + tablex(ximax) * ex
+        x = x0 + (tablex(ximax) - dcha) * ex
         ' Positive ey offsets move down, so the value of class ximax is printed under the
         ' baseline.
         y = pve + 10 * ey
