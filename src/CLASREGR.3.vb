@@ -286,14 +286,14 @@ Partial Module CLASREGR
 6230: 
 				ma(c) = cst3 + coefdir3 * vv(c, 1) + tnb * sbis * (1 + 1 / nt2 + (vv(c, 1) - sva3 / nt2) ^ 2 / svac4) ^ 0.5
 6270: 
-				' A pair fits when y lies inside the prediction band, bounds included. Only a
-				' failing pair advances the line counter d.
+				' A pair fits when y lies inside the prediction band, bounds included. Every
+				' pair advances the line counter d.
+				d = d + 2
+				If d > 29 Then
+					d = 1
+					Call drz_cls(11, 0)
+				End If
 				If vv(c, 2) < mi(c) Or vv(c, 2) > ma(c) Then
-					d = d + 2
-					If d > 29 Then
-						d = 1
-						Call drz_cls(11, 0)
-					End If
 					If langue = "F" Then
 6280: 
 						Call drz_print((11), (0), "le couple " & Space(1) & CStr(vv(c, 1)) & Space(3) & CStr(vv(c, 2)) & "  à 5% d'erreur n'appartient pas à la série étudiée", 0, 0)
@@ -335,10 +335,10 @@ Partial Module CLASREGR
 errorhandler: 
 6350: 
 		Call errorplus()
-		n = showmess(1, ErrorToString & msgplus & ". " & mess(698, 0), 20, mess(98, 0))
+		i = showmess(1, ErrorToString & msgplus & ". " & mess(698, 0), 20, mess(98, 0))
 		
 		' One answer resumes after the failing statement. Any other answer quits through sortie.
-		If n = 6 Then
+		If i = 6 Then
 6360: 
 			Resume Next
 		End If
