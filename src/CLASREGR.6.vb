@@ -43,7 +43,7 @@ Partial Module CLASREGR
             newfprint(10, "*********************************")
             newfprint(10, "somme des moyennes des x des classes : " & .xclsum)
             newfprint(10, "somme des x centrés des classes : " & .xclesum)
-            newfprint(10, "somme des moyennes y des classes : " & i2 & " : " & .yclsum)
+            newfprint(10, "somme des moyennes y des classes : " & .yclsum)
             newfprint(10, "somme des y centrés des classes : " & .yclesum)
             newfprint(10, "somme des produits x, y centrés des classes : " & .xyclesum)
             newfprint(10, "somme des produits x, y des classes : " & .xyclsum)
