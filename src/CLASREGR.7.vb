@@ -71,6 +71,7 @@ Partial Module CLASREGR
             If nop2(f) > maxxpt Then maxxpt = nop2(f)
         Next f
 
+        maxpt = maxxpt
         Do While True
 1950:
             If maxpt > 32766 Then
@@ -126,8 +127,10 @@ Partial Module CLASREGR
                         ib_z = eg
                         xbz = limi1
                     End If
-                    coord(f, limi1, ijl, 1) = fiche.absc
-                    coord(f, limi1, ijl, 2) = fiche.ordo
+                    If eg > 32766 Then dme = modnlg(dme, eg, ib) Else ib = eg
+                    coord(f, dme, ib, 1) = fiche.absc
+                    coord(f, dme, ib, 2) = fiche.ordo
+                    eg = eg + 1
                 End If
             Next ki
         Next f
@@ -206,6 +209,7 @@ Partial Module CLASREGR
             If VB.IsNumeric(intermed) Then
                 ' A width wider than the whole X range is refused and the prompt is shown again.
                 If CSng(intermed) > System.Math.Abs(x2 - x1) Then GoTo 2074
+                If CSng(intermed) <= 0.5 Then GoTo 2074
                 Exit Do
             End If
         Loop
@@ -258,7 +262,9 @@ Partial Module CLASREGR
 3045:
         ' When debogview is above 1, only the classes are built and nothing is counted.
         If debogview > 1 Then Exit Sub
-        ReDim lignes(xi, fil(1))
+        x = 0
+        For f = 1 To nbc : x = x + fil(f) : Next f
+        ReDim lignes(xi, x)
         If debogview > -1 Then
             If newfn(10, 2) = 0 Then x = opnfn(10, "")
             newfprint(10, "file : " & fichiers) : newfprint(10, "module : regression classes")
@@ -267,6 +273,7 @@ Partial Module CLASREGR
         For f = 1 To nbc
             If nbc = 1 Then q = 1 Else q = f
             noaffect(q) = 0
+            limi1 = 1
 3060:
             For i = 1 To fil(f) - varlim
                 If i > 32766 Then
@@ -294,22 +301,22 @@ Partial Module CLASREGR
                     If ib_z > xi Then ib_z = ib_z - 1
 3120:               If a And b Then
 3130:                   tablexy(ib_z) = tablexy(ib_z) + 1
-                        lignes(ib_z, tablexy(ib_z)) = coord(1, 1, i, 2)
-                        If debogview > -1 Then newfprint(10, "classe : " & i_z & " point : " & limi1 & ";" & i & "-- abs.,ord. : " & coord(f, limi1, i, 1) & ";" & coord(f, limi1, i, 2))
+                        lignes(ib_z, tablexy(ib_z)) = coord(f, limi1, ijl, 2)
+                        If debogview > -1 Then newfprint(10, "classe : " & i_z & " point : " & limi1 & ";" & i & "-- abs.,ord. : " & coord(f, limi1, ijl, 1) & ";" & coord(f, limi1, ijl, 2))
                     Else
 3140:                   noaffect(q) = noaffect(q) + 1
-                        If debogview > -1 Then newfprint(10, "NOAFFECT courbe : " & f & " point : " & limi1 & ";" & i & " ordinate : " & coord(f, limi1, i, 2))
-                        If debogview > -1 Then newfprint(10, "NOAFFECT courbe : " & f & " point : " & limi1 & ";" & i & " abscissae : " & coord(f, limi1, i, 1))
+                        If debogview > -1 Then newfprint(10, "NOAFFECT courbe : " & f & " point : " & limi1 & ";" & i & " ordinate : " & coord(f, limi1, ijl, 2))
+                        If debogview > -1 Then newfprint(10, "NOAFFECT courbe : " & f & " point : " & limi1 & ";" & i & " abscissae : " & coord(f, limi1, ijl, 1))
                     End If
                 Else
 3150:               If a And b Then
 3160:                   tablexy(i_z) = tablexy(i_z) + 1
-                        lignes(i_z, tablexy(i_z)) = coord(1, 1, i, 2)
-                        If debogview > -1 Then newfprint(10, "classe : " & i_z & " point : " & limi1 & ";" & i & "-- abs.,ord. : " & coord(f, limi1, i, 1) & ";" & coord(f, limi1, i, 2))
+                        lignes(i_z, tablexy(i_z)) = coord(f, limi1, ijl, 2)
+                        If debogview > -1 Then newfprint(10, "classe : " & i_z & " point : " & limi1 & ";" & i & "-- abs.,ord. : " & coord(f, limi1, ijl, 1) & ";" & coord(f, limi1, ijl, 2))
                     Else
 3170:                   noaffect(q) = noaffect(q) + 1
-                        If debogview > -1 Then newfprint(10, "NOAFFECT courbe : " & f & " point : " & limi1 & ";" & i & " ordinate : " & coord(f, limi1, i, 2))
-                        If debogview > -1 Then newfprint(10, "NOAFFECT courbe : " & f & " point : " & limi1 & ";" & i & " abscissae : " & coord(f, limi1, i, 1))
+                        If debogview > -1 Then newfprint(10, "NOAFFECT courbe : " & f & " point : " & limi1 & ";" & i & " ordinate : " & coord(f, limi1, ijl, 2))
+                        If debogview > -1 Then newfprint(10, "NOAFFECT courbe : " & f & " point : " & limi1 & ";" & i & " abscissae : " & coord(f, limi1, ijl, 1))
                     End If
                 End If
             Next i
