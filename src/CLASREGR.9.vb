@@ -30,6 +30,7 @@ Partial Module CLASREGR
 
 
 2948:
+            If svac2 <> 0 Then
             ' Regression sum of squares is Sxy²/Sxx; scr is what is left of the total.
             sce = pvacvbc ^ 2 / svac2
 
@@ -50,6 +51,8 @@ Partial Module CLASREGR
 
 2962:
             eta = slit * (1 / mt2 + ((sva / mt2) ^ 2) / svac2) ^ 0.5
+            Else : varalter3 = "n/a"
+            End If
 
 
             If svac2 <> 0 And coefdir2alt <> "n/a" Then
