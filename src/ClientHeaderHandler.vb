@@ -50,9 +50,9 @@ Friend Class clientheaderhandler
         ' string.
         Dim object_string As Object = "" & _
         "<Header xmlns='http://www.xignite.com/services/' > " & _
-        "<Username>" & m_uid & "</Username>" & _
-        "<Password>" & m_pwd & "</Password>" & _
-        "<Tracer>" & m_tracer & "</Tracer>" & _
+        "<Username>" & System.Security.SecurityElement.Escape(m_uid) & "</Username>" & _
+        "<Password>" & System.Security.SecurityElement.Escape(m_pwd) & "</Password>" & _
+        "<Tracer>" & System.Security.SecurityElement.Escape(m_tracer) & "</Tracer>" & _
         "</Header>"
 
         par_serializer.WriteXml(CStr(object_string))
