@@ -264,12 +264,12 @@ Module DDEMLAPI
 				' block. Nothing is copied until the next call.
 				dwDataSize = DdeGetData(hData, vbNullString, 0, 0)
 				If dwDataSize > 0 Then
-					' The buffer is three characters shorter than the size DdeGetData reports, and
-					' the second call copies at most Len(sData) bytes. A 12-byte data block
-					' therefore yields 9 characters.
-					sData = New String(vbNullChar, dwDataSize - 3)
+					' The buffer matches the size DdeGetData reports, and the second call copies
+					' at most Len(sData) bytes. The trailing null and line end are then removed.
+					sData = New String(vbNullChar, dwDataSize)
 					'Récupère les données de la DDEML
 					dwDataSize = DdeGetData(hData, sData, Len(sData), 0)
+					sData = sData.TrimEnd(vbNullChar, vbCr, vbLf)
 					
 					' The text box shows the copied data and is replaced on each advise update.
 					My.Forms.Feuille9.Texte1.Text = sData
@@ -302,7 +302,7 @@ Module DDEMLAPI
 			Case XTYP_XACT_COMPLETE 'Notifies a client instance that a transaction initiated with either a client or server transaction has been completed and reports the success or failure of the transaction.
 		End Select
 		'SuccessCode
-		DDECallback = 0
+		DDECallback = If(uType = XTYP_ADVDATA, DDE_FACK, 0)
 		
 	End Function
 	
