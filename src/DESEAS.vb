@@ -621,6 +621,7 @@ errorlabel:
     ''' and then hands over to interval3.
     ''' </summary>
     Sub désaison()
+        On Error GoTo 45000
         Dim nbprec, ac As Integer
         Dim imin, imax As Short
         Dim somten, ey2 As Double
