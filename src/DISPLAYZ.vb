@@ -101,19 +101,24 @@ Partial Module displayz
 				' Slots 3 and 4 of the position row hold the scale extents stored by xcurtb. A
 				' value of 0 means no scaling, and it also keeps the division from running with a
 				' zero divisor.
-				If curtb2(dst0, 1, 3) = 0 Then
-					newx = curtb2(dst0, 1, 1) + drs_spc() * sv
+				If dpj0 = 999 Then
+					curx = curptb2(1)
+					cury = curptb2(2)
 				Else
-					' Only the space offset is scaled here, because * and / bind tighter than +.
-					' The result is x + spc*sv*Width/slot3. With x 100, spc 7, sv 2, Width 400 and
-					' slot 3 at 800, newx is 100 + 7*2*400/800 = 107. The y coordinate below is
-					' scaled as a whole instead.
-					newx = curtb2(dst0, 1, 1) + drs_spc() * sv * dpj3.Width / curtb2(dst0, 1, 3)
+					curx = curtb2(dst0, 1, 1)
+					cury = curtb2(dst0, 1, 2)
+				End If
+				If curtb2(dst0, 1, 3) = 0 Then
+					newx = curx + drs_spc() * sv
+				Else
+					' x and the space offset are scaled together, as y is below. With x 100,
+					' spc 7, sv 2, Width 400 and slot 3 at 800, newx is (100 + 7*2)*400/800 = 57.
+					newx = (curx + drs_spc() * sv) * dpj3.Width / curtb2(dst0, 1, 3)
 				End If
 				If curtb2(dst0, 1, 4) = 0 Then
-					newy = curtb2(dst0, 1, 2)
+					newy = cury
 				Else
-					newy = curtb2(dst0, 1, 2) * dpj3.Height / curtb2(dst0, 1, 4)
+					newy = cury * dpj3.Height / curtb2(dst0, 1, 4)
 				End If
 				go.DrawString(stra, curfont, curbrush, newx, newy)
 			Else
@@ -473,13 +478,14 @@ Partial Module displayz
 				If answer <> 6 Then
 					yes2 = True
 					dpt1 = reset
+					aselobj = 2
 					Exit Function
 				End If
 			End If
 			gettext = False
 			gettext2 = False
 		Else
-			If dpj0 = 191 Or dpj = 192 Then
+			If dpj0 = 191 Or dpj0 = 192 Then
 				If dst0 <> dst1 Then
 					yes = True
 					reset = dst1
@@ -490,6 +496,7 @@ Partial Module displayz
 						If answer <> 6 Then
 							yes3 = True
 							dst1 = reset
+							aselobj = 2
 							Exit Function
 						End If
 					End If
@@ -902,11 +909,11 @@ Partial Module displayz
 		End If
 
 		If dpj0 = 11 Or dpj0 = 191 Then
-			' Style is compared for equality, so a font that is both bold and italic reports
-			' False.
-			drs_fontbold = curfont.Style = FontStyle.Bold
+			' The bold flag is tested alone, so a font that is both bold and italic reports
+			' True.
+			drs_fontbold = (curfont.Style And FontStyle.Bold) = FontStyle.Bold
 		Else
-			drs_fontbold = curfont.Style = FontStyle.Bold
+			drs_fontbold = (curfont.Style And FontStyle.Bold) = FontStyle.Bold
 		End If
 
 	End Function
@@ -919,9 +926,9 @@ Partial Module displayz
 		End If
 
 		If dpj0 = 11 Or dpj0 = 191 Then
-			drs_fontitalic = curfont.Style = FontStyle.Italic
+			drs_fontitalic = (curfont.Style And FontStyle.Italic) = FontStyle.Italic
 		Else
-			drs_fontitalic = curfont.Style = FontStyle.Italic
+			drs_fontitalic = (curfont.Style And FontStyle.Italic) = FontStyle.Italic
 		End If
 
 	End Function
@@ -1676,12 +1683,14 @@ Partial Module displayz
                     If trans_til(fillobj.curstyle, 0) > -2 Then
 						grc.AddRectangle(srect)
 						go.FillPath(curbrush, grc)
+						go.DrawPath(curpen, grc)
 					End If
 
 					If trans_til(fillobj.curstyle, 0) = -2 Then
 						grc.AddRectangle(srect)
-						go.FillPath(curbrush, grc)
+						go.DrawPath(curpen, grc)
 					End If
+					grc.Dispose()
 
 					'*************Filled Rectangle*******************************************
 
@@ -1729,6 +1738,7 @@ Partial Module displayz
 
 					'│││││││││reset back to default│││││││││
 					changefillcolor(1, 0, 0, -1)
+					gfi.Dispose()
 
 			End Select
 
@@ -1858,11 +1868,11 @@ Partial Module displayz
 		End If
 
 		If p1 = 1 And p2 = 0 Then
-			' Only a3 and a4 are added here, not a1 and a2. With the position at (10,10) and a1=5,
-			' a2=0, a3=20, a4=30, the "" case draws from (15,10) to (35,40) but leaves the
-			' position at (30,40).
-			flush = curxyinc(dpj0, dst0, 1, a3, nbarg)
-			flush = curxyinc(dpj0, dst0, 2, a4, nbarg)
+			' The position moves to the end point drawn in the "" case. With the position at
+			' (10,10) and a1=5, a2=0, a3=20, a4=30, the line runs from (15,10) to (35,40) and the
+			' position becomes (35,40).
+			flush = curxyinc(dpj0, dst0, 1, a1 + a3, nbarg)
+			flush = curxyinc(dpj0, dst0, 2, a2 + a4, nbarg)
 		End If
 
 		If p1 = 0 And p2 = 1 Then
@@ -2062,6 +2072,7 @@ Partial Module displayz
 					monbras = New System.Drawing.Drawing2D.GraphicsPath()
 					monbras.AddPie(ellip, spx, dexcam)
 					go.FillPath(curbrush, monbras)
+					monbras.Dispose()
 				End If
 
 			Else
@@ -2071,6 +2082,7 @@ Partial Module displayz
 					monbras = New System.Drawing.Drawing2D.GraphicsPath()
 					monbras.AddEllipse(ellip)
 					go.FillPath(curbrush, monbras)
+					monbras.Dispose()
 				End If
 
 			End If
@@ -2459,7 +2471,7 @@ Partial Module displayz
 			' This sets the fill back colour and the pen's saved colour pair without a matching
 			' reset. The saved slots now hold the colours in effect before this call.
 			changefillcolor(1, 0, fc, 1)
-			changedrawcolor(0, 0, fc, 1)
+			changedrawcolor(0, fc, fc, 1)
 
 		Else
 
@@ -3081,6 +3093,7 @@ Partial Module displayz
 				r1 = New Rectangle(xd, yd, wd, hd)
 				go.DrawImage(ob, r1)
 			End If
+			ob.Dispose()
 
 		Else
 			If opc = 0 Then
@@ -3091,21 +3104,26 @@ Partial Module displayz
 				Select Case cfg
 					Case "c1"
 
-						go.DrawImage(System.Drawing.Image.FromFile(strpic), CSng(xd), CSng(yd), CSng(wd), CSng(hd))
+						ob = System.Drawing.Image.FromFile(strpic)
+						go.DrawImage(ob, CSng(xd), CSng(yd), CSng(wd), CSng(hd))
 
 					Case "c2"
 
-						go.DrawImage(System.Drawing.Image.FromFile(strpic), CSng(xd), CSng(yd), CSng(wd), CSng(hd))
+						ob = System.Drawing.Image.FromFile(strpic)
+						go.DrawImage(ob, CSng(xd), CSng(yd), CSng(wd), CSng(hd))
 
 					Case "c3"
 
-						go.DrawImage(System.Drawing.Image.FromFile(strpic), CSng(xd), CSng(yd), CSng(wd), CSng(hd))
+						ob = System.Drawing.Image.FromFile(strpic)
+						go.DrawImage(ob, CSng(xd), CSng(yd), CSng(wd), CSng(hd))
 
 					Case "c4"
 
-						go.DrawImage(System.Drawing.Image.FromFile(strpic), CSng(xd), CSng(yd), CSng(wd), CSng(hd))
+						ob = System.Drawing.Image.FromFile(strpic)
+						go.DrawImage(ob, CSng(xd), CSng(yd), CSng(wd), CSng(hd))
 
 				End Select
+				If ob IsNot Nothing Then ob.Dispose()
 			Else
 				Select Case cfg
 					Case "c1"
@@ -3880,6 +3898,7 @@ Partial Module displayz
 
 				End If
 			End If
+			If hdc <> 0 Then go.ReleaseHdc()
         End If
 	End Function
 
@@ -4014,6 +4033,7 @@ Partial Module displayz
 				End If
 
             End If
+			If zhdc <> 0 Then go.ReleaseHdc()
         End If
 	End Function
 
