@@ -315,12 +315,13 @@ L_91120:
                 repet += 1
                 Return
             End If
-            ' Only the specified-value mode accepts an operator. Anything longer than 3 characters
-            ' re-prompts without a message, so "1500" is refused while "150" or ">=" passes. ">"
+            ' Only the specified-value mode accepts an operator. Operator text longer than 3
+            ' characters re-prompts without a message, while a numeric range of any length goes on
+            ' to the checks below. ">"
             ' is tested first, so text holding both ">" and "<" counts as ">". With an operator, x
             ' keeps its value of 0 and the numeric checks are skipped.
             If l = 3 Then
-                If Len(xspec) > 3 Then GoTo L_91120
+                If Len(xspec) > 3 And (InStr(xspec, ">") > 0 Or InStr(xspec, "<") > 0) Then GoTo L_91120
                 If InStr(xspec, ">") > 0 Then
                     If InStr(xspec, "=") > 0 Then
                         spen = ">="
