@@ -698,6 +698,7 @@ FINDUPROG:
 
                     drz_mousepointer(0, 0, 11)
                     nam = 1 ' selector for files
+                    fnopi2maxi = 0
 
                     ' This counting pass only fills nop2 and fnopi2maxi. The coordinates are read
                     ' again later.
@@ -1061,11 +1062,11 @@ FINDUPROG:
                 End Select
 
 278:
-                If CShort(intermed) = 0 Then
+                If Val(intermed) = 0 Then
                     GoTo 275
                 End If
 
-                If CShort(intermed) < 2 Then
+                If Val(intermed) < 2 Then
 285:
                     udrzload()
 
@@ -1084,7 +1085,8 @@ FINDUPROG:
 
                 End If
 
-                GoTo 300
+                falsantwort = "o"
+                GoTo 276
 
 279:
                 ' More than 50 points needs confirmation before the count is taken.
@@ -1136,7 +1138,7 @@ FINDUPROG:
                             Exit Sub
                         End If
 
-                        If resp1 = "ANNUL" Then
+                        If intermed = "annul" Then
                             GoTo 66
                         End If
 
@@ -1179,7 +1181,7 @@ FINDUPROG:
 
                         yaxo = UCase(Left(intermed, 1))
 
-                        If yaxo = "ANNUL" Then
+                        If intermed = "annul" Then
                             yaxo = "Y"
                         End If
 
@@ -1473,7 +1475,7 @@ FINDUPROG:
                     Exit Sub
                 End If
 446:
-                If qdat = "annul" Then
+                If intermed = "annul" Then
                     GoTo 66
                 End If
 
@@ -1595,6 +1597,7 @@ qrst0:
                     nopfil = 0
 
 480:
+                    nam = 0
                     For f = 1 To nbc
 
                         ' With a filter, fcr counts the kept points of the curve, acr is its block
@@ -2053,6 +2056,7 @@ qrst0:
                     nopfil = 0
 
 646:
+                    nam = 0
                     For f = 1 To nbc
 
                         If usefil = "o" Then
