@@ -181,6 +181,7 @@ choix_b:
 			For jj = 1 To nbc
 				For ii = 1 To maxpt - 1
 					xnp = 1
+					ecart = 0
 					Do Until ecart = 1
 						ecart = Math.Abs(coord(jj, 1, ii, 1) - coord(jj, 1, xnp, 1))
 						If xnp < maxpt Then
@@ -368,28 +369,28 @@ suite:
 					tune(4, 2) = fiche5.tuni8
 				Else
 					For jj = 1 To coreg
-						If tune(1, 1) = 0 And taba(1, coreg) = 0 And tabb(2, coreg) = 0 Then
+						If tune(1, 1) = 0 And taba(1, jj) = 0 And tabb(2, jj) = 0 Then
 							tune(1, 1) = fiche5.tuni1
 						End If
-						If tune(1, 2) = 0 And taba(1, coreg) = 0 And tabb(1, coreg) = 0 Then
+						If tune(1, 2) = 0 And taba(1, jj) = 0 And tabb(1, jj) = 0 Then
 							tune(1, 2) = fiche5.tuni2
 						End If
-						If tune(2, 1) = 0 And taba(2, coreg) = 0 And tabb(2, coreg) = 0 Then
+						If tune(2, 1) = 0 And taba(2, jj) = 0 And tabb(2, jj) = 0 Then
 							tune(2, 1) = fiche5.tuni3
 						End If
-						If tune(2, 2) = 0 And taba(2, coreg) = 0 And tabb(1, coreg) = 0 Then
+						If tune(2, 2) = 0 And taba(2, jj) = 0 And tabb(1, jj) = 0 Then
 							tune(2, 2) = fiche5.tuni4
 						End If
-						If tune(3, 1) = 0 And taba(3, coreg) = 0 And tabb(2, coreg) = 0 Then
+						If tune(3, 1) = 0 And taba(3, jj) = 0 And tabb(2, jj) = 0 Then
 							tune(3, 1) = fiche5.tuni5
 						End If
-						If tune(3, 2) = 0 And taba(3, coreg) = 0 And tabb(1, coreg) = 0 Then
+						If tune(3, 2) = 0 And taba(3, jj) = 0 And tabb(1, jj) = 0 Then
 							tune(3, 2) = fiche5.tuni6
 						End If
-						If tune(4, 1) = 0 And taba(4, coreg) = 0 And tabb(2, coreg) = 0 Then
+						If tune(4, 1) = 0 And taba(4, jj) = 0 And tabb(2, jj) = 0 Then
 							tune(4, 1) = fiche5.tuni7
 						End If
-						If tune(4, 2) = 0 And taba(4, coreg) = 0 And tabb(1, coreg) = 0 Then
+						If tune(4, 2) = 0 And taba(4, jj) = 0 And tabb(1, jj) = 0 Then
 							tune(4, 2) = fiche5.tuni8
 						End If
 					Next jj
