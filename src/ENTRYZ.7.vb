@@ -324,6 +324,20 @@ test143a:
             xs = xm * 60 - s1
             ss = s1
             xreste = xs
+            If ss = 60 Then
+                ss = 0
+                mm += 1
+                If mm = 60 Then
+                    mm = 0
+                    hh += 1
+                    If hh = 24 Then
+                        hh = 0
+                        an1 = calcul.year2(nent + 2)
+                        mois1 = calcul.month2(nent + 2)
+                        jour1 = calcul.day2(nent + 2)
+                    End If
+                End If
+            End If
 
 50400:      errnum = showmess(0, mess(197, 0) & resultatb & " : " & Space(2) & jour1 & Space(2) & mois1 & Space(2) & an1 & " at " & hh & ":" & mm & ":" & ss, 64, "information")
         End If
@@ -504,14 +518,13 @@ test143a:
 
                         zcmd = sysdir & "regsvr32.exe " & sysdir & "center6a.dll"
 
-                        ' Shell with Wait = False returns at once. A process id above 0 only means
-                        ' regsvr32 started.
-                        zpid = Shell(zcmd, AppWinStyle.MinimizedNoFocus, False, -1)
+                        ' Shell with Wait = True blocks until regsvr32 ends, and then returns 0.
+                        zpid = Shell(zcmd, AppWinStyle.MinimizedNoFocus, True, -1)
                         boucle += 1
 
                         If boucle = 1 Then
 
-                            If zpid > 0 Then
+                            If zpid = 0 Then
                                 Resume 55551
                             End If
 
