@@ -25,6 +25,7 @@ Module ENTRYZ
         If noprogri = "o" Or noprogri = "n" Then
             If l2 = l1 And i1 = nbc Then
                 frm_ausladen(3)
+                lastprogrid = 0
                 Exit Sub
             End If
         End If
@@ -56,6 +57,7 @@ Module ENTRYZ
                 Texte1 = ""          'string varibal for message printing ; set to zero for next message            
                 progril = "n"       'flag : progress 1 istanza
                 f3v2 = 0
+                lastprogrid = 0
                 Exit Sub
             End If
         End If
@@ -97,8 +99,9 @@ Module ENTRYZ
 
             progri2(l1, l2, l3, i1)
         Else
-            ' progri1 runs once per curve number. lastprogrid starts at 0 and changes only here,
-            ' so the same curve number twice in a row is not shown again.
+            ' progri1 runs once per curve number. lastprogrid starts at 0, is set here and goes
+            ' back to 0 when the window closes, so the same curve number twice in a row within
+            ' one run is not shown again.
             If lastprogrid <> i1 Then
                 progri1(l3, i1)
                 lastprogrid = i1
