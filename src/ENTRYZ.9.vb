@@ -120,6 +120,7 @@ Partial Module ENTRYZ
                     execparam(upar) = pqr
                 Else
                     If conversiontest(pqr) = 0 Then
+                        mondeci = pqr
                         pqrs = Right(execparam(upar), Len(execparam(upar)) - InStr(execparam(upar), "="))
                         posipt2 = InStr(mondeci, ".", CompareMethod.Binary)
                         If posipt2 > 0 Then
@@ -154,7 +155,7 @@ Partial Module ENTRYZ
         refix = CDbl(execparam(5))
         refiy = CDbl(execparam(6))
         pran = CShort(execparam(7))
-        If lastline < 8 Then
+        If lastline = 0 Or lastline > 8 Then
             nobcol = CShort(execparam(8))
         Else
             GoTo 91
