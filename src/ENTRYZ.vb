@@ -345,7 +345,7 @@ outilt:
         If Not isi13numerik(number) Then
             Return 0
         End If
-        If CDbl(number) = CInt(number) Then
+        If CDbl(number) = Int(CDbl(number)) Then
             Return -1
         Else
             Return 0
