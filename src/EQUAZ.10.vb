@@ -136,7 +136,7 @@ Partial Module EQUAZ
                             End If
                         End If
                     End If
-                    nm1(nbc) = Mid(formatex, icol + 1, xn - icol - 1)
+                    nm1(nmm) = Mid(formatex, icol + 1, xn - icol - 1)
                     chekformat1b = "oksec" : Exit Function
                 End If
             End If
@@ -209,7 +209,7 @@ Partial Module EQUAZ
             n2 = numcol
         End If
         If calvers() = 1 Then
-            If gcode = "o" Then
+            If gcode = "o" Or nmm > 0 Then
                 nop(nmm) = nop(nmm) + 2
                 g = nop(nmm) - 1
                 h = nop(nmm)
