@@ -33,7 +33,7 @@ Partial Module EQUAZ
 701:            fiche2.nopi = nop(c)
                 fiche2.pondi = 1
 801:            fiche2.nomi = nm1(c)
-901:            FilePut(2, fiche2, 1)
+901:            FilePut(2, fiche2, c)
 1001:           c += 1
             End While
         End If
