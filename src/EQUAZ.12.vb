@@ -58,6 +58,9 @@ Partial Module EQUAZ
                 repet = repet + 1
                 sortie()
                 Exit Sub
+            ElseIf (intermed = "annul") Then
+                verify = showmess(0, mess(29, 0), 64, mess(99, 0))
+                GoTo 180
             ElseIf (Not isi13numerik(intermed)) Then
                 GoTo 10
             End If
@@ -69,20 +72,20 @@ Partial Module EQUAZ
             End If
 
             If (numera(c) >= 0) Then
-                If (numera(c) > nummax) Then
+                If (Math.Abs(numera(c)) > Math.Abs(nummax)) Then
                     nummax = numera(c)
                 End If
             Else
-                If (numera(c) < nummax) Then
+                If (Math.Abs(numera(c)) > Math.Abs(nummax)) Then
                     nummax = numera(c)
                 End If
             End If
             If (denom(c) >= 0) Then
-                If (denom(c) > denomax) Then
+                If (Math.Abs(denom(c)) > Math.Abs(denomax)) Then
                     denomax = denom(c)
                 End If
             Else
-                If (denom(c) < denomax) Then
+                If (Math.Abs(denom(c)) > Math.Abs(denomax)) Then
                     denomax = denom(c)
                 End If
             End If
@@ -240,6 +243,8 @@ Partial Module EQUAZ
                     End If
                 Next k
             End If
+            If (namefunc = "") Then namefunc = "0+"
+            If (antw = "") Then antw = "0+"
             antw = Left(namefunc, Len(namefunc) - 1) + "/" + "(" + Left(antw, Len(antw) - 1) + ")"
             If (showmess(1, mess(286, 0) + antw + mess(287, 0), 4 + 64, "confirmation") = 7) Then GoTo 3
             nom(c) = antw
