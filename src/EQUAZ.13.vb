@@ -84,7 +84,7 @@ Partial Module EQUAZ
                     incpreline(stcop + 1 + maincop2, "*  " & mc & " length = " & fcopoints(mc).Length & vbTab & " ; border 1")
                     incpreline(stcop + 1 + maincop1, "*  " & mc & " length = " & gcopoints(mc).Length & vbTab & " ; border 2")
                     If modbord = 2 And mc > 1 Then
-                        incpreline(stcop + mc + maincop3, "*  " & mc & " length = " & hcopoints(mc).Length & vbTab & " ; median")
+                        incpreline(stcop + 1 + maincop3, "*  " & mc & " length = " & hcopoints(mc).Length & vbTab & " ; median")
                         mainlk = mainlk + 1
                     Else
                         maincop3 = maincop3 - 1
@@ -95,6 +95,7 @@ Partial Module EQUAZ
                     mainlk = mainlk + 3
                 Else
                     mainlk = mainlk + 1
+                    maincop1 = dle
                 End If
                 olop = 1
             End If
@@ -327,7 +328,7 @@ Partial Module EQUAZ
                     incpreline(stcop + 1 + maincop2, "*  " & mc & " length = " & fcopoints(mc).Length & vbTab & " ; border 1")
                     incpreline(stcop + 1 + maincop1, "*  " & mc & " length = " & gcopoints(mc).Length & vbTab & " ; border 2")
                     If modbord = 2 And mc > 1 Then
-                        incpreline(stcop + mc + maincop3, "*  " & mc & " length = " & hcopoints(mc).Length & vbTab & " ; median")
+                        incpreline(stcop + 1 + maincop3, "*  " & mc & " length = " & hcopoints(mc).Length & vbTab & " ; median")
                         mainlk = mainlk + 1
                     Else
                         maincop3 = maincop3 - 1
@@ -335,6 +336,7 @@ Partial Module EQUAZ
                     mainlk = mainlk + 3
                 Else
                     mainlk = mainlk + 1
+                    maincop1 = dle
                 End If
                 olop = 1
             End If
