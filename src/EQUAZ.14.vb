@@ -352,6 +352,7 @@ L3:     varquit = "O"
                     End If
 
                 End If
+                If nn >= 2 Then laxb = nn Else laxb = 1
             Else
                 ' Operator codes: 1 and 3 mean <=, 2 and 4 mean >=, 5 means <, 6 means >, and 7
                 ' means =. A link passes when either val or valop satisfies the test against
