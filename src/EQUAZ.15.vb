@@ -353,6 +353,7 @@ Partial Module EQUAZ
                         Else
                         End If
                     End If
+                    If ks >= 2 Then laxb1 = ks Else laxb1 = 1
 				Else
                     ' lc picks the comparison against valnumtab(1): 1 and 3 test <=, 2 and 4 test
                     ' >=, 5 tests <, 6 tests >, 7 tests =. Either val or valop meeting it is
