@@ -181,12 +181,13 @@ Partial Module EQUAZ
             End If
         Else
             ' Colon-only form "val:c1:c2", e.g. "0.5:3:4" gives val 0.5, c1 "3" and c2 "4". valop
-            ' is not written here, and both endpoints below are placed with val.
+            ' takes the value of val here, and both endpoints below are placed with val.
             d = InStr(linktex2, ":")
             If d > 0 Then
                 val1 = Left(linktex2, d - 1)
                 val1 = decin(val1)
                 colinks(ln).val_Renamed = val1
+                colinks(ln).valop = colinks(ln).val_Renamed
             End If
             e1 = InStr(d + 1, linktex2, ":")
             If e1 > 0 Then
@@ -366,6 +367,7 @@ Partial Module EQUAZ
                         Else
                         End If
                     End If
+                    If i >= 2 Then laxbelow = i Else laxbelow = 1
                 Else
                     ' Operator codes: 1 and 3 mean <=, 2 and 4 mean >=, 5 means <, 6 means > and 7
                     ' means =. The link matches when either val or valop meets valnumtab(1). A
