@@ -35,8 +35,8 @@ Partial Module EQUAZ
             For ix = 1 To nblin
                 If copoints(ix).type >= 1 Then
                     ' With modbord 2, a line on the lower or upper border gets one edge and any
-                    ' other line gets two. Each line after the first also gets a median, counted
-                    ' below.
+                    ' other line gets two. Each type 1 line after the first also gets a median,
+                    ' counted below.
                     If modbord = 2 Then
                         If testbordurinf(ix, 1) Then
                             nbc = nbc + 1
@@ -51,7 +51,7 @@ Partial Module EQUAZ
                     If modbord = 1 Then
                         testedgynbc(CObj(ix))
                     End If
-                    If modbord = 2 And ix > 1 Then
+                    If modbord = 2 And ix > 1 And copoints(ix).type = 1 Then
                         nbc = nbc + 1
                     End If
                 End If
@@ -261,7 +261,7 @@ Partial Module EQUAZ
                             fiche.absc = icopoints(ilin).pnt2x
                             fiche.ordo = icopoints(ilin).pnt2y
                         End If
-                        fiche.ordcorb = ncurv
+                        fiche.ordcorb = ncurv + 1
                         fiche.ordpnt = npnt + 2 * kcurv
                         npos = calcnumpos1(nbc, npnt)
                         FilePut(1, fiche, npos)
@@ -307,7 +307,7 @@ Partial Module EQUAZ
                             fiche.absc = jcopoints(ilin).pnt2x
                             fiche.ordo = jcopoints(ilin).pnt2y
                         End If
-                        fiche.ordcorb = ncurv
+                        fiche.ordcorb = ncurv + 1
                         fiche.ordpnt = npnt + 2 * kcurv
                         npos = calcnumpos1(nbc, npnt)
                         FilePut(1, fiche, npos)
