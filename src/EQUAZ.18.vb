@@ -149,10 +149,12 @@ chargErr:
                         If optmodel = "compact" Then
                             pctmodel = "compact"
                         End If
+                        loadheaderpct = loadheaderpct + 2
                     Case 1913
                         typfile = "pct"
                     Case 1914
                         optshapepct = shapstrait
+                        loadheaderpct = loadheaderpct + 16
                 End Select
                 Resume Next
             ' Any error while checking the thirteenth line aborts the header with -1.
@@ -369,7 +371,7 @@ outputerr:
         dxfdep = 0
         retl = 0
 
-        ' Accepted lines go to mnline(1) onward, so at most 100 fit and index 0 stays unused.
+        ' Accepted lines go to mnline(1) onward, and index 0 stays unused. The array grows as needed.
         ReDim mnline(100)
 
         Do Until EOF(ntfp)
@@ -393,6 +395,7 @@ outputerr:
             Select Case rep
                 Case "ok"
                     dxfdep = dxfdep + 1
+                    If dxfdep > UBound(mnline) Then ReDim Preserve mnline(dxfdep)
 
                     mnline(dxfdep) = dxfline
 
@@ -446,6 +449,7 @@ outputerr:
             ' copoints(1) to copoints(nbeqp) must already exist. This routine reads them but never
             ' fills them.
             For ii = 1 To nbeqp
+                count = 0
                 For jj = 1 To ii - 1
                     ' Each test compares one endpoint coordinate of segment ii with both endpoints
                     ' of the earlier segment jj using cpequ. So one pair adds at most 4, and the
