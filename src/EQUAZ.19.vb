@@ -16,22 +16,22 @@ Partial Module EQUAZ
         posand = InStr(conditex, chaine2(8)) : posor = InStr(conditex, chaine2(9))
         If posand > 0 Or posor > 0 Then
             ' Both connectives present is rejected with -2.
-            If posor > 0 And posand > 0 Then operat = -2 : Exit Function
+            If posor > 0 And posand > 0 Then operat = -2 : parsif = operat : Exit Function
             If posor > 0 Then sepyou = posor : tabsepar = 2 : operat = 9
             If posand > 0 Then sepyou = posand : tabsepar = 3 : operat = 8
             j = Left(conditex, sepyou - 1)
             k = Mid(conditex, sepyou + tabsepar, Len(conditex))
             posand = InStr(j, chaine2(8)) : posor = InStr(j, chaine2(9))
             ' A second connective in either half is rejected the same way.
-            If posand > 0 Or posor > 0 Then operat = -2 : Exit Function
+            If posand > 0 Or posor > 0 Then operat = -2 : parsif = operat : Exit Function
             posand = InStr(k, chaine2(8)) : posor = InStr(k, chaine2(9))
-            If posand > 0 Or posor > 0 Then operat = -2 : Exit Function
+            If posand > 0 Or posor > 0 Then operat = -2 : parsif = operat : Exit Function
             For i = 1 To 7
                 posyou = InStr(j, chaine2(i))
                 If posyou > 0 Then
-                    ' This keeps the text after the first character of the operator match. If it
+                    ' This keeps the text after the operator match. If it
                     ' does not read as a number, the search moves on to the next operator.
-                    chaine = Right(j, Len(j) - posyou)
+                    chaine = Right(j, Len(j) - posyou - Len(chaine2(i)) + 1)
                     chaine = decin(chaine)
                     ' Only element 1 of tabnum and taboper is written for the left half, and
                     ' element 2 for the right half.
@@ -41,17 +41,18 @@ Partial Module EQUAZ
             For i = 1 To 7
                 posyou = InStr(k, chaine2(i))
                 If posyou > 0 Then
-                    chaine = Right(k, Len(k) - posyou)
+                    chaine = Right(k, Len(k) - posyou - Len(chaine2(i)) + 1)
                     chaine = decin(chaine)
                     If IsNumeric(chaine) Then taboper(2) = i : tabnum(2) = CSng(chaine) : Exit For
                 End If
             Next i
+            parsif = operat
         Else
             '**************
             For i = 1 To 7
                 posyou = InStr(conditex, chaine2(i))
                 If posyou > 0 Then
-                    chaine = Right(conditex, Len(conditex) - posyou)
+                    chaine = Right(conditex, Len(conditex) - posyou - Len(chaine2(i)) + 1)
                     chaine = decin(chaine)
                     ' operat stays 0 when no operator is followed by a number.
                     If IsNumeric(chaine) Then operat = i : tabnum(1) = CSng(chaine) : Exit For
@@ -149,7 +150,7 @@ Partial Module EQUAZ
         ' A framed section length of zero gives an infinite tangent, so Atan returns pi/2.
         tgalphax = empatx / (censectlentopfrm) : tgalphay = empaty / (censectlensidfrm)
         alphax = Math.Atan(tgalphax) : alphay = Math.Atan(tgalphay)
-        betax = 90 - alphax : betay = 90 - alphay
+        betax = 90 - rad2deg(alphax) : betay = 90 - rad2deg(alphay)
         deltempatx = CSng(Math.Tan(alphax) * extralentop)
         deltempaty = CSng(Math.Tan(alphay) * extralensid)
         deltadifx = CSng(Math.Tan(alphax) * (extralentop - extralensid))
