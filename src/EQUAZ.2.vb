@@ -233,6 +233,7 @@ Partial Module EQUAZ
                 'It is always staircase and the length is decreasing on the paper
                 Select Case n
                     Case indinit + 10
+                        pulayer = indinit + 20
                         ' This line is moved by marg in y only, so its gap to the base line equals
                         ' marg only when the base line is horizontal.
                         fcopoints(n).pnt1x = copoints(n).pnt1x
@@ -246,6 +247,7 @@ Partial Module EQUAZ
                         gcopoints(n).pnt2y = copoints(n).pnt2y + (marg * sinus1)
                         gcopoints(n).Length = linlength((gcopoints(n).pnt1x), (gcopoints(n).pnt1y), (gcopoints(n).pnt2x), (gcopoints(n).pnt2y))
                     Case indinit + 11
+                        pulayer = indinit + 22
                         ' This is the same y-only shift as for 10, but to the other side.
                         gcopoints(n).pnt1x = copoints(n).pnt1x
                         gcopoints(n).pnt1y = copoints(n).pnt1y + marg
