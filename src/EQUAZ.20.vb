@@ -233,6 +233,7 @@ Partial Module EQUAZ
 595:
             ' A typX of 500 from a parser restarts from the percentage prompt.
             If typX = 500 Then
+                Call pclose((ntf))
                 GoTo 500
             End If
             Call pclose((ntf))
@@ -574,6 +575,7 @@ Partial Module EQUAZ
                     If typfile <> "pct" Then
                         ier = showmess(0, MESSAGIZ.mess(1434, 0), vbOKOnly + vbCritical, MESSAGIZ.mess(98, 0))
                         repet = repet + 1
+                        Call pclose((ntf))
                         Exit Sub
                     End If
                     Do While Not EOF(ntf)
@@ -658,7 +660,7 @@ Partial Module EQUAZ
                                 saveul = issaveul : savetcnd = extsavetcnd
                             End If
                             If parseraux = "badmsg" Then nbadmsg = nbadmsg + 1
-                            If parseraux = "errx" Then repet = repet + 1 : Exit Sub
+                            If parseraux = "errx" Then repet = repet + 1 : Call pclose((ntf)) : Exit Sub
                         Else
                             ier = showmess(0, MESSAGIZ.mess(1190, 0), vbOKOnly + vbExclamation, MESSAGIZ.mess(98, 0))
                             Exit Do
