@@ -82,7 +82,7 @@ Partial Module EQUAZ
             Else
                 ' Entries above 2 and at most nblim leave the loop. Entries of 2 and below are
                 ' refused here.
-                If CShort(result) <= 2 Then
+                If CDbl(result) <= 2 Then
                     retour = PRINCIPZ.showmess(0, MESSAGIZ.mess(275, 0) & " 2", 16, MESSAGIZ.mess(118, 0)) 'retry vith error msg
                 Else
                     nbmes = CInt(result) 'nb of measures
@@ -215,7 +215,7 @@ suite:
 		Exit Function
 
 15000:
-		Resume
+		Resume 15100
 15100:
 		Exit Function
 	End Function
@@ -226,7 +226,7 @@ suite:
 
 		' Outside a balgvalidation folder, the subfolder is created first and then the model
 		' folder inside it; the model folder cannot be made before its parent.
-		If InStr(dntr, balgvaldir) = 0 Then 'not the balgvalidation folder : force the use of a sub-directory
+		If InStr(1, dntr, balgvaldir, CompareMethod.Text) = 0 Then 'not the balgvalidation folder : force the use of a sub-directory
 			resreq = dntr & "\" & balgvaldir
 			resf = Dir(resreq, FileAttribute.Directory)
 			If resf = "" Then 'the balgvalidation dir does not exist
