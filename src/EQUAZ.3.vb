@@ -151,6 +151,7 @@ Partial Module EQUAZ
                 copoints(b).equation = "indéterminé/undefined"
             End If
 			copoints(b).Length = linlength(copoints(b).pnt1x, copoints(b).pnt1y, copoints(b).pnt2x, copoints(b).pnt2y)
+			If b <= 3 Or (b >= 6 And b <= 9) Then copoints(b).tag = "top" Else copoints(b).tag = "side"
 		Next b
 		e = 20
 		Call displayz.drz_cls(11, 0)
