@@ -60,8 +60,8 @@ Partial Module EQUAZ
 		topcopoints(3).pnt2y = topcopoints(2).pnt2y + hrfdif * Math.Cos(angle)
 		sidcopoints(3).pnt1x = sidcopoints(2).pnt1x - wff * Math.Sin(angle)
 		sidcopoints(3).pnt1y = sidcopoints(2).pnt1y + wff * Math.Cos(angle)
-		sidcopoints(3).pnt2x = sidcopoints(2).pnt2x - hrfdif * Math.Sin(angle)
-		sidcopoints(3).pnt2y = sidcopoints(2).pnt2y + hrfdif * Math.Cos(angle)
+		sidcopoints(3).pnt2x = sidcopoints(2).pnt2x - hrf * Math.Sin(angle)
+		sidcopoints(3).pnt2y = sidcopoints(2).pnt2y + hrf * Math.Cos(angle)
 		copoints(3).pnt1x = sidcopoints(3).pnt1x
 		copoints(3).pnt1y = sidcopoints(3).pnt1y
 		copoints(3).pnt2x = sidcopoints(3).pnt2x
@@ -88,8 +88,8 @@ Partial Module EQUAZ
 		topcopoints(5).pnt2y = topcopoints(4).pnt2y + hrfdif * Math.Cos(angle)
 		sidcopoints(5).pnt1x = sidcopoints(4).pnt1x - wff * Math.Sin(angle)
 		sidcopoints(5).pnt1y = sidcopoints(4).pnt1y + wff * Math.Cos(angle)
-		sidcopoints(5).pnt2x = sidcopoints(4).pnt2x - hrfdif * Math.Sin(angle)
-		sidcopoints(5).pnt2y = sidcopoints(4).pnt2y + hrfdif * Math.Cos(angle)
+		sidcopoints(5).pnt2x = sidcopoints(4).pnt2x - hrf * Math.Sin(angle)
+		sidcopoints(5).pnt2y = sidcopoints(4).pnt2y + hrf * Math.Cos(angle)
 		copoints(5).pnt1x = sidcopoints(5).pnt1x
 		copoints(5).pnt1y = sidcopoints(5).pnt1y
 		copoints(5).pnt2x = sidcopoints(5).pnt2x
