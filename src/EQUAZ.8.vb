@@ -81,6 +81,7 @@ Partial Module EQUAZ
         copoints(3).pnt1y = topcopoints(3).pnt1y
         copoints(3).pnt2x = topcopoints(3).pnt2x
         copoints(3).pnt2y = topcopoints(3).pnt2y
+        copoints(3).tag = "top"
 
         sidcopoints(4).pnt1x = sidcopoints(2).pnt1x - wffdifx * Sin(ua)
         sidcopoints(4).pnt1y = sidcopoints(2).pnt1y - wffdifx * Cos(ua)
@@ -96,6 +97,7 @@ Partial Module EQUAZ
         copoints(4).pnt1y = topcopoints(4).pnt1y
         copoints(4).pnt2x = topcopoints(4).pnt2x
         copoints(4).pnt2y = topcopoints(4).pnt2y
+        copoints(4).tag = "top"
 
         ua = ua + alphax + alphay
         Dim ws1, wc1, hs1, hc1, ws2, wc2, hs2, hc2 As Double
@@ -112,8 +114,8 @@ Partial Module EQUAZ
         'identification of overlap corner points for top and side
         sidcopoints(5).pnt1x = sidcopoints(3).pnt1x - ws1 / 2
         sidcopoints(5).pnt1y = sidcopoints(3).pnt1y + wc1 / 2
-        sidcopoints(5).pnt2x = topcopoints(3).pnt2x - hs1 / 2
-        sidcopoints(5).pnt2y = topcopoints(3).pnt2y + hc1 / 2
+        sidcopoints(5).pnt2x = sidcopoints(3).pnt2x - hs1 / 2
+        sidcopoints(5).pnt2y = sidcopoints(3).pnt2y + hc1 / 2
 
         topcopoints(5).pnt1x = topcopoints(3).pnt1x - ws1 / 2
         topcopoints(5).pnt1y = topcopoints(3).pnt1y + wc1 / 2
@@ -127,8 +129,8 @@ Partial Module EQUAZ
 
         sidcopoints(6).pnt1x = sidcopoints(4).pnt1x - ws2 / 2
         sidcopoints(6).pnt1y = sidcopoints(4).pnt1y - wc2 / 2
-        sidcopoints(6).pnt2x = topcopoints(4).pnt2x - hs2 / 2
-        sidcopoints(6).pnt2y = topcopoints(4).pnt2y - hc2 / 2
+        sidcopoints(6).pnt2x = sidcopoints(4).pnt2x - hs2 / 2
+        sidcopoints(6).pnt2y = sidcopoints(4).pnt2y - hc2 / 2
 
         topcopoints(6).pnt1x = topcopoints(4).pnt1x - ws2 / 2
         topcopoints(6).pnt1y = topcopoints(4).pnt1y - wc2 / 2
@@ -293,7 +295,7 @@ Partial Module EQUAZ
 
                 If b > 4 Then
                     i = CSng(copoints(b).Length - censectlensidfrm)
-                    If cpequ(copoints(b).Length, censectlensid) Then
+                    If cpequ(copoints(b).Length, censectlensidfrm) Then
                         displayz.drz_forecolor(11, 0, ColorTranslator.ToOle(Color.Blue))
                         displayz.drz_print(11, 0, mess(1418, 1) & balgfmt(i, 4), 0, 0)
                     Else
@@ -337,7 +339,7 @@ Partial Module EQUAZ
 
                 If b > 4 And b <= nbmq Then
                     i = CSng(copoints(b).Length - censectlensidfrm)
-                    If cpequ(copoints(b).Length, censectlensid) Then
+                    If cpequ(copoints(b).Length, censectlensidfrm) Then
                         displayz.drz_forecolor(11, 0, ColorTranslator.ToOle(Color.Blue))
 
                         displayz.drz_print(11, 0, mess(1418, 1) & balgfmt(i, 4), 0, 0)
