@@ -444,7 +444,6 @@ Partial Module EQUAZ
         m = False
         If (k1 > 0) And (k2 > 0) And (k1 < k2) And (Mid(formatex, k1 + 1, 4) = bsignat) Then
             m = True
-            nbedge = nbedge + 1
         End If ' si le signe du bord a été trouvé 
 
         If (d2 = 0) Or (d2 = d1) Then
@@ -548,6 +547,7 @@ Partial Module EQUAZ
             copoints(n).type = 1
             oline1(n) = "*main line" & n & " : " & q & formatex
         End If
+        If m Then nbedge = nbedge + 1
         Return "ok"
 
     End Function
