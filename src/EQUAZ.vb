@@ -293,10 +293,10 @@ Partial Module EQUAZ
 		End If
 		
 		' b and b2 are the same intercept taken from each endpoint, so they differ only by
-		' rounding. Single.Epsilon is the smallest positive Single, so any nonzero difference
-		' shows the message.
+		' rounding. Only a difference greater than nodif (not significant) shows the
+		' message.
 		bdif = Abs(b - b2)
-		If bdif > Single.Epsilon Then
+		If bdif > nodif Then
 			c = showmess(0, mess(1403) & bdif, 64, "information")
 		End If
 		axb = 1
