@@ -148,6 +148,7 @@ Module Errorz
 				
 			Case mnErrBadFileMode '54 ---- cas de outfile avec path de sortie ou cmd * n'existe pas
 				message = "Can't open your file for that type of access : " & pathtoerror
+				scode = vbExclamation : msgcode = vbOKCancel
 				
 			Case mnErrFileAlreadyOpen ' 55 : tjs si tentative d'ecriture
 				message = "This file is already open : " & pathtoerror
