@@ -15,6 +15,7 @@ Module FUSIONZ
         Dim i, elem2, numdep, opdatp, k, tmpp, tmpp2 As Short
         Dim chvarx, chvary, ponderop As String
         Dim ii, opcolp, xycom As Short
+        Dim nrpnd As Integer
         Dim jj, xy, kk, outs, nbelpnth, nopm, nopm2, nlgn As Integer
         Dim namef As String
         Dim namecor As String = ""
@@ -51,6 +52,11 @@ Module FUSIONZ
                 ' Answering yes (6) uses the file already open as the first file. Otherwise it
                 ' is saved if any of parts 2 to 5 is marked modified, or freed when none is.
                 If showmess(1, mess(755, 0) & fichiers, 36, mess(756, 0)) = 6 Then
+                    npndimx = 0
+                    ReDim kilfil(5)
+                    filkil(nfus)
+                    jj = numpnd
+                    pndim()
                     GoTo 15035
                 End If
                 For i = 2 To 5
@@ -235,7 +241,7 @@ Module FUSIONZ
 15150:
                 filfus = file_title(restab(1))
                 ' Removes the three-character ".xy" extension from the chosen title.
-                filfus = Left(filfus, Len(filfus) - 3)
+                filfus = Left(filfus, Math.Max(Len(filfus) - 3, 0))
                 dialoc = "n"
                 If filfus = "" Then
                     i = showmess(0, mess(39, 0), 32, mess(118, 0))
@@ -246,6 +252,7 @@ Module FUSIONZ
 15170:
                     ' Arrays are indexed 1 to nfus, and index 0 is unused.
                     ReDim qdati(nfus), opcoli(nfus), chvarxi(nfus), chvaryi(nfus), opdati(nfus), ponderi(nfus)
+                    elem2 = 0
 15172:
                     For i = 1 To nfus
 15174:
@@ -279,7 +286,7 @@ Module FUSIONZ
                         ' The header file must hold exactly one fiche3 record, so a size that
                         ' is not one record length (empty or several records) is rejected.
                         ' Answering yes (6) closes everything and restarts the selection, but
-                        ' elem2 and the arrays already filled are not reset.
+                        ' the arrays already filled are not reset here.
                         If (LOF(3 + numdep) / Len(fiche3)) <> 1 Then
                             If showmess(1, mess(350, 0) & i & mess(351, 0), 36,
                               mess(58, 0)) = 6 Then
@@ -395,7 +402,7 @@ Module FUSIONZ
         ReDim nop(elem2), nom(elem2), pond(elem2),
           col2(elem2), col(elem2), npnd(elem2), npndc(elem2)
         ' The second dimension is npndimx, the largest weighted-point count pndim has seen
-        ' across all selected files. npndimx is reset only at the first selection (15022).
+        ' across all selected files. npndimx is reset only when the first file is chosen.
         ReDim coordnth(elem2, npndimx, 3)
 15470:
         ii = 0
@@ -482,6 +489,7 @@ Module FUSIONZ
             ' jj restarts at 1 for each file, because calcnumpos1(nbc, jj) addresses that
             ' file's own .xy layout from its own curve count.
             jj = 1
+            nrpnd = 0
 15670:
             For k = 1 To nbc
 15675:
@@ -520,7 +528,7 @@ Module FUSIONZ
 15730:
                 Next xy
                 For xycom = 1 To npnd(ii)
-                    tmpp2 = fget(0, 4 + numdep, xycom, 0, 7, "r")
+                    tmpp2 = fget(0, 4 + numdep, nrpnd + xycom, 0, 7, "r")
                     coordnth(ii, kk, 1) = fiche7.pabsci
                     coordnth(ii, kk, 2) = fiche7.pondsti
                     ' Record numbers of weighted points are shifted by the points of every
@@ -529,6 +537,7 @@ Module FUSIONZ
                     coordnth(ii, kk, 3) = fiche7.nureci + nopm
                     kk = kk + 1
                 Next xycom
+                nrpnd = nrpnd + npnd(ii)
 15740:
                 ii = ii + 1
 15750:
