@@ -153,8 +153,8 @@ Friend Class Feuille1
 855:        nbcpila = nbcpi(inst)
 
 860:        For doss = 1 To nbcpila
-                tblongsa(doss) = mylenames(doss, inst)
-                tabnumca(doss) = mycols(doss, inst)
+                tblongsa(doss) = mylenames(tf(doss), inst)
+                tabnumca(doss) = mycols(tf(doss), inst)
             Next doss
 
 870:        For doss = 1 To 2501
@@ -217,7 +217,7 @@ L2:
         ' skipped and the event is marked handled. KeyPreview is True, so the form sees keys
         ' before its controls.
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
-        generic_keypress(CShort(KeyAscii))
+        generic_keypress(KeyAscii)
         If KeyAscii > 0 Then
             image_keypress(CShort(KeyAscii))
         End If
@@ -483,6 +483,7 @@ L2:
         End If
 
 802:    If testkit(4) Then
+            If mystatus = 0 Then pclose(5)
             Exit Sub
         End If
 
@@ -513,7 +514,7 @@ L2:
 
                         For KJ = 1 To coreg
 
-                            If tune(5, 1) = 0 And tabc(coreg) = 0 Then
+                            If tune(5, 1) = 0 And tabc(KJ) = 0 Then
 
                                 tune(5, 1) = .tuni9
 
@@ -1060,7 +1061,7 @@ kjfin:
 
                 vjv = inst
 
-                permy = permy / scale_factors(inst)
+                If capzone <> "O" Or pzone <> "O" Then permy = permy / scale_factors(inst)
 
                 ' Clears the previous readout before the new text is drawn.
                 f1imag2.cls_img(191, vjv)
@@ -1537,7 +1538,7 @@ kjfin:
                                 End If
 
                                 If Math.Sin(ryxz) <> 0 Then
-                                    ycr4 = Math.Abs((-(permy - pc16(see, 2)) / eyy(see) - epsilon) / Math.Sin(ryxz))
+                                    ycr4 = Math.Abs((-(permy - pc16(see, 2)) / eyy(see) - epslon(see)) / Math.Sin(ryxz))
                                 Else
                                     ycr4 = 0
                                 End If
@@ -1593,7 +1594,7 @@ kjfin:
                                 ryxq = Math.Exp(-(Y - pvee(see)) / eyy(see) * -1)
                             End If
                         Else
-                            If (Y - pvee(see)) < (0.0005 * resov) Then
+                            If Math.Abs(Y - pvee(see)) < (0.0005 * resov) Then
                                 If aproxar(see) = "o" Then
                                     ryxq = 1
                                 Else
