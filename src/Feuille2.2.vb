@@ -184,6 +184,7 @@ Partial Friend Class Feuille2
 	Private Sub Feuille2_FormClosing(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
     Dim reasons As System.Windows.Forms.CloseReason = eventArgs.CloseReason
     Dim mig_unload_mode As String
+    Dim reshown As Boolean = False
     ' When testpfm("frm") is 1 the real Windows close reason is used; otherwise the mode stored
     ' earlier in f2_unloadmode decides.
     If testpfm("frm") = 1 Then : mig_unload_mode = mig_frm_close(reasons, 2) : Else : mig_unload_mode = mig_frm_close(f2_unloadmode, 2) : End If
@@ -191,7 +192,7 @@ Partial Friend Class Feuille2
       Case 6 : Call proxdye(Me)
       ' 99 hides the window and reopens it modally when spfm is 0; with any other spfm the close
       ' is cancelled.
-      Case 99 : If spfm = 0 Then : Me.Hide() : Call drz_showmodal(2, 0, 0) : Else : eventArgs.Cancel = True : End If
+      Case 99 : If spfm = 0 Then : Me.Hide() : Call drz_showmodal(2, 0, 0) : reshown = True : Else : eventArgs.Cancel = True : End If
     End Select
     ' Closing goes ahead only when varqitx is "o" or the close was requested by code; every other
     ' close is cancelled here.
@@ -199,7 +200,7 @@ Partial Friend Class Feuille2
     Else
       eventArgs.Cancel = True
     End If
-    MyBase.Dispose() : Call frm_dispose(2)
+    If Not eventArgs.Cancel AndAlso Not reshown Then MyBase.Dispose() : Call frm_dispose(2)
   End Sub
 	'********************
   Private Sub Feuille2_Resize(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles Me.Resize
