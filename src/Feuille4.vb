@@ -247,7 +247,7 @@ errwillmove:
 6125:  drz_print((41), 0, mess(358, 0) & Space(1) & table & Space(1) & mess(359, 0), 0, 0)
 6130:  drz_showmodal((4), 0, 0)
 			If varquit = "O" Or varqitx = "o" Then GoTo sortie
-6140:  table_Renamed = intermed
+6140:  If intermed = "annul" Then modif = "" Else table_Renamed = intermed
 6150: 
 		End If
 6160:  dbclose()
@@ -263,7 +263,7 @@ errwillmove:
 			drz_print((41), 0, mess(360, 0), 0, 0)
 6175:  drz_showmodal((4), 0, 0)
 			If varquit = "O" Or varqitx = "o" Then GoTo sortie
-6176:  dsn = intermed
+6176:  If intermed <> "annul" Then dsn = intermed
 6177:  dbNAME(dsn)
 6178: 
 		End If
@@ -277,7 +277,7 @@ errwillmove:
 			drz_print((41), 0, mess(362, 0), 0, 0)
 6210:  drz_showmodal((4), 0, 0)
 			If varquit = "O" Or varqitx = "o" Then GoTo sortie
-6220:  raz = intermed
+6220:  If intermed <> "annul" Then raz = intermed
 6225: 
 		Else
 6230:  debsel = "o"
@@ -371,6 +371,7 @@ sortie:
 		champx(g) = champx(g) & ", " & champ2(g)
 6013: 
 		Do
+			test = ""
 			drz_cls((41), 0)
 6015:  If langue = "F" Then
 				drz_cls((41), 0)
@@ -557,7 +558,7 @@ sortie:
 6138: 
 						End If
 6140:  If IsDate(intermed) Then
-6142:  If msg2 = "autre" Then
+6142:  If datfor = "autre" Then
 6144:  msg = mess(364, 0)
 6146:  rep = showmess(0, msg, 64, mess(37, 0))
 6148: 
@@ -899,6 +900,7 @@ sortie:
 	
 	Friend Sub donnee_validate(ByRef action As Short, ByRef save As Short)
 		Dim counter As Integer
+		counter = incount()
 		Select Case action
 			Case 1
 				numrecd = 1
