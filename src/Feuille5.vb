@@ -98,7 +98,7 @@ Friend Class Feuille5
                 Feuille6.Dialogue1Print.PrinterSettings.FromPage = 1
 130:
 140:
-                Feuille6.Dialogue1Print.PrinterSettings.ToPage = amplitzmax
+                Feuille6.Dialogue1Print.PrinterSettings.ToPage = Math.Min(amplitzmax, Feuille6.Dialogue1Print.PrinterSettings.MaximumPage)
 145:
                 On Error GoTo commande2_Click_Error
 150:
@@ -347,8 +347,10 @@ varquit_label:
         '---------------------------debut _form_unload
         If testkit(1) = True Then
         End If
-        MyBase.Dispose()
-        Call frm_dispose(5)
+        If Not eventArgs.Cancel Then
+            MyBase.Dispose()
+            Call frm_dispose(5)
+        End If
     End Sub
 
     Private Sub Feuille5_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Resize
