@@ -38,6 +38,7 @@ Partial Friend Class Feuille6
             go1 = New System.Drawing.Bitmap(pixx, piyy)
         End If
         With Image1
+            If .Image Is Nothing = False Then .Image.Dispose()
             If c = 1 Then
                 .Image = goa
             Else
@@ -254,8 +255,10 @@ sortff6:
         Else
             eventArgs.Cancel = True
         End If
-        MyBase.Dispose()
-        Call frm_dispose(6)
+        If eventArgs.Cancel = False Then
+            MyBase.Dispose()
+            Call frm_dispose(6)
+        End If
     End Sub
     Private Sub Feuille6_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Resize
         ' A minimized form gets no layout, only the state 0.
@@ -409,7 +412,7 @@ sortff6:
                 spf = ((resoh / 8) * spa1 - VB.Len(mess(703, 0))) / 2
                 Call drz_print(dpj, 0, mess(703, 0), 0, spf)
                 size = ((resoh / 8) * spa1 - VB.Len(Space(2) & mess(702, 0))) / 2
-                Call drz_print(dpj, 0, mess(702, 0), 0, size)
+                Call drz_print(dpj, 0, Space(2) & mess(702, 0), 0, size)
             End If
         End If
         Exit Sub
