@@ -244,10 +244,12 @@ rebase:
             Loop
             ' For example, "2,3" gives cumy(1) = 2 and cumy(2) = 3, so cumyf(2) and cumyf(3) are
             ' set to 1.
+            System.Array.Clear(cumyf, 0, cumyf.Length)
             For i = 1 To UBound(cumy)
                 cumyf(cumy(i)) = 1
             Next i
         Else
+            System.Array.Clear(cumyf, 0, cumyf.Length)
             cumyf(1) = 1
         End If
 
