@@ -148,15 +148,17 @@ Partial Friend Class Feuille7
                 If resoh = 0 Or screenv2 = 0 Then
 21232:
                     chaine = dinputbox(mess(411, 0), mess(412, 0), "640", 0, 0)
-                    If testkit(3) Then Exit Sub
+                    If testkit(3) Then pclose(5) : Exit Sub
                     If chaine = "" Then
                         If showmess(1, mess(97, 0), 36, mess(98, 0)) = 6 Then GoTo 21232
                         repet = repet + 1
+                        pclose(5)
                         Exit Sub
                     End If
                     If Not isi13numerik(chaine) Then
                         If showmess(1, mess(97, 0), 36, mess(98, 0)) = 6 Then GoTo 21232
                         repet = repet + 1
+                        pclose(5)
                         Exit Sub
                     End If
                     resoh = CShort(chaine)
@@ -166,26 +168,30 @@ Partial Friend Class Feuille7
                         If showmess(1, mess(9, 0), 36, mess(98, 0)) = 6 Then GoTo 21232
                         varquit = "O"
                         repet = repet + 1
+                        pclose(5)
                         Exit Sub
                     End If
 21233:
-                    chaine2 = CStr(CShort(dinputbox(mess(413, 0), mess(412, 0), "8", 0, 0)))
-                    If chaine2 = "0" Then
+                    chaine2 = dinputbox(mess(413, 0), mess(412, 0), "8", 0, 0)
+                    If chaine2 = "" Or chaine2 = "0" Then
                         If showmess(1, mess(97, 0), 36, mess(98, 0)) = 6 Then GoTo 21233
                         repet = repet + 1
+                        pclose(5)
                         Exit Sub
                     End If
                     If Not isi13numerik(chaine2) Then
                         If showmess(1, mess(97, 0), 36, mess(98, 0)) = 6 Then GoTo 21233
                         repet = repet + 1
+                        pclose(5)
                         Exit Sub
                     End If
-                    screenv2 = CSng(chaine2)
+                    screenv2 = CShort(chaine2)
                     ' Screen sizes from 8 to 12 inclusive are accepted.
                     If screenv2 < 8 Or screenv2 > 12 Then
                         If showmess(1, mess(9, 0), 36, mess(98, 0)) = 6 Then GoTo 21233
                         varquit = "O"
                         repet = repet + 1
+                        pclose(5)
                         Exit Sub
                     End If
                 End If
@@ -195,15 +201,17 @@ Partial Friend Class Feuille7
                     If mportrait = "*" Then
 21234:
                         chaine3 = dinputbox(mess(904, 0), mess(412, 0), "A4 ou/or A4r", 0, 0)
-                        If testkit(3) Then Exit Sub
+                        If testkit(3) Then pclose(5) : Exit Sub
                         If chaine3 = "" Then
                             If showmess(1, mess(97, 0), 36, mess(98, 0)) = 6 Then GoTo 21234
                             repet = repet + 1
+                            pclose(5)
                             Exit Sub
                         End If
                         If UCase(chaine3) <> "A4" And UCase(chaine3) <> "A4R" Then
                             If showmess(1, mess(97, 0), 36, mess(98, 0)) = 6 Then GoTo 21234
                             repet = repet + 1
+                            pclose(5)
                             Exit Sub
                         End If
                         ' The comparison ignores case: "A4" gives "po" and "A4R" gives "pa".
