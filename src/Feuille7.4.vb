@@ -209,8 +209,10 @@ Partial Friend Class Feuille7
 		Else
 		End If
 		
-		Me.Dispose()
-		frm_dispose(7)
+		If Not eventArgs.Cancel Then
+			Me.Dispose()
+			frm_dispose(7)
+		End If
 	End Sub
 	
 	Private Sub histsns()
