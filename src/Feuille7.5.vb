@@ -182,6 +182,7 @@ choixfait:
             ' 0.
             f1imag2.ivisible(-1, 0)
             Texte1.Text = prevmsg & q & permmsg & q & mess(1008, 0)
+            Texte1.ForeColor = ColorTranslator.FromOle(elt1)
         End If
     End Sub
 
