@@ -201,9 +201,10 @@ Partial Friend Class Feuille7
                 If spelh3d(inst) = "" Then
                     spelh3d(inst) = leter
                 Else
-                    ' A one-character value is replaced whole by the new letter.
+                    ' A one-character value is replaced whole by the new letter, except a lone B,
+                    ' which is kept in second place.
                     If Len(spelh3d(inst)) = 1 Then
-                        spelh3d(inst) = leter
+                        If spelh3d(inst) = "B" Then spelh3d(inst) = leter & "B" Else spelh3d(inst) = leter
                     Else
                         ' Only the first character is replaced and any B in second place is kept,
                         ' e.g. "HB" with leter "E" gives "EB".
