@@ -211,7 +211,8 @@ err_combo2_Click:
 		'
 		''
 		If ncheckz = 0 Then
-			' ncheckz is 0 only on the first click, since it is Static and only ever increases.
+			' ncheckz is 0 only on the first click of a batch, since it is Static and is set back
+			' to 0 when a batch finishes.
 			' That click sets up reading of the abscissa.
 			nbpoints = ""
 			nbajout = ""
@@ -231,14 +232,14 @@ L0:
 L1:
         xj = gridval
         If xj = "" Then
-            If showmess(1, mess(4, 0), 49, mess(99, 0)) = 1 Then GoTo L0
+            If showmess(1, mess(4, 0), 49, mess(99, 0)) = 1 Then Exit Sub
             varquit = "O"
             repet = repet + 1
             Exit Sub
         End If
         If (isi13numerik(xj) = False) Then
             If showmess(1, mess(8, 0), 36, mess(98, 0)) = 6 Then
-                GoTo L0
+                Exit Sub
             Else
                 GoTo L8
             End If
@@ -451,10 +452,6 @@ L7:
         fiche.ordpnt = nop(nbc)
         ' calcnumpos1 turns the curve and point number into the position of the record in file 1.
         nr2kren = calcnumpos1(nbc, numrec)
-        FilePut(1, fiche, nr2kren)
-        nopi2 = nopi2 + 1
-        rajou = rajou + 1
-        Call ef_update(1, -1)
         FileGet(3, fiche3, 1)
         ' The filter mark is recorded only when filtering is on, on the X axis, and ascp of
         ' filposi is at least 45. The last digit of a non-zero filrcord becomes the point's mark.
@@ -465,6 +462,10 @@ L7:
             End If
             fiche3.filpnti = fiche.absc
         End If
+        FilePut(1, fiche, nr2kren)
+        nopi2 = nopi2 + 1
+        rajou = rajou + 1
+        Call ef_update(1, -1)
         FilePut(3, fiche3, 1)
         Call ef_update(3, -1)
         emptyl = "n"
@@ -570,6 +571,7 @@ L7:
             Me.Text4.BackColor = System.Drawing.ColorTranslator.FromOle(nz)
             Text4.Text = ""
             Text5.BackColor = System.Drawing.ColorTranslator.FromOle(nz)
+            ncheckz = 0
         End If
         Exit Sub
 L8:
@@ -1256,6 +1258,7 @@ L0:     av = dinputbox(mess(712, 0), mess(713, 0), "1", 0, 0)
                     Call drz_showmodal(8, 0, 0)
                 Else
                     eventArgs.Cancel = True
+                    Exit Sub
                 End If
             End If
         ElseIf retour = "code" Then
@@ -1443,7 +1446,7 @@ suite:
         End If
         majsize(0)
         '
-        If tra > 1 Then
+        If tra > 0 Then
             Commande11.Enabled = True
             Commande12.Enabled = True
         Else
