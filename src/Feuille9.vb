@@ -140,7 +140,7 @@ Partial Friend Class Feuille9
     Private Sub Fichier1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Fichier1.SelectedIndexChanged
 
         'UPGRADE_WARNING: Impossible de résoudre la propriété par défaut de l'objet curf9selections.fil. Cliquez pour plus d'informations.
-        curf9selections.fil = Fichier1.Items.Item(Fichier1.SelectedIndex)
+        If Fichier1.SelectedIndex >= 0 Then curf9selections.fil = Fichier1.Items.Item(Fichier1.SelectedIndex)
 
     End Sub
 
