@@ -1570,6 +1570,10 @@ quitter:
                 ' of maximum 5 gives records 4001 to 6000.
                 g2 = Int(PRINCIPZ.numrec * (Feuille8.slider1.Value / Feuille8.slider1.Maximum))
                 s = g2 - 1999
+                If s < 1 Then
+                    s = 1
+                    If PRINCIPZ.numrec < 2000 Then g2 = PRINCIPZ.numrec Else g2 = 2000
+                End If
                 sldcons()
 
                 s1 = 0
@@ -2439,7 +2443,7 @@ quitter:
 
         Dim ctr1 As Short, pontra As Short, rf As Short, icb As Short
         Dim valuw As Single, axe As Single, vaux As Single
-        Dim i10 As Integer, i11 As Integer, y6w As Integer, i12 As Integer, ipos As Integer, irec As Integer
+        Dim i10 As Integer, i11 As Integer, y6w As Integer, i12 As Integer, ipos As Integer, irec As Integer, nrw As Integer
         Dim motif As String
 
         If Feuille8.Grid1.Col <> 5 Then
@@ -2448,7 +2452,7 @@ quitter:
         End If
 
         Feuille8.Grid1.Col = 0
-        PRINCIPZ.numrec = Feuille8.Grid1.Text
+        nrw = Feuille8.Grid1.Text
 
         Feuille8.Grid1.Col = 1
         vaux = CSng(Feuille8.Grid1.Text)
@@ -2482,7 +2486,7 @@ quitter:
                 rf = PRINCIPZ.fget(0, 7, 0, i10, 7, "r")
 
                 If vaux > PRINCIPZ.fiche7.pabsci Then
-                    i12 = i10 + 1
+                    i12 = i10 - PRINCIPZ.npndc(pontra) + 2
                     Exit For
                 End If
 
@@ -2510,7 +2514,7 @@ quitter:
             PRINCIPZ.npndc(icb) = PRINCIPZ.npndc(icb) + 1
         Next
 
-        PRINCIPZ.fiche7.nureci = PRINCIPZ.numrec
+        PRINCIPZ.fiche7.nureci = nrw
         PRINCIPZ.fiche7.numcorbi = pontra
         PRINCIPZ.fiche7.pabsci = vaux
 
@@ -2824,9 +2828,6 @@ quitter:
             Exit Sub
         End If
 
-        Feuille8.Grid1.Col = 0
-        PRINCIPZ.numrec = CInt(Feuille8.Grid1.Text)
-
         Feuille8.Grid1.Col = 1
         lax = Feuille8.Grid1.Text
 
@@ -2843,7 +2844,7 @@ quitter:
 
         If PRINCIPZ.showmess(1, MESSAGIZ.mess(1122, 0) & faut & "-" & tr & MESSAGIZ.mess(287, 0), 36, "information") = vbNo Then Exit Sub
 
-        faut1 = 1
+        faut1 = 0
 
         If PRINCIPZ.numpnd > 0 Then
             ' The weights of curve faut occupy records npndc(faut) to npndc(faut) + npnd(faut) - 1
@@ -2858,6 +2859,8 @@ quitter:
 
             Next
 
+            If faut1 = 0 Then Exit Sub
+
             faut3 = faut1
 
             For refaut = faut3 + 1 To PRINCIPZ.numpnd
@@ -2865,6 +2868,8 @@ quitter:
                 FilePut(7, PRINCIPZ.fiche7, refaut - 1)
             Next
         End If
+
+        If faut1 = 0 Then Exit Sub
 
         PRINCIPZ.npnd(faut) = PRINCIPZ.npnd(faut) - 1
         PRINCIPZ.numpnd = PRINCIPZ.numpnd - 1
@@ -2905,7 +2910,7 @@ quitter:
 
         Dim attn As Short
         Dim nuo2 As Short, nu112 As Short, i10 As Short
-        Dim squ As String, spw As String, spw2 As String
+        Dim squ As String, spw As String, spw2 As String, snr As String
         Dim y3 As Integer, i8 As Integer, i11 As Integer
         Dim icp As Short, icp1 As Short
 
@@ -3014,9 +3019,16 @@ quitter:
                 Case vbNo
 
                     ' No lets the user type the number of the record to update.
-                    i8 = CInt(MESSAGIZ.dinputbox(MESSAGIZ.mess(720, 0), MESSAGIZ.mess(718, 0), "0", 0, 0))
+                    snr = MESSAGIZ.dinputbox(MESSAGIZ.mess(720, 0), MESSAGIZ.mess(718, 0), "0", 0, 0)
 
                     If PRINCIPZ.testkit(3) Then Exit Sub
+
+                    If snr = "" Or PRINCIPZ.isi13numerik(snr) = False Then
+                        attn = PRINCIPZ.showmess(0, MESSAGIZ.mess(118, 0), 32, MESSAGIZ.mess(98, 0))
+                        Exit Sub
+                    End If
+
+                    i8 = CInt(snr)
 
                     y3 = CENTERZ.calcnumpos1(PRINCIPZ.nbc, i8)
 
