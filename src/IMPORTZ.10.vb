@@ -26,9 +26,9 @@ Partial Module IMPORTZ
 				' Int rounds down, so -2.5 becomes -3, not -2.
 				locv = Int(rs.Fields(pof).Value)
 			Case 7
-				' CInt rounds to the nearest whole number, with halves going to the even one, so a
-				' time of day can push the count up a day: 45000.75 gives 45001.
-				locv = CInt(rs.Fields(pof).Value.toOADate)
+				' Int drops the time of day, so the count stays on the same day: 45000.75 gives
+				' 45000.
+				locv = Int(rs.Fields(pof).Value.toOADate)
 			Case 5
 				locv = rs.Fields(pof).Value
 			Case 6
@@ -46,11 +46,11 @@ Partial Module IMPORTZ
 			Case 129
 				locv = CDbl(rs.Fields(pof).Value)
 			Case 133
-				locv = CInt(rs.Fields(pof).Value.ToString)
+				locv = Int(rs.Fields(pof).Value.toOADate)
 			Case 134
 				locv = 0
 			Case 135
-				locv = timestamptodate(Str(rs.Fields(pof).Value))
+				locv = timestamptodate(Format(rs.Fields(pof).Value, "yyyyMMdd"))
             Case 205
                 locv = 0
             Case 201
