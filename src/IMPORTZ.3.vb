@@ -923,8 +923,10 @@ err_:
                 Resume Next
             Case 3041, 3049 ' erreur de fichier main
                 mess = MESSAGIZ.mess(468, 0)
+                i = PRINCIPZ.showmess(0, mess, vbApplicationModal + vbCritical, MESSAGIZ.mess(454, 0))
             Case 91 '  pas trouvé de table
                 mess = MESSAGIZ.mess(813, 0)
+                i = PRINCIPZ.showmess(0, mess, vbApplicationModal + vbCritical, MESSAGIZ.mess(454, 0))
             Case 175
                 k = PRINCIPZ.showmess(1, ErrorToString() & MESSAGIZ.mess(453, 0), vbQuestion + vbAbortRetryIgnore, MESSAGIZ.mess(454, 0))
                 If k = vbAbort Then Resume 890
@@ -948,7 +950,7 @@ err_:
         End Select
 
 890:
-        ' Every way out, including the errors that only set mess, closes the database and leaves
+        ' Every way out, including the errors that only show mess, closes the database and leaves
         ' through sortie with varquit set.
         dbNAME("")
         dbclose()
