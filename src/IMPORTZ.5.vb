@@ -617,6 +617,7 @@ gesterror:
 				Resume Next
 			Case Else
 				message = ""
+		End Select
 				' Yes clears finsel, unloads the form and resumes at 882, which clears the error
 				' state before restarting the import. No resumes at the shared cleanup.
 				If showmess(1, ErrorToString() & Space(1) & message & Space(1) & mess(469, 0) & msgplus & Space(1) & "; " & mess(101, 0), 20, mess(454, 0)) = MsgBoxResult.Yes Then
@@ -627,7 +628,6 @@ gesterror:
 				Else
 					Resume 890
 				End If
-		End Select
 		
 890: 	Feuille10.Adodc1.ConnectionString = ""
 		' Reached both after a successful import and after declining a restart.
