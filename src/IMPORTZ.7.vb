@@ -138,6 +138,7 @@ Partial Module IMPORTZ
 									If isi13numerik(jour1) Then
 										jour(f, limi1, ijl) = CShort(jour1)
 										an(f, limi1, ijl) = CShort(Right(jx, 4))
+									Else
 										jour1 = Left(Right(jx, 3), 1)
 										If isi13numerik(jour1) Then
 											jour(f, limi1, ijl) = CShort(jour1)
@@ -189,12 +190,14 @@ Partial Module IMPORTZ
                     If isi13numerik(an1) Then
                         an(f, limi1, ijl) = CShort(an1)
                     Else
-                        an1 = Left(jx, 2)
+                        an1 = Left(jx, 3)
                         If isi13numerik(an1) Then
                             an(f, limi1, ijl) = CShort(an1)
-                            an1 = Left(jx, 3)
+                        Else
+                            an1 = Left(jx, 2)
                             If isi13numerik(an1) Then
                                 an(f, limi1, ijl) = CShort(an1)
+                            Else
                                 an1 = Left(jx, 1)
                                 If isi13numerik(an1) Then
                                     an(f, limi1, ijl) = CShort(an1)
@@ -329,7 +332,7 @@ val3:
                     drz_cls(41, 0)
                 End If
             Loop
-            If chekinteger(intermed, 1, iu) = "ok" Then
+            If chekinteger(intermed, début(g), ii) = "ok" Then
                 fin(g) = CInt(intermed)
             Else
                 GoTo val3
