@@ -9,10 +9,12 @@ Partial Module IMPORTZ
     ''' </summary>
     Function sellevel() As Short
         Dim chaine As String
+        Dim garde As Boolean
 
         Do
             Feuille4.Hide()
-            drz_cls(41, 0)
+            If Not garde Then drz_cls(41, 0)
+            garde = False
             Feuille4.Texte1.Text = ""
 
             ' sele must index champ, and g must index both requete and numfield.
@@ -51,6 +53,7 @@ Partial Module IMPORTZ
                     drz_print(41, 0, chaine, 0, 0)
                     chaine = mess(378, 0)
                     drz_print(41, 0, chaine, 0, 0)
+                    garde = True
                     Continue Do
                 End If
                 ' Column 1 of numfield holds X, column 2 holds Y.
@@ -65,6 +68,7 @@ Partial Module IMPORTZ
                     drz_print(41, 0, chaine, 0, 0)
                     chaine = mess(379, 0)
                     drz_print(41, 0, chaine, 0, 0)
+                    garde = True
                     Continue Do
                 End If
                 numfield(g, 2) = inordpositionef(champ(sele))
@@ -72,6 +76,8 @@ Partial Module IMPORTZ
             ' Any answer other than X or Y, in either case, repeats the dialog.
             If UCase(intermed) <> "X" And UCase(intermed) <> "Y" Then
                 chaine = mess(380, 0)
+                drz_print(41, 0, chaine, 0, 0)
+                garde = True
             Else
                 Exit Do
             End If
