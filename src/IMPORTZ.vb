@@ -437,7 +437,7 @@ Fin:    invaluf = 0#
                         Case 202
                             intype = "null-terminated Unicode character string" '       DBTYPE_WSTR + DBTYPE_BYREF A 4-byte pointer to a String
                         Case 130
-                            intype = "null"
+                            intype = "null-terminated Unicode character string (DBTYPE_WSTR)"
                     End Select
             End Select
         End If
@@ -453,8 +453,8 @@ Fin:    invaluf = 0#
                     insize = dao_rs.Fields(po).Size
                 Case "ado" 'Excel
                     ' DefinedSize is an Integer but the result is a Short. A size above 32767 does
-                    ' not fit, and the conversion raises because there is no error handler.
-                    insize = rs.Fields(po).DefinedSize 'Propriétés Size,DefinedSize Type:Integer Owner:Field
+                    ' not fit, so it is reported as Short.MaxValue.
+                    insize = CShort(Math.Min(rs.Fields(po).DefinedSize, CInt(Short.MaxValue))) 'Propriétés Size,DefinedSize Type:Integer Owner:Field
             End Select
         End If
     End Function
