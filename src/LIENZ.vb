@@ -190,6 +190,8 @@ passfich2:
                 GoTo passfich2
             Else
                 Feuille9.Hide()
+                varbak = "o"
+                Exit Sub
             End If
 
         End If
@@ -459,8 +461,17 @@ passliaison2:
                     End If
                 Next col
 
+                If ddetexte = "" OrElse chekinteger(ddetexte, 1, ddenumappli) <> "ok" Then
+                    If showmess(1, mess(337), 36, mess(98)) = 7 Then
+                        Exit Sub
+                    Else
+                        GoTo passliaison2
+                    End If
+                End If
                 i = CShort(ddetexte)
 
+                nomap = ""
+                applic = ""
                 timeout = selbranch(ddeapplicats(i), nomap, applic)
             Else
                 Exit Sub
@@ -690,10 +701,18 @@ passfic:
             'récupération d'un extrait de la grille principale
 5655:       curcol = 104 + (nbc1 * 62) + 2 + (nopi2 - 1) * 30
             newcol = 104 + (nbc * 62) + 2 + (nopi2 - 1) * 30
-            For rang = 1 To nopi2
-                FileGet(1, fiche, curcol - (rang - 1) * 30)
-                FilePut(1, fiche, newcol - (rang - 1) * 30)
-            Next rang
+            ' A shrinking curve table copies from the first record forward instead.
+            If nbc > nbc1 Then
+                For rang = 1 To nopi2
+                    FileGet(1, fiche, curcol - (rang - 1) * 30)
+                    FilePut(1, fiche, newcol - (rang - 1) * 30)
+                Next rang
+            Else
+                For rang = nopi2 To 1 Step -1
+                    FileGet(1, fiche, curcol - (rang - 1) * 30)
+                    FilePut(1, fiche, newcol - (rang - 1) * 30)
+                Next rang
+            End If
         End If
 5665:   FilePut(3, fiche3, 1)
         ef_update(3)
@@ -928,6 +947,7 @@ passlnk0:
 540000: dialog_fileaction(2, 2, "", nom1, filtr, fhandle, "xy", srpath1)
 
         linknomaj()
+        If varbak = "o" Then Exit Sub
 
         'modif 20060416
 passlnk1:
@@ -1100,7 +1120,7 @@ passinput4:
                     Exit Sub
                 End If
             End If
-            If chekinteger(valu2, 1, 2147483647) <> "ok" Then
+            If chekinteger(valu2, 1, 32767) <> "ok" Then
                 If showmess(1, mess(337), 36, mess(98)) = 7 Then
                     Call sortie1()
                     Exit Sub
@@ -1403,7 +1423,7 @@ passcorb1:
                 Case Else
                     z = showmess(0, mess(498), 64, mess(11))
 
-                    item1 = ddetexte & "c2"
+                    item1 = ddetexte & "c5"
             End Select
 
 passcorb5:
@@ -1580,6 +1600,7 @@ passinput9:
 			If varbak = "o" Then
 				' 5062 tells proglink to restart at the label that clears the text fields.
 				user_interax = 5062
+				varbak = ""
 				GoTo user2
 			End If
 		End If
