@@ -47,7 +47,7 @@ Module LINRELAT
 		Dim xa, xb As Single
 		Dim xpartip, ypartip As Single
 		Dim startx, starty As Single
-		Dim pasx, pasy As Integer
+		Dim pasx, pasy As Single
 		Dim hss As String = ""
 		Dim j1 As String = ""
 
@@ -136,7 +136,7 @@ Module LINRELAT
 
 			End If
 		Next
-
+		maxpt = maxxpt
 1950:
 		' limi counts how many blocks of 32766 points coord needs, and maxpt is capped at that
 		' block size.
@@ -194,7 +194,7 @@ Module LINRELAT
 				' attention i doit commencer à 1 pour j ' ....
 2010:            If usefil = "n" Then
 					' Without the filter, every point is stored. With it, only points flagged "o"
-					' are stored, and the other slots keep the zero left by ReDim.
+					' are stored, one after another from index 1.
 					coord(f, limi1, ijl, 1) = fiche.absc
 					coord(f, limi1, ijl, 2) = fiche.ordo
 
@@ -205,8 +205,14 @@ Module LINRELAT
 						jtab = k
 						il = limi1
 					End If
-					coord(f, limi1, ijl, 1) = fiche.absc
-					coord(f, limi1, ijl, 2) = fiche.ordo
+					If k > 32766 Then
+						B = modnlg(B, k, jtabc)
+					Else
+						jtabc = k
+					End If
+					coord(f, B, jtabc, 1) = fiche.absc
+					coord(f, B, jtabc, 2) = fiche.ordo
+					k = k + 1
 				End If
 			Next i
 		Next f
@@ -334,8 +340,8 @@ Module LINRELAT
 
 					GoTo 2076
 				End If
-				' CInt rounds a fractional step to an integer.
-				pasx = CInt(intermed)
+				' CSng keeps a fractional step as entered.
+				pasx = CSng(intermed)
 			Else
 
 				GoTo 2076
@@ -362,7 +368,7 @@ Module LINRELAT
 				If CSng(intermed) > System.Math.Abs(y2 - y1) Then
 					GoTo 2078
 				End If
-				pasy = CInt(intermed)
+				pasy = CSng(intermed)
 			Else
 
 				GoTo 2078
@@ -445,7 +451,13 @@ Module LINRELAT
 				If newfn(10, 2) = 0 Then testnopn = opnfn(10, "")
 			End If
 3060:
+			limi1 = 1
 			For i = 1 To fil(f)
+				If i > 32766 Then
+					limi1 = modnlg(limi1, i, ijl)
+				Else
+					ijl = i
+				End If
 3070:
 				For itab = 1 To xi 'pour
 					' points donnés verifie si ils sont dans l'intervalle
@@ -455,19 +467,19 @@ Module LINRELAT
 						' takes its upper bound. This way a point lying exactly on y2 is still
 						' counted.
 						If jtab < yi Then
-							itab1 = coord(f, limi1, i, 2) < ypartip + pasy * jtab
+							itab1 = coord(f, limi1, ijl, 2) < ypartip + pasy * jtab
 						Else
-							itab1 = coord(f, limi1, i, 2) <= ypartip + pasy * jtab
+							itab1 = coord(f, limi1, ijl, 2) <= ypartip + pasy * jtab
 						End If
-						itab2 = coord(f, limi1, i, 2) >= ypartip + pasy * (jtab - 1)
+						itab2 = coord(f, limi1, ijl, 2) >= ypartip + pasy * (jtab - 1)
 						' Same rule on X. The last class includes its upper edge, so the point at
 						' x2 falls in class xi.
 						If itab < xi Then
-							jtab1 = coord(f, limi1, i, 1) < xpartip + pasx * itab
+							jtab1 = coord(f, limi1, ijl, 1) < xpartip + pasx * itab
 						Else
-							jtab1 = coord(f, limi1, i, 1) <= xpartip + pasx * itab
+							jtab1 = coord(f, limi1, ijl, 1) <= xpartip + pasx * itab
 						End If
-						jtab2 = coord(f, limi1, i, 1) >= xpartip + pasx * (itab - 1)
+						jtab2 = coord(f, limi1, ijl, 1) >= xpartip + pasx * (itab - 1)
 
 						' 12.9 corrigé
 3090:
@@ -524,8 +536,8 @@ Module LINRELAT
 						' each one is logged to the report file with its block and index.
 						noaffect(m) = noaffect(m) + 1
 						If debogview = 0 Then
-							newfprint(10, "courbe : " & f & " point : " & limi1 & ";" & i & " ordinate : " & coord(f, limi1, i, 2))
-							newfprint(10, "courbe : " & f & " point : " & limi1 & ";" & i & " abscissae : " & coord(f, limi1, i, 1))
+							newfprint(10, "courbe : " & f & " point : " & limi1 & ";" & i & " ordinate : " & coord(f, limi1, ijl, 2))
+							newfprint(10, "courbe : " & f & " point : " & limi1 & ";" & i & " abscissae : " & coord(f, limi1, ijl, 1))
 						End If
 					End If
 				Else 'idem pour >max
@@ -539,8 +551,8 @@ Module LINRELAT
 3170:
 						noaffect(m) = noaffect(m) + 1
 						If debogview = 0 Then
-							newfprint(10, "courbe : " & f & " point : " & limi1 & ";" & i & " ordinate : " & coord(f, limi1, i, 2))
-							newfprint(10, "courbe : " & f & " point : " & limi1 & ";" & i & " abscissae : " & coord(f, limi1, i, 1))
+							newfprint(10, "courbe : " & f & " point : " & limi1 & ";" & i & " ordinate : " & coord(f, limi1, ijl, 2))
+							newfprint(10, "courbe : " & f & " point : " & limi1 & ";" & i & " abscissae : " & coord(f, limi1, ijl, 1))
 						End If
 					End If
 				End If
