@@ -632,7 +632,7 @@ com223:             drz_currenty(11, 0, wxi(0, nu, curSM, "y"), 0, 0)
         ' Resets the ranges on every pass. "annul" during range entry goes back to the
         ' orientation question, so the range list starts afresh.
         ReDim rivar(1), rivar2(1)
-1260:       If girm = 3 Or girm = 5 Then
+1260:       If girm = 3 Or girm = 6 Then
 1270:           udrzload()
             Texte1 = concatext(1, mess(233, 1))
             antwort = "n"
@@ -690,7 +690,7 @@ com223:             drz_currenty(11, 0, wxi(0, nu, curSM, "y"), 0, 0)
 1470:       If girm = 1 Or girm = 6 Then
             ' girm selects the sections: 1 general data, 2 curve table, 3 points, 4 comments,
             ' 5 variable names, 6 all of them. Point ranges are asked for only when girm is 3
-            ' or 5.
+            ' or 6.
             print_gal()
         End If
 1580:       If girm = 2 Or girm = 6 Then
