@@ -2046,7 +2046,7 @@ Partial Module MESSAGIZ
                     messa = "This module is of use to determine a linear relation between two discrete variables (or qualitative variables) taking into account the associated quantities  : example criteria pound and size of the pupils in a classroom, these criteria being identified by intervals ; you will have firstly to enter the number of intervals, mean values of these intervals and the quantities observed in the sample"
 
                 Case 594 'regpoly
-                    messa = "Voulez-vous utiliser un fichier de données existant (les fichiers de ce module sont du type 'racine.lin' ou 'racine.xy')?"
+                    messa = "Do you want to use an existing data file (files read by this module are of 'root.lin' or 'root.xy' type) ?"
 
 
                 Case 595 'regpoly
