@@ -544,7 +544,7 @@ Partial Module MESSAGIZ
                     chaine = "Sélection répertoire"
 
                 Case 1394
-                    chaine = "Erreur dans & q$ & la définition des paramêtres de l'impression ou & q$ & fichier d'impression ou imprimante non accessible ou & q$ & appels de méthode graphiques"
+                    chaine = "Erreur dans" & q & "la définition des paramêtres de l'impression ou" & q & "fichier d'impression ou imprimante non accessible ou" & q & "appels de méthode graphiques"
 
                 Case 1395
                     ' The folder path is read on every call, so it follows the current user's
