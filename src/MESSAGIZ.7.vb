@@ -209,7 +209,7 @@ Partial Module MESSAGIZ
             Case 1393
                 mess3 = "Folder selection"
             Case 1394
-                mess3 = "Error in & q$ & defining printing settings or" & q & "printing to file or printer not accessible or" & q & "call to graphical methods"
+                mess3 = "Error in" & q & "defining printing settings or" & q & "printing to file or printer not accessible or" & q & "call to graphical methods"
             Case 1395
                 ' The path is read at call time from the current user's local application data
                 ' folder, so the text differs between users.
