@@ -108,7 +108,7 @@ op3b: '26
             ' fiche12. Channel 3 holds one value per period, read as fiche13.
             popen(0, Fichier1, 2, "r", Len(fiche12), 0)
             If testkit(4) Then Exit Sub
-            popen(0, fichier2, 3, "r", Len(fiche12), 0)
+            popen(0, fichier2, 3, "r", Len(fiche13), 0)
             If testkit(4) Then Exit Sub
             singz1 = "W"
         End If
@@ -117,7 +117,7 @@ op3b: '26
             ' Linear relation also uses two channels. Channel 2 holds the dimension record
             ' fiche10. Channel 3 holds fiche11 records.
             popen(0, Fichier1, 2, "r", Len(fiche10), 0)
-            If testkit(1) Then Exit Sub
+            If testkit(4) Then Exit Sub
             popen(0, fichier2, 3, "r", Len(fiche11), 0)
             If testkit(4) Then Exit Sub
             singz1 = "Y"
@@ -531,7 +531,7 @@ p22a: '2338
         nextval = intermed
 
         '2340
-        If nextval = 0 Or nextval > fiche12.numb Then
+        If nextval < 1 Or nextval > fiche12.numb Then
             If showmess(1, mess(89, 0), vbYesNo + vbQuestion, mess(118, 0)) = vbYes Then GoTo p22a
             sortie()
             Exit Sub
@@ -852,8 +852,8 @@ p46: '3338
                 sortie()
                 Exit Sub
             End If
-            ' For "x-y", the index is dimx * y + x. With dimx = 3, "2-1" gives 5.
-            nextval = fiche10.dimx * CShort(ypart) + CShort(xpart)
+            ' For "x-y", the index is dimy * (x - 1) + y. With dimy = 3, "2-1" gives 4.
+            nextval = fiche10.dimy * (CShort(xpart) - 1) + CShort(ypart)
         Else
             '3339
             If Not IsNumeric(intermed) Then
