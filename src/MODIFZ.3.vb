@@ -98,6 +98,10 @@ Partial Module MODIFZ
 			drz_print(11 + 0, 0 + 0, texte, 0, 0)
 			texte = "17 : update of the shift of variable on axis x                                            :" & PRINCIPZ.chmano
 			drz_print(11 + 0, 0 + 0, texte, 0, 0)
+			texte = "18 : filtered axis                                                                                 :" & PRINCIPZ.axefilo
+			drz_print(11 + 0, 0 + 0, texte, 0, 0)
+			texte = "19 : number of points for the non-numerical variable                            :" & PRINCIPZ.ynumo
+			drz_print(11 + 0, 0 + 0, texte, 0, 0)
 			texte = "20 : axis for the non-numerical variable                                                 : " & PRINCIPZ.yaxo
 			drz_print(11 + 0, 0 + 0, texte, 0, 0)
 			texte = "21 : activation of extended comments (y/n)                                               :" & PRINCIPZ.xcomento
