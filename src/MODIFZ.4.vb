@@ -14,7 +14,7 @@ Partial Module MODIFZ
 		posit = InStr(intermed, "+")
 		If posit > 0 Then
 			intermed2 = Left(intermed, posit - 1)
-			intermed3 = Right(intermed, posit - 1)
+			intermed3 = Mid(intermed, posit + 1)
 			If Not isi13numerik(intermed2) Or Not isi13numerik(intermed3) Then
 				sigxio = 1
 				Exit Function
@@ -70,7 +70,7 @@ Partial Module MODIFZ
 		posit = InStr(intermed, "+")
 		If posit > 0 Then
 			intermed2 = Left(intermed, posit - 1)
-			intermed3 = Right(intermed, posit - 1)
+			intermed3 = Mid(intermed, posit + 1)
 			If Not isi13numerik(intermed2) Or Not isi13numerik(intermed3) Then
 				sigyio = 1
 				Exit Function
@@ -86,7 +86,7 @@ Partial Module MODIFZ
 				Feuille3.Commande2.Enabled = False
 				evalutext()
 				If testkit(1) Then Exit Function
-				sigyio = 1
+				sigyio = 0
 				Exit Function
 			End If
 			ithree = (ione + 1) * 10
@@ -377,7 +377,8 @@ Lab24:
 			If showmess(1, "" + mess(89, 0), 36, mess(118, 0)) = vbYes Then
 				GoTo Lab13
 			Else
-				GoTo Lab15
+				sortie()
+				Exit Sub
 			End If
 		End If
 Lab15:
@@ -452,6 +453,7 @@ Lab45:
 		' Every record from ivar2 to ivar3 inclusive receives the same text.
 		For ivar4 = ivar2 To ivar3
 			If xcom <> "1" Then
+				FileGet(4, fiche4, ivar4)
 				If repocx = "C1" Then
 					fiche4.texti = messlocx
 				End If
@@ -460,6 +462,7 @@ Lab45:
 				End If
 				FilePut(4, fiche4, ivar4)
 			Else
+				FileGet(4, fiche6, ivar4)
 				If repocx = "C1" Then
 					fiche6.texti = messlocx
 				End If
