@@ -342,7 +342,7 @@ Label59:
 					GoTo Label14
 				End If
 				
-				If Not isi13numerik(daj) Then
+				If Not isi13numerik(daj) OrElse chekinteger(daj, Short.MinValue, Short.MaxValue) <> "ok" Then
 					If showmess(1, mess(9, 0), 36, mess(118, 0)) = MsgBoxResult.Yes Then
 						GoTo Label59
 					Else
@@ -394,7 +394,7 @@ Label60:
 					GoTo Label17
 				End If
 				
-				If Not isi13numerik(dm) Then
+				If Not isi13numerik(dm) OrElse chekinteger(dm) <> "ok" Then
 					If showmess(1, mess(9, 0), 36, mess(118, 0)) = MsgBoxResult.Yes Then
 						GoTo Label60
 					Else
