@@ -261,9 +261,9 @@ miip3:
             est = showmess(0, mess(29, 0), 64, mess(99, 0)) : Rem "annuler"
             GoTo miip2
         End If
-        ' Any answer other than n or N writes the record, so only an explicit no discards the
-        ' edit.
-        If vary <> "n" And vary <> "N" Then 'enregistrement du fichier
+        ' Any answer not starting with n or N writes the record, so only an explicit no discards
+        ' the edit.
+        If LCase(Left(vary, 1)) <> "n" Then 'enregistrement du fichier
             ' The record is written back at the same position it was read from. numero2 must still
             ' hold the number used at FileGet.
             FilePut(2, fiche2, numero2)
