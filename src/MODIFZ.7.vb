@@ -767,7 +767,7 @@ RETRAIT22:
 
                 Texte1 = concatext(1, "the present value of graph title is :" & Space(1) & titro)
 
-                Texte1 = concatext(1, q & mess(71, 21)) 'pour confirmation laisser vide ; pour changement presser "entree"
+                Texte1 = concatext(1, q & mess(71, 1)) 'pour confirmation laisser vide ; pour changement presser "entree"
             End If
 
             multilin = "o"
