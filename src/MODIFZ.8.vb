@@ -97,7 +97,7 @@ udrzboucl:
         i = f7rowcol(1, r, yf7, j, n)
 
         ' j above zero is taken as the row of this point in file 7. Otherwise the user may go on
-        ' or leave, and myrow and pisuiv keep their current values.
+        ' or leave; myrow is cleared so no record is written, and pisuiv keeps its current value.
         If j > 0 Then
             myrow = j
             l = fiche7.numcorbi
@@ -113,6 +113,7 @@ udrzboucl:
             Else : pisuiv = "n"
             End If
         Else
+            myrow = 0
             If showmess(1, mess(1121, 0) & " ; " & mess(101, 0), 68, "information") = vbYes Then
             Else
                 varquit = "O" : sortie() : Exit Sub
@@ -358,7 +359,7 @@ ArchiMaj:
             GoTo udrzboucl
         End If
         yesno = noyes(intermed, "oui")
-        If yesno = "O" Then
+        If yesno = "O" And myrow > 0 Then
             ' This is the only write in the routine: every earlier edit changes only fiche7 in
             ' memory, and cancelling before here leaves the record as it was. The record goes back
             ' to row myrow, found by f7rowcol.
