@@ -170,9 +170,6 @@ Partial Module MODIFZ
 
 
 642:            fiche2.coli = g
-                ' Setting opcoli to 1 makes later runs read each curve's colour from coli instead
-                ' of its number.
-                fiche3.opcoli = 1
 
                 Call drz_forecolor(11, 0, 0)
                 Call drz_currentx(11, 0, 10, 0, 0)
@@ -194,6 +191,9 @@ Partial Module MODIFZ
                 ' The files are written only when the user agrees. Otherwise the new colour stays
                 ' in memory only.
                 If iso = "O" Then
+                    ' Setting opcoli to 1 makes later runs read each curve's colour from coli instead
+                    ' of its number.
+                    fiche3.opcoli = 1
                     FilePut(2, fiche2, f)
                     FilePut(3, fiche3, 1)
                     Call ef_update(2, -1)
