@@ -62,7 +62,7 @@ Partial Module MODIFZ
         If ascp(yaxo) = 0 Then yaxo = "n/a"
         xcomento = extxco(ascp(fiche3.xcomenti), 1)
         ' Any language other than "A" gets French labels. The comment flag is tested against "1"
-        ' here and against "X" in the English branch.
+        ' here and in the English branch.
         If langue <> "A" Then
             If xcomento <> "1" Then
                 xcomento = "non"
@@ -108,7 +108,7 @@ Partial Module MODIFZ
                 chmano = "oui"
             End If
         Else
-            If xcomento <> "X" Then
+            If xcomento <> "1" Then
                 xcomento = "no"
             Else
                 xcomento = "yes"
@@ -175,7 +175,7 @@ Partial Module MODIFZ
                 fiche6.varnomi = fiche4.varnomi
                 fiche6.texti = fiche4.texti
                 fiche6.disponi = fiche4.disponi
-                FilePut(5, fiche6, i)
+                FilePut(fx, fiche6, i)
             Next
             ' Both files are closed before the copy so the temporary file can replace fichier4
             ' whole.
@@ -199,7 +199,7 @@ Partial Module MODIFZ
                     ' The shorter layout keeps only the first 70 characters of the text.
                     fiche4.texti = Left(fiche6.texti, 70)
                     fiche4.disponi = fiche6.disponi
-                    FilePut(5, fiche4, i)
+                    FilePut(fx, fiche4, i)
                 Next
                 pclose(4)
                 pclose(fx)
