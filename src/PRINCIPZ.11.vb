@@ -245,8 +245,8 @@ err_handler:
         ' 3 at that line feed. Only the first 1000 characters are copied, and the rest of z up to
         ' 999 is zero.
         For i = 0 To 999
-            ivar = ivar + 1
             If (i <= n1 - 1) Then
+                ivar = ivar + 1
                 z(i) = ascp(Mid(varlit1, i + 1, 1))
                 If (z(i) = 10) Then
                     x = x + 1
@@ -259,9 +259,9 @@ err_handler:
 
         Next i
 
-        ' With no line feed, ivar has counted all 1000 positions, so indar becomes 1000 whatever
-        ' the length of varlit1.
-        If x = 0 Then indar = ivar
+        ' ivar now holds the length of the last line, which has no line feed, and it is kept in
+        ' indar when it is the longest.
+        If ivar > indar Then indar = ivar
 
 
         ' Slots 1000 to 1029 hold the title. The loop stops at 30 characters even though n2 is not
