@@ -87,8 +87,8 @@ err_:
         'is displayed by this program
         If gerr = 0 Then
             intreturn = FileErrors(namf, filetype, modsilent)
-            ' intreturn 1 retries the FileOpen that failed.
-            If intreturn = 1 Then Resume
+            ' intreturn 0 retries the FileOpen that failed.
+            If intreturn = 0 Then Resume
             If intreturn = 5 And modsilent = 1 Then Resume Next
             If intreturn = 1 Then Resume Next
             ' intreturn 2 ends the program. Any value not handled above shows "Unknown Error" and
