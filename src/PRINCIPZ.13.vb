@@ -524,9 +524,9 @@ tga:    Resume Next
         End If
 
         ' The reply picks the scale and its inverse together. For example, a reply of 3 gives
-        ' logscalv = 250 and logscalvinv = 3 * 0.001 = 0.003.
+        ' logscalv = 250 and logscalvinv = 1 / 250 = 0.004.
         logscalv = logsc(sd)
-        logscalvinv = sd * logscaleinv
+        logscalvinv = 1 / logsc(sd)
 
 1731:   Exit Sub
 3000:   defvalue = ErrorToString()

@@ -126,7 +126,7 @@ Public Class SettingsTests
         Using a As New Answers(), t = TypeIn(a, "9", "3")
             PRINCIPZ.environlogarit()
             Assert.Equal(250S, PRINCIPZ.logscalv)
-            Assert.Equal(0.003F, PRINCIPZ.logscalvinv, 6)
+            Assert.Equal(0.004F, PRINCIPZ.logscalvinv, 6)
             PRINCIPZ.logscalv = 0 : PRINCIPZ.logscalvinv = 0
         End Using
     End Sub
