@@ -122,7 +122,7 @@ Partial Module PRINCIPZ
         myobj.width = valnuel
         ' Only Commande4 updates lv2, and it reads Left as it stands, so calling resisel first on
         ' Commande4 changes lv2.
-        If pass1 = True Then lv2 = (myobj.width * ratfac) + myobj.Left
+        If pass1 = True Then lv2 = valfin
     End Sub
     Sub resiseh(ByRef myobj As Object, ByRef ratfac As Single, ByRef quelle As String)
         Dim pass1 As Boolean, pass2 As Boolean
