@@ -27,9 +27,9 @@ Partial Module PRINCIPZ
             chekinteger = "nonum"
             Exit Function
         End If
-        ' CInt rounds, so "2.5" fails here as "noint". Values outside the Integer range overflow
-        ' in CInt before the bounds are tested.
-        If CInt(tochek) <> CSng(tochek) Then chekinteger = "noint" : Exit Function
+        ' Rounding is to the nearest even value, so "2.5" fails here as "noint". Values outside
+        ' the Integer range reach the bounds tests.
+        If Math.Round(CSng(tochek)) <> CSng(tochek) Then chekinteger = "noint" : Exit Function
         If Val(tochek) > bet2 Then chekinteger = "tobig" : Exit Function
         ' Both bounds are inclusive.
         If Val(tochek) < bet1 Then chekinteger = "tosmal" : Exit Function
@@ -100,6 +100,8 @@ Partial Module PRINCIPZ
         p2 = popen(kl3, p3, fil1, "r", Len(rdmdl), 0)
         ' When testkit(4) is True, nothing is written.
         If testkit(4) = True Then
+            R = fil1
+            pclose(R)
             GoTo 0
         End If
 
@@ -149,6 +151,8 @@ Partial Module PRINCIPZ
                 Resume Next
             Case Else
                 R = showmess(0, mess(530, 0) & q & ErrorToString() & q & msgplus, 16, mess(98, 0))
+                R = fil1
+                pclose(R)
                 Resume 0
         End Select
     End Sub
