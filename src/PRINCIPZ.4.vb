@@ -349,13 +349,13 @@ Partial Module PRINCIPZ
 471:                    Do While newwidth > newcadre(2, 1, ret)
                             'redim frame from width
                             feuille.Controls(idfram(ret)).Width = _
-                                VB6.TwipsToPixelsX(CType((newwidth + 0.1 * (newwidth - VB6.PixelsToTwipsX(feuille.Controls(idfram(ret)).Left)) - _
-                                            VB6.PixelsToTwipsX(feuille.Controls(idfram(ret)).Left)), Short))
+                                CType((newwidth + 0.1 * (newwidth - feuille.Controls(idfram(ret)).Left) - _
+                                            feuille.Controls(idfram(ret)).Left), Short)
 
                             ' The frame's right edge is refreshed so the While test sees the new
                             ' width.
-                            newcadre(2, 1, ret) = VB6.PixelsToTwipsX(feuille.Controls(idfram(ret)).Left) _
-                            + VB6.PixelsToTwipsX(feuille.Controls(idfram(ret)).Width)
+                            newcadre(2, 1, ret) = feuille.Controls(idfram(ret)).Left _
+                            + feuille.Controls(idfram(ret)).Width
 
                             ret2 = ret2 + 1
 
@@ -383,8 +383,8 @@ Partial Module PRINCIPZ
 472:                    Do While newheight > newcadre(2, 2, ret)
                             'redim frame from height
                             feuille.Controls(idfram(ret)).Height = _
-                            VB6.TwipsToPixelsY(CType((newheight + 0.05 * (newheight - VB6.PixelsToTwipsY(feuille.Controls(idfram(ret)).Top)) - _
-                                VB6.PixelsToTwipsY(feuille.Controls(idfram(ret)).Top)), Short))
+                            CType((newheight + 0.05 * (newheight - feuille.Controls(idfram(ret)).Top) - _
+                                feuille.Controls(idfram(ret)).Top), Short)
 
                             newcadre(2, 2, ret) = feuille.Controls(idfram(ret)).Top _
                             + feuille.Controls(idfram(ret)).Height
@@ -608,7 +608,7 @@ Err_jk1:
                     ind_cd = ind_i + 1
                     Resume 450
                 End If
-                If jk1 = 1.1 Then
+                If jk1 = 1.1F Then
                     ind_cd = ind_i + 1
                     Resume 452
                 End If
@@ -620,7 +620,7 @@ Err_jk1:
                     ind_cd = ind_i + 1
                     Resume 460
                 End If
-                If jk1 = 2.1 Then
+                If jk1 = 2.1F Then
                     If "n" = "O" And direx03 = 0 Then
                         newfprint(0, "controle \;" & ind_i & "\;n'a pas de caption")
                     End If
