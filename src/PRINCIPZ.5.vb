@@ -12,7 +12,7 @@ Sub dinal(ByVal myfile As String, ByVal lkey As Short)
  Dim mypath As String
  ' Only a folder path is stored under the key, so a file name is reduced to its folder before
  ' saving.
- If GetAttr(myfile) <> FileAttribute.Directory Then mypath = file_path(myfile) Else mypath = myfile
+ If (GetAttr(myfile) And FileAttribute.Directory) <> FileAttribute.Directory Then mypath = file_path(myfile) Else mypath = myfile
  Dim test1 As Short
  totab255(mypath)
  test1 = writekey(0, lkey, 0, tabval)
@@ -72,6 +72,7 @@ Function dinitial(ByVal lkey As Short) As String
  ' directory across calls.
  If lastdirok = 0 Or direct <> lastdir Then
  reply = showmess(1, mess(954, 0), 36, mess(955, 0))
+ lastdir = direct
  If reply = vbYes Then ' use an initial diectory specified by the user
  lastdirok = vbYes
  If fileok = 1 Then 'value readkey valid
@@ -85,7 +86,7 @@ Function dinitial(ByVal lkey As Short) As String
  userdir = defuserdir(nomreskey)
  End If 'reply
  Else 'lastdirok <> 0 and direct = lastdir: same wrong directory already selected
- If lastdirok = vbYes And lastdir = direct Then
+ If lastdirok = vbYes And lastdir = direct And fileok = 1 Then
  userdir = direct
  Else
  userdir = defuserdir(nomreskey)
@@ -403,7 +404,7 @@ L20:
  abc = abc + 1
  aa = Chr(64 + abc)
  txtpresave = aa & "#"
- Resume L21
+ If Err.Number <> 0 Then Resume L21
 L21:
 702002: showmess(0, mess(901, 0), 64, "information")
  pclose(0)
@@ -505,6 +506,7 @@ If ti = 0 Then 'i.e. if program is center
   End If
  End If 'program = "center"
 End If
+If ti = 0 And icr <> 0 Then DeleteDC(icr)
 End Sub
 
 Public Sub gotdcsrc1(ByRef snst As Short)
@@ -527,9 +529,10 @@ ud1 = False
 End Sub
 
 Function lastdrive() As Short
- Dim Di As Short, currentdrive As String
+ Dim Di As Short, currentdrive As String, savedrive As String
  Dim firstavail As Short, lastavail As Short
  Dim shiftfirsta As Short, nofirsta As Short
+ savedrive = CurDir()
  On Error GoTo L1
  firstavail = 0 'number of first drive before the current drive, which doesn't fail
  lastavail = 0 'same number for the drive after the current one
@@ -538,13 +541,14 @@ Function lastdrive() As Short
 L0:
 550: For Di = shiftfirsta To 27
      ' Di = 1 is drive C. Letters run past Z, so ChDrive always fails by Di = 25 and the result
-     ' always comes from the handler. The current drive is left changed.
+     ' always comes from the handler. The current drive is restored on the way out.
      currentdrive = Chr(Di + 66)
      ChDrive(currentdrive) 'change current drive
      ' A drive that works after the first failure ends the tolerance, so the next failure is
      ' final.
      If firstavail > 0 And lastavail = 0 Then nofirsta = 0
 555: Next Di
+ChDir(savedrive)
 Exit Function
 
 L1:
@@ -572,5 +576,6 @@ L1:
  Resume L2
 L2:
 565:
+ChDir(savedrive)
 End Function
 End Module
