@@ -56,9 +56,9 @@ Partial Module PRINCIPZ
         End If
         Dim j As Short
         For j = 1 To inst
-            Dim docis As String = "c:\temp\doc" & inst
+            Dim docis As String = "c:\temp\doc" & j
             If fileexists(docis) <> 0 Then
-                Kill("c:\temp\doc" & inst)
+                Kill("c:\temp\doc" & j)
             End If
         Next
         Dim varprintr As Boolean = False
