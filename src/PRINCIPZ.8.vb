@@ -177,7 +177,7 @@ Partial Module PRINCIPZ
 45:     If missdlp > 0 Then
             ib = 0
 reprise1:
-46:         For i = ib To mdlt
+46:         For i = ib To nmax
                 If bcflag(i) = 1 Then Rename(director & "\mdl" & i & ".bmp", director & "\mdl" & i & ".bmc") : a(i) = director & "\mdl" & i & ".bmc"
 47:         Next i
         End If
@@ -195,10 +195,15 @@ reprise2:
                     io = 0
                     For g = i + 1 To nmax
                         If a(g) <> "" Then
-                            a(g) = director & "\mdl" & (i + io) & extmdl
-                            srcmdl = director & "\mdl" & g & extmdl
+                            If bcflag(g) = 1 Then
+                                srcmdl = director & "\mdl" & g & ".bmc"
+                                x = director & "\mdl" & (i + io) & ".bmc"
+                            Else
+                                srcmdl = director & "\mdl" & g & extmdl
+                                x = director & "\mdl" & (i + io) & extmdl
+                            End If
+                            a(g) = x
                             srctxt = director & "\mdl" & g & ".txt"
-                            x = director & "\mdl" & (i + io) & extmdl
                             msgerror = director & "\mdl" & (i + io) & ".txt"
                             ' nomerr and picold hold the file being renamed so the error message
                             ' can name it.
@@ -206,7 +211,7 @@ reprise2:
                             picold = x
                             ' Files named in sessifi stay in place and do not advance io.
                             If InStr(1, sessifi, srcmdl) = 0 Then
-57:                             Rename(director & "\mdl" & g & extmdl, director & "\mdl" & i + io & extmdl)
+57:                             Rename(srcmdl, x)
                                 nomerr = srctxt
                                 picold = msgerror
 59:                             Rename(director & "\mdl" & g & ".txt", director & "\mdl" & i + io & ".txt")
@@ -241,7 +246,7 @@ erreur:
             io = io + 1
             Resume reprise2
         End If
-        If Err.Number = 75 And Erl = 45 Then
+        If Err.Number = 75 And Erl >= 45 And Erl <= 47 Then
             ib = i + 1
             Resume reprise1
         End If
