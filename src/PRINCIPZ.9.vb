@@ -84,27 +84,27 @@ Partial Module PRINCIPZ
 					Case 1
 						If posfi <= LOF(nf) Then FileGet(nf, rec, posfi)
 					Case 2
-						If posfi + Len(fiche2) <= LOF(nf) Then FileGet(nf, fiche2, posfi)
+						If posfi + Len(fiche2) - 1 <= LOF(nf) Then FileGet(nf, fiche2, posfi)
 					Case 3
-						If posfi + Len(fiche3) <= LOF(nf) Then FileGet(nf, fiche3, posfi)
+						If posfi + Len(fiche3) - 1 <= LOF(nf) Then FileGet(nf, fiche3, posfi)
 					Case 4
-						If posfi + Len(fiche4) <= LOF(nf) Then FileGet(nf, fiche4, posfi)
+						If posfi + Len(fiche4) - 1 <= LOF(nf) Then FileGet(nf, fiche4, posfi)
 					Case 5
-						If posfi + Len(fiche5) <= LOF(nf) Then FileGet(nf, fiche5, posfi)
+						If posfi + Len(fiche5) - 1 <= LOF(nf) Then FileGet(nf, fiche5, posfi)
 					Case 6
-						If posfi + Len(fiche6) <= LOF(nf) Then FileGet(nf, fiche6, posfi)
+						If posfi + Len(fiche6) - 1 <= LOF(nf) Then FileGet(nf, fiche6, posfi)
 					Case 7
-						If posfi + Len(fiche7) <= LOF(nf) Then FileGet(nf, fiche7, posfi)
+						If posfi + Len(fiche7) - 1 <= LOF(nf) Then FileGet(nf, fiche7, posfi)
 					Case 10
-						If posfi + Len(fiche10) <= LOF(nf) Then FileGet(nf, fiche10, posfi)
+						If posfi + Len(fiche10) - 1 <= LOF(nf) Then FileGet(nf, fiche10, posfi)
 					Case 11
-						If posfi + Len(fiche11) <= LOF(nf) Then FileGet(nf, fiche11, posfi)
+						If posfi + Len(fiche11) - 1 <= LOF(nf) Then FileGet(nf, fiche11, posfi)
 					Case 12
-						If posfi + Len(fiche12) <= LOF(nf) Then FileGet(nf, fiche12, posfi)
+						If posfi + Len(fiche12) - 1 <= LOF(nf) Then FileGet(nf, fiche12, posfi)
 					Case 13
-						If posfi + Len(fiche13) <= LOF(nf) Then FileGet(nf, fiche13, posfi)
+						If posfi + Len(fiche13) - 1 <= LOF(nf) Then FileGet(nf, fiche13, posfi)
 					Case 120
-						If posfi + Len(debtime) <= LOF(nf) Then FileGet(nf, debtime, posfi)
+						If posfi + Len(debtime) - 1 <= LOF(nf) Then FileGet(nf, debtime, posfi)
 					' An unsupported rec or mode returns 1. A position past the end returns 0
 					' without reading, so the record keeps its previous contents.
 					Case Else
@@ -324,11 +324,11 @@ Partial Module PRINCIPZ
 						filterz(f, limi1, ijl) = 0
 					End If
 				Else
-					' This branch compares x with the integer bounds and y with filtery1 and
-					' filtery2 as given, so both pairs must come lower first. Points on an edge
+					' This branch compares x with the integer bounds as given, so that pair must
+					' come lower first, and y with ymin1 and ymax1. Points on an edge
 					' are excluded in both branches.
 					If coord(f, limi1, ijl, 1) > filterx1d And coord(f, limi1, ijl, 1) < filterx2d Then
-						If coord(f, limi1, ijl, 2) > filtery1 And coord(f, limi1, ijl, 2) < filtery2 Then
+						If coord(f, limi1, ijl, 2) > ymin1 And coord(f, limi1, ijl, 2) < ymax1 Then
 							filterz(f, limi1, ijl) = 1
 						Else
 							filterz(f, limi1, ijl) = 0
