@@ -347,9 +347,10 @@ ident3:
         ' deseas and linrelat keep their existing companion file names.
         If varopen <> "deseas" And varopen <> "linrelat" Then
 701200:
-            ' Drops the last three characters, for example "c:\d\a.xy" gives "c:\d\a". The
+            ' Drops the extension, for example "c:\d\a.xy" gives "c:\d\a". The
             ' companion names below then become "c:\d\a2", "c:\d\a3" and so on.
             Fichier1 = Left(fichiers, Len(fichiers) - 3)
+            If UCase(Right(fichiers, 4)) = ".TMS" Or UCase(Right(fichiers, 4)) = ".LIN" Then Fichier1 = Left(fichiers, Len(fichiers) - 4)
             ' For a "dro" support the previous fich and fichier2 to fichier7 values are kept.
             If Right(support, 3) <> "dro" Then
 701210:
