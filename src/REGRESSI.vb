@@ -115,7 +115,7 @@ Module REGRESSI
         modulo = "calculs"
         On Error GoTo L1
         '2625:
-        sva = 0 : svb = 0 : pvavb = 0
+        sva = 0 : svb = 0 : pvavb = 0 : coefdiralt = ""
         sva2 = 0 : svb2 = 0 : svac = 0
         ' svbc is declared locally here, so this routine does not update the module-level svbc.
         ' The other accumulators are module-level and are reset because they persist from the
@@ -258,7 +258,7 @@ Module REGRESSI
             indfalt = "n/a"
         End If
         '2990:
-        If svac <> 0 Then
+        If svac2 <> 0 Then
             ' svac is the sum of the deviations from the mean. With it near zero, these give etb =
             ' s/√Sxx and eta = s·√(1/n + x̄²/Sxx). Example: 0.2887 and 0.4082·√2.3333 = 0.6236.
             etb = slit / ((svac2 - (1 / ns1 * svac) ^ 2) ^ 0.5)
@@ -852,7 +852,7 @@ L1:     '9:
         ReDim tableau2(nt1, maxpt, 2)
         numpo = 0
         For k = 1 To nt1
-            ' Loading stops at the first series with fewer than 3 points, because n − 2 must leave
+            ' A series with fewer than 3 points is skipped, because n − 2 must leave
             ' at least one degree of freedom. Only a lone single series offers to open another
             ' file.
             If nop(k) < 3 Then
@@ -866,7 +866,8 @@ L1:     '9:
                         Exit Sub
                     End If
                 End If
-                Exit For
+                numpo = numpo + nop(k)
+                Continue For
             End If
             '9:
             limita = nop(k)
@@ -912,7 +913,7 @@ L1:     '9:
             Exit Sub
         End If
         ' At least 3 points are required, for the n − 2 degrees of freedom.
-        If chekinteger(rep2, 3, Integer.MaxValue) <> "ok" Then
+        If chekinteger(rep2, 3, Short.MaxValue) <> "ok" Then
             rep = showmess(1, mess(337, 0), 36, mess(98, 0))
             If rep = 7 Then
                 repet = repet + 1
