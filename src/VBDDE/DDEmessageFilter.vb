@@ -169,6 +169,7 @@ Friend Class DDEmessageFilter
         ' PokePtr points just past the DDEPOKE header and is only valid until GlobalUnlock below.
         RaiseEvent Poke(m.WParam, str, Poke, IncPtr(qq, Marshal.SizeOf(Poke)))
         GlobalUnlock(Params)
+        If Poke.fRelease Then Marshal.FreeHGlobal(Params)
         FreeDDElParam(m.Msg, m.LParam)
         Return True
     End Function
