@@ -211,11 +211,11 @@ Module vbDDE
 		Private Format As Short
 		Public Property cfFormat() As System.Windows.Forms.DataFormats.Format
 			Get
-				Return DataFormats.GetFormat(Format)
+				Return DataFormats.GetFormat(CInt(Format) And &HFFFF)
 			End Get
 			Set(ByVal value As System.Windows.Forms.DataFormats.Format)
 				' The format id is narrowed to Short to fit the 16-bit field of the prefix.
-				Me.Format = CType(value.Id, Short)
+				Me.Format = CType((value.Id And &H7FFF) - (value.Id And &H8000), Short)
 			End Set
 		End Property
 	End Structure
