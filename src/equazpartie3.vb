@@ -95,6 +95,7 @@ Partial Module EQUAZ
                 copoints(jj).equation = "indéterminé/undefined"
             End If
             copoints(jj).Length = linlength(copoints(jj).pnt1x, copoints(jj).pnt1y, copoints(jj).pnt2x, copoints(jj).pnt2y)
+            If jj <= 3 Or (jj >= 6 And jj <= 9) Then copoints(jj).tag = "top"
         Next jj
         'description
         l = 20
