@@ -74,7 +74,9 @@ Friend Class feuille11
         Else
         End If
 
-        Me.Dispose()
-        Call frm_dispose(11)
+        If Not eventArgs.Cancel Then
+            Me.Dispose()
+            Call frm_dispose(11)
+        End If
     End Sub
 End Class
