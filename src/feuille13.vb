@@ -51,7 +51,7 @@ Partial Friend Class feuille13
         ' Slots 4 and 5 hold a position in twips. If neither is above zero, including when they
         ' are not numeric, the form is centred on the primary screen.
         If Val(PRINCIPZ.f13partab(4)) > 0 Or Val(PRINCIPZ.f13partab(5)) > 0 Then
-            Me.Left = TwipsToPixelsX(CShort(PRINCIPZ.f13partab(4))) : Me.Top = TwipsToPixelsY(CShort(PRINCIPZ.f13partab(5)))
+            Me.Left = TwipsToPixelsX(Val(PRINCIPZ.f13partab(4))) : Me.Top = TwipsToPixelsY(Val(PRINCIPZ.f13partab(5)))
         Else
             Me.Left = TwipsToPixelsX((PixelsToTwipsX(System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width) - PixelsToTwipsX(Me.Width)) / 2)
             Me.Top = TwipsToPixelsY((PixelsToTwipsY(System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height) - PixelsToTwipsY(Me.Height)) / 2)
@@ -109,8 +109,10 @@ Partial Friend Class feuille13
         If testkit(1) Then
         Else
         End If
-        Me.Dispose()
-        frm_dispose(13)
+        If Not eventArgs.Cancel Then
+            Me.Dispose()
+            frm_dispose(13)
+        End If
 
     End Sub
 
