@@ -47,7 +47,6 @@ Friend Class multifind
 		Set(ByVal Value As String)
 			''prefijo USADO EN EL SELECT
 			''en la instruccion Select * from mierda ''espacio al final
-			Value = "select * from " & table & " where"
 			
 			mSQLPrefix = Value
 			
@@ -78,22 +77,23 @@ Friend Class multifind
         ''hace el seek por campos
         FindInit(Criteria) ''trae las claves de la tabla
         ''
-        If rsTemp.EOF Then
+        If rsTemp.State = ADODB.ObjectStateEnum.adStateClosed OrElse rsTemp.EOF Then
             FindFirst = False
             Exit Function
         Else
             If Not rsUser.EOF And Not rsUser.BOF Then
                 Anterior = rsUser.Bookmark
             End If
+            rsUser.MoveFirst()
             If mType = mfFieldType.mfNumeric Then
                 'converting to string because dll defect
                 rsUser.Find(PKFieldName & "=" & rsTemp.Fields(k1).Value) ''ESO ES DIRECTO Y RAPIDO
             Else
-                rsUser.Find(PKFieldName & "='" & rsTemp.Fields(k1).Value & "'") ''ESO ES DIRECTO Y RAPIDO
+                rsUser.Find(PKFieldName & "='" & Replace(rsTemp.Fields(k1).Value & "", "'", "''") & "'") ''ESO ES DIRECTO Y RAPIDO
             End If
             FindFirst = Not rsUser.EOF And Not rsUser.BOF
             If Not FindFirst Then
-                If Not IsDBNull(Anterior) Then
+                If Not Anterior Is Nothing Then
                     rsUser.Bookmark = Anterior
                 End If
             End If
@@ -115,7 +115,7 @@ Friend Class multifind
         ''''''la funcion de seeking y positioning al tiempo, parar la ejecucion de la coneccion
         ''''''y ademas que me entre los datos a tablas temporales, que ya existen.
         
-        If rsTemp.EOF Then
+        If rsTemp.State = ADODB.ObjectStateEnum.adStateClosed OrElse rsTemp.EOF Then
             FindLast = False
             Exit Function
         Else
@@ -123,15 +123,16 @@ Friend Class multifind
             If Not rsUser.EOF And Not rsUser.BOF Then
                 Anterior = rsUser.Bookmark
             End If
+            rsUser.MoveFirst()
             If mType = mfFieldType.mfNumeric Then
                 'converting to string because dll defect
                 rsUser.Find(PKFieldName & "=" & rsTemp.Fields(k1).Value) ''ESO ES DIRECTO Y RAPIDO
             Else
-                rsUser.Find(PKFieldName & "='" & rsTemp.Fields(k1).Value & "'") ''ESO ES DIRECTO Y RAPIDO
+                rsUser.Find(PKFieldName & "='" & Replace(rsTemp.Fields(k1).Value & "", "'", "''") & "'") ''ESO ES DIRECTO Y RAPIDO
             End If
             FindLast = Not rsUser.EOF And Not rsUser.BOF
             If Not FindLast Then
-                If Not IsDBNull(Anterior) Then
+                If Not Anterior Is Nothing Then
                     rsUser.Bookmark = Anterior
                 End If
             End If
@@ -161,11 +162,11 @@ Friend Class multifind
             'converting to string because dll defect
             rsUser.Find(PKFieldName & "=" & rsTemp.Fields(k1).Value) ''ESO ES DIRECTO Y RAPIDO
         Else
-            rsUser.Find(PKFieldName & "='" & rsTemp.Fields(k1).Value & "'") ''ESO ES DIRECTO Y RAPIDO
+            rsUser.Find(PKFieldName & "='" & Replace(rsTemp.Fields(k1).Value & "", "'", "''") & "'") ''ESO ES DIRECTO Y RAPIDO
         End If
 		FindNext = Not rsUser.EOF And Not rsUser.BOF
 		If Not FindNext Then
-			If Not IsDBNull(Anterior) Then
+			If Not Anterior Is Nothing Then
 				rsUser.Bookmark = Anterior
 			End If
 		End If
@@ -189,11 +190,11 @@ Friend Class multifind
             'converting to string because dll defect
             rsUser.Find(PKFieldName & "=" & rsTemp.Fields(k1).Value) ''ESO ES DIRECTO Y RAPIDO
         Else
-            rsUser.Find(PKFieldName & "='" & rsTemp.Fields(k1).Value & "'") ''ESO ES DIRECTO Y RAPIDO
+            rsUser.Find(PKFieldName & "='" & Replace(rsTemp.Fields(k1).Value & "", "'", "''") & "'") ''ESO ES DIRECTO Y RAPIDO
         End If
 		MovePrevious = Not rsUser.EOF And Not rsUser.BOF
 		If Not MovePrevious Then
-			If Not IsDBNull(Anterior) Then
+			If Not Anterior Is Nothing Then
 				rsUser.Bookmark = Anterior
 			End If
 		End If
