@@ -113,11 +113,10 @@ canot:
         Dim facto, m, r As Short
         If sigx < 10 Then
             If Math.Abs(mac) >= 1 Then
-                m = 1 : r = 1
+                m = 0 : r = 1
                 Do
                     ' Unlike prog1facto the upper bound is inclusive, so an exact power of ten
-                    ' falls to the lower m: 100 gives m = 2 here. |mac| = 1 matches no m, so the
-                    ' loop runs until the Short counter overflows.
+                    ' falls to the lower m: 100 gives m = 2 here, and |mac| = 1 gives m = 0.
                     If Math.Abs(mac) > (10 ^ (m - 1)) And Math.Abs(mac) <= (10 ^ m) Then
                         If x1 >= 0 Then facto = m - (sigx - 2)
                         If x1 < 0 Then facto = m - (sigx - 2)
@@ -141,7 +140,7 @@ canot:
         Else
             Dim b, a As Short : b = revsigb(sigx) : a = revsiga(sigx) + b
             If Math.Abs(mac) >= 1 Then
-                m = 1 : r = 1
+                m = 0 : r = 1
                 Do
                     If Math.Abs(mac) > (10 ^ (m - 1)) And Math.Abs(mac) <= (10 ^ m) Then
                         If x1 >= 0 Then facto = m - (a - b)
