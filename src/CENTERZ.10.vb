@@ -112,8 +112,8 @@ Partial Module CENTERZ
 			
 				If echelle = "semilog" Then
 					' Values already stored as logs are restored with Exp before rescanning. A
-					' sign of -1 marks an originally negative value. Zeros are left untouched in
-					' both directions.
+					' sign of -1 marks an originally negative value, and 1 a value of 1 (log 0).
+					' Unmarked zeros are left untouched in both directions.
 					signy1 = 0
 					signy2 = 0
 					For f = 1 To nbc
@@ -127,9 +127,10 @@ Partial Module CENTERZ
 								ijl = i
 							End If
 							
-							If coord(f, limi1, ijl, 2) <> 0 Then
+							If coord(f, limi1, ijl, 2) <> 0 Or sign(f, limi1, ijl) <> 0 Then
 								If sign(f, limi1, ijl) <> - 1 Then
 									coord(f, limi1, ijl, 2) = CSng(Exp(coord(f, limi1, ijl, 2)))
+									sign(f, limi1, ijl) = 0
 								Else
 									coord(f, limi1, ijl, 2) = - CSng(Exp(coord(f, limi1, ijl, 2)))
 									sign(f, limi1, ijl) = 0
@@ -354,6 +355,7 @@ Partial Module CENTERZ
 						If coord(a, limi1, ijl, 2) <> 0 Then
 							If coord(a, limi1, ijl, 2) > 0 Then
 								coord(a, limi1, ijl, 2) = CSng(Log(coord(a, limi1, ijl, 2)))
+								If coord(a, limi1, ijl, 2) = 0 Then sign(a, limi1, ijl) = 1
 							Else
 								coord(a, limi1, ijl, 2) = CSng(Log(Abs(coord(a, limi1, ijl, 2))))
 								sign(a, limi1, ijl) = - 1

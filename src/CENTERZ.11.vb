@@ -49,8 +49,9 @@ Partial Module CENTERZ
         Next f
 
         ' Data stored for a semilog axis holds the log of magnitudes with sign -1 marking
-        ' negatives; this restores linear values so the ranges and ratio test below work on real
-        ' magnitudes. Zeros were never logged and stay zero.
+        ' negatives and sign 1 marking a value of 1 (log 0); this restores linear values so the
+        ' ranges and ratio test below work on real magnitudes. Unmarked zeros were never logged
+        ' and stay zero.
         If echelle = "semilog" Then
             signy1 = 0
             signy2 = 0
@@ -64,9 +65,10 @@ Partial Module CENTERZ
                     Else
                         ijl = ipt
                     End If
-                    If coord(f, limi1, ijl, 2) <> 0 Then
+                    If coord(f, limi1, ijl, 2) <> 0 Or sign(f, limi1, ijl) <> 0 Then
                         If sign(f, limi1, ijl) <> -1 Then
                             coord(f, limi1, ijl, 2) = System.Math.Exp(coord(f, limi1, ijl, 2))
+                            sign(f, limi1, ijl) = 0
                         Else
                             coord(f, limi1, ijl, 2) = -(System.Math.Exp(coord(f, limi1, ijl, 2)))
                             sign(f, limi1, ijl) = 0
@@ -247,7 +249,7 @@ go2:
         shoseen = "n"
 
         ' Must mirror the undo step above: magnitudes are logged, negatives flagged with sign -1,
-        ' zeros left as they are.
+        ' a log of 0 from a value of 1 with sign 1, zeros left as they are.
         If echelle = "semilog" Then
             For a = 1 To nbc
                 limi1 = 1
@@ -260,6 +262,7 @@ go2:
                     If coord(a, limi1, ijl, 2) <> 0 Then
                         If coord(a, limi1, ijl, 2) > 0 Then
                             coord(a, limi1, ijl, 2) = System.Math.Log(coord(a, limi1, ijl, 2))
+                            If coord(a, limi1, ijl, 2) = 0 Then sign(a, limi1, ijl) = 1
                         Else
                             coord(a, limi1, ijl, 2) = System.Math.Log((System.Math.Abs(coord(a, limi1, ijl, 2))))
                             sign(a, limi1, ijl) = -1
