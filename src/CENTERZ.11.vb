@@ -94,6 +94,7 @@ Partial Module CENTERZ
 
                 ' Leaving here keeps ey unchanged while infy and supy may be only partly updated.
                 If testkit(1) Then
+                    If echelle = "semilog" Then echelle = ""
                     Exit Sub
                 End If
 
@@ -238,6 +239,7 @@ go2:
                     echelle = semilogx
                 Case 9
                     varquit = "O"
+                    If echelle = "semilog" Then echelle = ""
                     Exit Sub
             End Select
 

@@ -94,7 +94,10 @@ Partial Module CENTERZ
             For ki = 1 To fil(f) - varlim
                 nb = nb + 1
                 If fil(f) - varlim > 10000 Then Call ifprgri(limita, ki, nb, f)
-                If testkit(1) Then Exit Sub
+                If testkit(1) Then
+                    If echelle = "semilog" Then echelle = ""
+                    Exit Sub
+                End If
                 ' Past 32766 points, modnlg moves the pair (limi1, ijl) forward. The point's rank
                 ' is (limi1 - 1) * 32766 + ijl, so limi1 = 2 with ijl = 5 is point 32771.
                 If ki > 32766 Then limi1 = modnlg(limi1, ki, ijl) Else ijl = ki
@@ -221,7 +224,9 @@ suid:
                 Case 1 ' OK Dans les echelles
                     echelle = chline
                 Case 9
-                    varquit = "O" : Exit Sub
+                    varquit = "O"
+                    If echelle = "semilog" Then echelle = ""
+                    Exit Sub
             End Select
             ' This makes the semilog question asked only once while shosel4 stays "o".
             shosel4 = "o"
