@@ -87,6 +87,22 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub SuppressionOverThreeCurvesLowersTheCountOfEach()
+        ' deux.xy made three curves of 5, 3 and 2 points: the record of curve 2 copied for curve 3, whose points are the last two.
+        Dim f As String = Copie("stats/deux.xy"), b As List(Of Byte) = IO.File.ReadAllBytes(f).ToList()
+        b(5) = 3 : b(165) = 3 : b.InsertRange(227, b.GetRange(165, 62)) : b(227) = 2
+        For i As Integer = 8 To 9 : b(291 + i * 30 + 16) = 3 : b(291 + i * 30 + 18) = i - 7 : Next
+        IO.File.WriteAllBytes(f, b.ToArray())
+        Menu()
+        ' Data (1): 6 records from record 4 (points 4 and 5 of curve 1, all of curve 2, point 1 of curve 3), confirmed.
+        Using a As New Answers("1", "6", "4", "1"), d As New Typist(a, Dialog, f)
+            PRINCIPZ.launchmod("suppression")
+        End Using
+        Dim r() As Byte = IO.File.ReadAllBytes(f)
+        Assert.Equal({3, 0, 1}, Enumerable.Range(0, 3).Select(Function(k) BitConverter.ToInt32(r, 103 + 62 * k)).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub DetectionFindsAWrongCurveNumberAndRenumbers()
         ' anomalie.xy: mesures.xy whose record 3 says curve 5 (the file has one curve).
         Dim f As String = Copie("data/anomalie.xy")
