@@ -146,6 +146,18 @@ Public Class DataTests
         Assert.Equal({1, 2.5, 2, 3.5, 2.5, 3, 3, 4.25, 4, 6}, Points(f))
     End Sub
 
+    <Fact>
+    Public Sub AjoutMode3RefusesANegativeCountOfCurves()
+        Dim f As String = Copie("data/mesures.xy")
+        Menu()
+        ' Mode 3 (curve by curve): -1 curves, refused; then the count is cancelled and the file saved.
+        Using a As New Answers("-1", "annul"), d As New Typist(a, Dialog, f), p As New Typist(a, GetType(feuille13), "3")
+            PRINCIPZ.launchmod("progajout")
+            PRINCIPZ.launchmod("sauvegarder")
+        End Using
+        Assert.Equal({1, 2.5, 2, 3.5, 3, 4.25, 4, 6}, Points(f))
+    End Sub
+
     '----- helpers
 
     ' A copy of a file of tests/data in a new folder.
