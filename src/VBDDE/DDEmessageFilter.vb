@@ -76,7 +76,7 @@ Friend Class DDEmessageFilter
         Dim Item As Short
         UnpackDDElParam(m.Msg, m.LParam, cfFormat, Item)
         ' cfFormat is a clipboard format id, mapped here to its Windows Forms format.
-        Dim Format As DataFormats.Format = GetFormat(cfFormat)
+        Dim Format As DataFormats.Format = GetFormat(CInt(cfFormat) And &HFFFF)
         Dim str As String = GetAtomString(Item)
         RaiseEvent UnAdvise(m.WParam, str, Format)
         FreeDDElParam(m.Msg, m.LParam)
@@ -151,7 +151,7 @@ Friend Class DDEmessageFilter
         Dim cfFormat As Short
         Dim Item As Short
         UnpackDDElParam(m.Msg, m.LParam, cfFormat, Item)
-        Dim format As DataFormats.Format = GetFormat(cfFormat)
+        Dim format As DataFormats.Format = GetFormat(CInt(cfFormat) And &HFFFF)
         Dim str As String = GetAtomString(Item)
         RaiseEvent Request(m.WParam, str, format)
         FreeDDElParam(m.Msg, m.LParam)
