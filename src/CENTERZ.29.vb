@@ -292,7 +292,7 @@ Partial Module CENTERZ
                     ' the loop counter right after.
                     gry = (hliu - k) * 16 * cores / eyy(snst) + m
 
-                    migry = Math.Abs(gry)
+                    migry = gry
 
 33200:
                     For k = sgrad1 To hliu Step sgrad1

@@ -224,7 +224,7 @@ Partial Module CENTERZ
                     ' Starts from the graduation value at z3 = 1. The loop then keeps, with its
                     ' sign, the graduation value closest to zero in migry.
                     PRINCIPZ.gry = (PRINCIPZ.hliu - z3) * 16 * PRINCIPZ.cores / PRINCIPZ.eyy(snst) + z1
-                    PRINCIPZ.migry = Math.Abs(PRINCIPZ.gry)
+                    PRINCIPZ.migry = PRINCIPZ.gry
 45180:
                     For z3 = PRINCIPZ.sgrad1 To PRINCIPZ.hliu Step PRINCIPZ.sgrad1
 45182:
@@ -234,7 +234,7 @@ Partial Module CENTERZ
 45186:
                             If PRINCIPZ.gry < 0 Then PRINCIPZ.migry = -Math.Abs(PRINCIPZ.gry)
 45188:
-                            If PRINCIPZ.gry > 0 Then PRINCIPZ.migry = Math.Abs(PRINCIPZ.gry)
+                            If PRINCIPZ.gry >= 0 Then PRINCIPZ.migry = Math.Abs(PRINCIPZ.gry)
 45190:
                         Else
 45192:

@@ -351,7 +351,7 @@ Partial Module CENTERZ
                     ' k is 1 normally and 0 in pixel-table mode. That only seeds migry. The For
                     ' loop below then reuses k as its counter.
                     gry = (hliu - k) * 16 * cores / eyy(snst) + m
-                    migry = Math.Abs(gry)
+                    migry = gry
 46180:
                     ' Keeps the graduation value closest to zero, with its sign, in migry. expolog
                     ' later measures values from it.

@@ -214,12 +214,12 @@ jumpin3:
                     ' Seeds migry with the n = 1 value so that the loop has something to compare
                     ' against; the loop then keeps the grid value nearest zero, with its sign.
                     gry = (hliu - n) * 16 * cores / eyy(snst) + firsty
-                    migry = Abs(gry)
+                    migry = gry
 57220:              For n = sgrad1 To hliu Step sgrad1
 57222:                  gry = (hliu - n) * 16 * cores / eyy(snst) + firsty
 57224:                  If Abs(gry) < Abs(migry) Then
 57226:                      If gry < 0 Then migry = -Abs(gry)
-57228:                      If gry > 0 Then migry = Abs(gry)
+57228:                      If gry >= 0 Then migry = Abs(gry)
 57230:                  Else
 57232:                  End If
 57234:              Next n

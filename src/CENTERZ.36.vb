@@ -253,7 +253,7 @@ suit0_absolute_rare:
                     '58218
                     i = 1
                     gry = (hliu - i) * 16 * cores / (eyy(snst)) + grya
-                    migry = Math.Abs(gry)
+                    migry = gry
                     '58220
                     For i = sgrad1 To hliu Step sgrad1
                         '58222
@@ -263,7 +263,7 @@ suit0_absolute_rare:
                             '58226
                             If gry < 0 Then migry = -Math.Abs(gry)
                             '58228
-                            If gry > 0 Then migry = Math.Abs(gry)
+                            If gry >= 0 Then migry = Math.Abs(gry)
                             '58230
                         Else
                             '58232 
