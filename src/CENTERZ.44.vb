@@ -129,7 +129,7 @@ Partial Module CENTERZ
 
                     drz_scalewidth(191, snst, -resoh)
                     haut1(snst) = pve
-                    bas1(snst) = hecr
+                    bas1(snst) = CShort(hecr) - haut1(snst)
                     left1(snst) = 0
                     right1(snst) = phii(snst)
 
