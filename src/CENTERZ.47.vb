@@ -143,7 +143,7 @@ careful:
 
                                 Case "2b"
 
-                                    line3pe(dprintg, xgrx2p, dprintg, hecr + k, 0.785375F, 10, QBColor(8), prit)
+                                    line3pe(dprintg, xgrx2p, dprintg, hecr + margey2, 0.785375F, 10, QBColor(8), prit)
 
                                 Case "2c"
 
