@@ -50,7 +50,7 @@ Partial Module CENTERZ
                     If inc2 = 1 Then
                         Call printz.prz_line(grdl, grds, PRINCIPZ.sx2(PRINCIPZ.f, PRINCIPZ.limi1, PRINCIPZ.ijl), grds, 0, 0, colr, "", "hbarrehp")
                     Else
-                        If inc2 = sht + 1 Then
+                        If inc2 = sht + 1 And sht > 1 Then
                             ' When inc2 reaches sht + 1 it is pulled back to sht, so later offsets
                             ' are whole multiples of sht. With sht = 3 the values are 1, then 4
                             ' lowered to 3, then 6, 9 and so on.
