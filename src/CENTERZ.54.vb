@@ -230,6 +230,7 @@ aperclo:
         ii = 1
 		i1 = UBound(PRINCIPZ.mycols, 1)
 		i2 = UBound(PRINCIPZ.mycols, 2)
+		If i2 > snst Then snst = i2
 		' From here on, errors are no longer read as an unallocated table.
 		ii = 2
 		If i1 = 0 Then
