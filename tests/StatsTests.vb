@@ -89,6 +89,18 @@ Public Class StatsTests
     End Sub
 
     <Fact>
+    Public Sub RegressionFitsTheCurveAfterOneWithAllXEqual()
+        ' Curve 1 gets x = 1 at all its points, so it has no slope; curve 2 becomes y = 1, 2, 4, 4, 5 for x = 1..5.
+        Dim f As String = Copie()
+        Dim b() As Byte = IO.File.ReadAllBytes(f)
+        For k As Integer = 1 To 5 : BitConverter.GetBytes(1.0).CopyTo(b, Pos(k)) : Next
+        BitConverter.GetBytes(4.0).CopyTo(b, Pos(8) + 8) : IO.File.WriteAllBytes(f, b)
+        Assert.Contains("Sum of residual squares= 0.8", Job("regression", {}, "", f, "20", "5", "no"))
+        ' The intercept's standard error s * sqrt(1/n + mean x^2 / Sxx) = sqrt(0.8 / 3) * sqrt(1.1).
+        Assert.Equal(0.5416, Math.Round(REGRESSI.eta, 4))
+    End Sub
+
+    <Fact>
     Public Sub RegclassOnTypedClasses()
         Dim seen As String = Job("regclass", {}, "no", "", "3", "2", "1", "2", "3", "2", "4", "6", "3", "7", "8", "20", "20", "5", "no")
         Assert.Contains("Variance x= 0.667; variance y= 4.167; covariance x,y= 1.667", seen)
