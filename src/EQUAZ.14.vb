@@ -255,6 +255,7 @@ L3:     varquit = "O"
                 sto = Left(str, ki - 1)
                 sto = decin(sto)
                 colinks(ln).val_Renamed = CSng(sto)
+                colinks(ln).valop = colinks(ln).val_Renamed
             End If
             ip = InStr(ki + 1, str, ":")
             If ip > 0 Then

@@ -112,6 +112,7 @@ Partial Module EQUAZ
 				indval = Left(valm, mmm - 1)
 				indval = decin(indval)
 				colinks(ln).val_Renamed = CSng(indval)
+				colinks(ln).valop = colinks(ln).val_Renamed
 			End If
 			
 			tn = InStr(mmm + 1, valm, ":")
