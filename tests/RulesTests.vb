@@ -73,6 +73,17 @@ Public Class RulesTests
         Assert.Equal("2024", CENTERZ.cformat(d, "0000"))
     End Sub
 
+    ' A link condition's operator is read whole: "<= 3" is code 1 (not 7, "="); "> 1 and <= 3" gives 8 (and), each
+    ' half with its own operator and number.
+    <Fact>
+    Public Sub ConditionsReadTheirWholeOperatorAndConnective()
+        Dim n(2) As Single, o(2) As Short
+        Assert.Equal(1S, EQUAZ.parsif("<= 3", n, o))
+        Assert.Equal(3.0F, n(1))
+        Assert.Equal(8S, EQUAZ.parsif("> 1 and <= 3", n, o))
+        Assert.Equal({6S, 1S, 1.0F, 3.0F}, {o(1), o(2), n(1), n(2)})
+    End Sub
+
     ' The printed lines' densities that the options window takes are kept between 1 and maxtun.
     <Fact>
     Public Sub PrintedLineDensitiesStayInBounds()
