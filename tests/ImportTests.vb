@@ -70,6 +70,14 @@ Public Class ImportTests
         Assert.False(IO.File.Exists(IO.Path.ChangeExtension(f, ".xy")))
     End Sub
 
+    ' Records 3 to 4: an end of 2, before the start, is refused and asked again.
+    <Fact>
+    Public Sub AnEndBeforeTheStartIsAskedAgain()
+        Dim f As String = DataTests.Copie("mesures.csv")
+        Import(f, {"11", "", "!sélectionner", "3", "2", "4", "x", "!suivant", "!sélectionner", "y", "!finselect"}, {})
+        Assert.Equal({3, 4.25, 4, 6}, DataTests.Points(IO.Path.ChangeExtension(f, ".xy")))
+    End Sub
+
     ' The .xy file beside f that the import of its fields x and y writes, the type (and table) typed first.
     Friend Shared Function Importe(f As String, ParamArray typed() As String) As String
         Import(f, typed.Append("").Concat(Selection.Cast(Of String)).ToArray(), {})
