@@ -34,6 +34,22 @@ Public Class FilesTests
         Assert.Equal({1, 2.5, 2, 3.5, 3, 4.25, 4, 6}, DataTests.Points(f))
     End Sub
 
+    ' A curve's new name, its record's update declined with "no": the record is not written, so the save keeps the old name.
+    <Fact>
+    Public Sub CurveEditDeclinedWithNoIsNotSaved()
+        Dim f As String = DataTests.Copie("data/mesures.xy")
+        DataTests.Menu()
+        ' Parameters (P) of a curve (1), curve 1, item 3 its name; "no" to the record's update, then no more edits.
+        Using a As New Answers("", "P", "1", "1", "3", "Autre nom", "no", "n", "n", "n"), d As New Typist(a, Dialog, f)
+            PRINCIPZ.launchmod("programme")
+            PRINCIPZ.launchmod("sauvegarder")
+            Assert.Contains(a.Seen, Function(t) t.StartsWith("Do you want to update record"))
+        End Using
+        Dim text As String = System.Text.Encoding.GetEncoding(28591).GetString(IO.File.ReadAllBytes(f))
+        Assert.Contains("curve 1", text)
+        Assert.DoesNotContain("Autre nom", text)
+    End Sub
+
     <Fact>
     Public Sub ListingShowsTheTitleAndCurvesOfTheFile()
         Dim f As String = DataTests.Copie("data/mesures.xy")
