@@ -85,7 +85,7 @@ Partial Module CENTERZ
                 prz_print(",", 1)
                 prz_print(VB6.Format(Math.Abs((Math.Exp(y2) - (sy2))), "0.00e+000"), 1)
                 prz_print("eps=", 1)
-                prz_print(VB6.Format(sy2, "00.0+000"), 1)
+                prz_print(VB6.Format(sy2, "0.00e+000"), 1)
                 cursoxp = prs_currentx(pzcase)
             End If
             '-------3ème ligne 
