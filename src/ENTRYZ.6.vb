@@ -51,7 +51,7 @@ choix_a2:
 					posit = InStr(intermed, "+")
 					If posit > 0 Then
 						valsigxinter = Left(intermed, posit - 1)
-						valsigyinter = Right(intermed, posit - 1)
+						valsigyinter = Mid(intermed, posit + 1)
 						If isi13numerik(valsigxinter) = False Or isi13numerik(valsigyinter) = False Then GoTo choix_a2
 						xx1 = CShort(valsigxinter)
 						yy1 = CShort(valsigyinter)
@@ -122,7 +122,7 @@ choix_b:
 					posit = InStr(intermed, "+")
 					If posit > 0 Then
 						valsigxinter = Left(intermed, posit - 1)
-						valsigyinter = Right(intermed, posit - 1)
+						valsigyinter = Mid(intermed, posit + 1)
 						If isi13numerik(valsigxinter) = False Or isi13numerik(valsigyinter) = False Then GoTo choix_b
 						xx1 = CShort(valsigxinter)
 						yy1 = CShort(valsigyinter)
