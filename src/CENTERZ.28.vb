@@ -304,7 +304,7 @@ g = hliu + 1
 ' Keeps the signed graduation value nearest zero, starting from m = 1.
 m = 1
 gry = (hliu - m) * (16 * cores) / eyy(snst) + k
-migry = Math.Abs(gry)
+migry = gry
 
 32200:
 
@@ -320,7 +320,7 @@ If Math.Abs(gry) < Math.Abs(migry) Then
 32206:
 If gry < 0 Then migry = -Math.Abs(gry)
 32208:
-If gry > 0 Then migry = Math.Abs(gry)
+If gry >= 0 Then migry = Math.Abs(gry)
 32210:
 Else
 

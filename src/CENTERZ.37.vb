@@ -280,7 +280,7 @@ If x1 < 0 And x2 > 0 Then
 				igr = 0
 			End If
 			gry = (hliu - igr) * 16 * cores / eyy(snst) + inity1
-			migry = Math.Abs(gry)
+			migry = gry
 5220:
 			' Find the graduation whose value is nearest zero. migry keeps its sign and jpmv its
 			' index. Because the test is strict, the first one found wins a tie.

@@ -26,6 +26,7 @@ Partial Module CENTERZ
 		Dim f As Short
 		Dim npve As Short
 		Dim k3 As Single
+		Dim ph1s, ph2s As Double
 		Dim x2sum, x1sum As Single
 		Dim y2sum, y1sum, y1cur As Single
         Dim coloro As Integer
@@ -142,11 +143,14 @@ Partial Module CENTERZ
                     echellex(ph1)
                 End If
                 ph2 = lecr - 5 - ((sigf(sigy) + imod) * 8 * printerv2) / rptr + 0 + cblanc * 8 * printerv2 / rptr
+                ph1s = ph1
+                ph2s = ph2
                 Do
 44014:
                     ' x - Int(x) is the fractional part of ph1 * co. ph1 is moved right until that
-                    ' fraction exceeds 0.5. For example, with co = 0.3: 100 gives 30.0, 101 gives
-                    ' 30.3, and 102 gives 30.6, so ph1 stops at 102.
+                    ' fraction exceeds 0.5, or keeps its start when the steps come back to the starting
+                    ' fraction. For example, with co = 0.3: 100 gives 30.0, 101 gives 30.3, and 102 gives
+                    ' 30.6, so ph1 stops at 102.
                     If -(Int(ph1 * co) - ph1 * co) > 0.5 Then
 44015:
                         Exit Do
@@ -154,6 +158,10 @@ Partial Module CENTERZ
                     End If
 44017:
                     ph1 = ph1 + 1
+                    If Math.Abs((Int(ph1 * co) - ph1 * co) - (Int(ph1s * co) - ph1s * co)) < 0.001 Then
+                        ph1 = ph1s
+                        Exit Do
+                    End If
 44018:
                 Loop
                 Do
@@ -161,6 +169,10 @@ Partial Module CENTERZ
                     phii(CInt(snst)) = ph1
                     If -(Int(ph2 * co) - ph2 * co) > 0.5 Then Exit Do
                     ph2 = ph2 + 1
+                    If Math.Abs((Int(ph2 * co) - ph2 * co) - (Int(ph2s * co) - ph2s * co)) < 0.001 Then
+                        ph2 = ph2s
+                        Exit Do
+                    End If
                 Loop
             Else
                 ph1 = lecr
@@ -244,7 +256,7 @@ Partial Module CENTERZ
                     ' vertical scale and shifted by y1. For example, hliu 10, k3 1, cores 1, eyy
                     ' 16 and y1 -5 gives gry 4.
                     gry = ((hliu - k3) * 16 * cores) / eyy(CInt(snst)) + y1sum
-                    migry = Math.Abs(gry)
+                    migry = gry
 44180:
                     For k3 = sgrad1 To hliu Step sgrad1
 44182:
@@ -254,7 +266,7 @@ Partial Module CENTERZ
 44186:
                             If gry < 0 Then migry = -Math.Abs(gry)
 44188:
-                            If gry > 0 Then migry = Math.Abs(gry)
+                            If gry >= 0 Then migry = Math.Abs(gry)
 44190:
                         Else
 44192:
