@@ -360,8 +360,10 @@ Friend Class Feuille3
 				End If
 		End Select
 		
-        MyBase.Dispose()
-        frm_dispose(3)
+        If Not eventArgs.Cancel Then
+            MyBase.Dispose()
+            frm_dispose(3)
+        End If
 	End Sub
 
     Private Sub Image1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Image1.Click

@@ -1122,8 +1122,10 @@ L5:
         If varquit <> "O" Then
             eventArgs.Cancel = True
         End If
-        MyBase.Dispose()
-        vbcompat.frm_dispose(10)
+        If Not eventArgs.Cancel Then
+            MyBase.Dispose()
+            vbcompat.frm_dispose(10)
+        End If
     End Sub
 
     Private Sub précédent_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles précédent.Click
