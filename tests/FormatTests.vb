@@ -1,7 +1,7 @@
 Imports Xunit
 Imports Trace313
 
-' The VB6 formats and twips that the drawing window's labels rest on (VB6 compatibility stand-in, issue 6).
+' The VB6 formats and twips that the drawing window's labels rest on (VB6 compatibility stand-in).
 Public Class FormatTests
     <Fact>
     Public Sub AxisLabelsKeepTheVb6Formats()

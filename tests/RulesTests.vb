@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports Xunit
 Imports Trace313
 
-' The rules that the jobs rest on in the globals and procedures added to the main modules (issue 5).
+' The rules that the jobs rest on in the globals and procedures added to the main modules.
 Public Class RulesTests
     ' Does act on the next plain window (the plot's selector, the legend) once it shows.
     Private Shared Sub OnShow(act As Action(Of Form))
