@@ -1004,8 +1004,8 @@ errorhand:
 				word2 = Right(LCase(Trim(PRINCIPZ.intermed)), Len(PRINCIPZ.intermed) - instr1)
 				If Left(word1, 1) <> "c" Then word1 = "c" & word1
 				If Left(word2, 1) <> "c" Then word2 = "c" & word2
-				word = Right(word1, 1)
-				word2a = Right(word2, 1)
+				word = Mid(word1, 2)
+				word2a = Mid(word2, 2)
 				If PRINCIPZ.chekinteger(word, 1, PRINCIPZ.nbc) <> "ok" Then
 					If PRINCIPZ.showmess(1, MESSAGIZ.mess(9), 36, MESSAGIZ.mess(118)) = 6 Then GoTo 192
 					PRINCIPZ.sortie()
@@ -1044,15 +1044,15 @@ errorhand:
 					Exit Sub
 				End If
 				PRINCIPZ.intermed = Trim(LCase(PRINCIPZ.intermed))
-				' In overwrite mode the answer must be exactly one of the two names. Its last
-				' character gives lig1, the curve whose points and name are replaced.
+				' In overwrite mode the answer must be exactly one of the two names. The number
+				' after its "c" gives lig1, the curve whose points and name are replaced.
 				If PRINCIPZ.intermed <> word1 And PRINCIPZ.intermed <> word2 Then
 					If PRINCIPZ.showmess(1, MESSAGIZ.mess(9), 36, MESSAGIZ.mess(118)) = 6 Then GoTo 195
 					PRINCIPZ.sortie()
 					Exit Sub
 				End If
 				chainexy = PRINCIPZ.intermed
-				lig1 = CShort(Right(chainexy, 1))
+				lig1 = CShort(Mid(chainexy, 2))
 			End If
 
 2100:		PRINCIPZ.Texte1 = MESSAGIZ.concatext(1, PRINCIPZ.q & MESSAGIZ.mess(472))

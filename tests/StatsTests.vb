@@ -74,6 +74,19 @@ Public Class StatsTests
     End Sub
 
     <Fact>
+    Public Sub MultiNamesCurvesOfTwoDigits()
+        ' Ten passes add c1 + c2 as curves 3 to 12; the last one writes c11 + c12 over c12 and leaves c2 as it was.
+        Dim f As String = Copie()
+        Dim typed As New List(Of String) From {"1"}
+        For k As Integer = 1 To 10 : typed.AddRange({"c1-c2", "", If(k < 10, "2", "1")}) : Next
+        typed.AddRange({"c11-c12", "c12", "", "0", "annul"})
+        Job("traitement-multi", typed.ToArray(), {f, "no", "no"}.Concat(Enumerable.Repeat({"1", ""}, 11).SelectMany(Function(r) r)).ToArray())
+        Dim b() As Byte = IO.File.ReadAllBytes(f)
+        Dim y = Function(k As Integer) BitConverter.ToDouble(b, 103 + 12 * 62 + 2 + (k - 1) * 30 + 8)
+        Assert.Equal({1.0, 8.0}, {y(6), y(56)})
+    End Sub
+
+    <Fact>
     Public Sub FilterMarksThePointsNearTheMaximum()
         Dim f As String = Copie()
         Job("filter", {}, f, "y", "1", "2", "")
