@@ -1727,10 +1727,10 @@ L10:
 
     ''' <summary>
     ''' On the first allocation failure the user chooses C (curves) or P (points) and that count
-    ''' is halved. Each successful retry then raises it by 10% while it is still below its
-    ''' original value. When a later retry fails, the last size that fit is kept and reported.
-    ''' Both counts are ByRef, so the caller's variables change, and nbc is set on the reporting
-    ''' paths.
+    ''' is halved. Each successful retry then raises it by 10%, and at least 1, while it is still
+    ''' below its original value. When a later retry fails, the last size that fit is kept and
+    ''' reported. Both counts are ByRef, so the caller's variables change, and nbc is set on the
+    ''' reporting paths.
     ''' </summary>
     Public Function testdim(ByRef l1 As Short, ByRef l2 As Integer) As Integer
         Dim s As Short
@@ -1745,15 +1745,16 @@ L10:
 700:
         ReDim coord(l1, 1, l2, 2)
         If s1 = "C" And l1 < s Then
-            ' t holds the last curve count that was allocated. The next try uses 110% of it.
+            ' t holds the last curve count that was allocated. The next try uses 110% of it,
+            ' and at least one more.
             t = l1
-            l1 = CShort(Fix(1.1 * l1))
+            l1 = CShort(Math.Max(Fix(1.1 * l1), l1 + 1))
             GoTo 700
         ElseIf s1 = "P" And l2 < t1 Then
             ' t2 holds the last point count that was allocated. The next try uses 110% of it,
-            ' e.g. 500, then 550, then 605.
+            ' and at least one more, e.g. 500, then 550, then 605, or 5, then 6.
             t2 = l2
-            l2 = CInt(Fix(1.1 * l2))
+            l2 = CInt(Math.Max(Fix(1.1 * l2), l2 + 1))
             GoTo 700
         End If
         testdim = l2
