@@ -1189,7 +1189,7 @@ errorhand:
 									If bidon3 Mod 2 = 0 Then
 										resul = Math.Pow(Math.Abs(s1), bidon3)
 									Else
-										resul = -Math.Pow(s1, bidon3)
+										resul = -Math.Pow(Math.Abs(s1), bidon3)
 									End If
 								Else
 									resul = Math.Pow(s1, bidon3)

@@ -74,6 +74,17 @@ Public Class StatsTests
     End Sub
 
     <Fact>
+    Public Sub MultiRaisesANegativeValueToAFractionalPower()
+        ' c1 becomes c1 ^ c2 with -8 ^ 1.5 at the first point: the power of 8, negated.
+        Dim f As String = Copie()
+        Dim b() As Byte = IO.File.ReadAllBytes(f)
+        BitConverter.GetBytes(-8.0).CopyTo(b, Pos(1) + 8) : BitConverter.GetBytes(1.5).CopyTo(b, Pos(6) + 8)
+        IO.File.WriteAllBytes(f, b)
+        Job("traitement-multi", {"2", "c1-c2", "c1", "", "0", "annul"}, f, "no", "no", "5", "")
+        Assert.Equal(-22.627, Math.Round(BitConverter.ToDouble(IO.File.ReadAllBytes(f), Pos(1) + 8), 3))
+    End Sub
+
+    <Fact>
     Public Sub MultiNamesCurvesOfTwoDigits()
         ' Ten passes add c1 + c2 as curves 3 to 12; the last one writes c11 + c12 over c12 and leaves c2 as it was.
         Dim f As String = Copie()
