@@ -273,12 +273,13 @@ Partial Module CENTERZ
                         End If
 44194:
                     Next
+                    h = hliu
 44196:
                 Else
 44198:
                     y1sum = 0
                     migry = 0
-                    ' h is set only here; the gradation loop below runs up to h.
+                    ' The gradation loop below runs up to h, which is hliu on a range crossing zero.
                     h = hliu + 1 - k4
 44200:
                 End If
