@@ -320,7 +320,7 @@ Partial Module CENTERZ
 44218:
                     ' This test runs after the two above, so for a mixed range it overrides the o,
                     ' n and cc they set.
-                    If (y1 < 0 Or signy1 = 1) And (y2 > 0 And Not signy2 = -1) Then
+                    If (y1 < 0 Or signy1 = -1) And (y2 > 0 And Not signy2 = -1) Then
 44220:
                         y1sum = y1
 44222:
