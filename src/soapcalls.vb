@@ -752,7 +752,7 @@ Trap2000:
         Dim varrest As Short
 Par2000:
         If Err.Number < 0 Then
-            cod = Hex(Err.Number)
+            cod = Val("&H" & Hex(Err.Number))
         Else
             cod = Err.Number
         End If
@@ -846,7 +846,7 @@ Trap3000:
         Dim varrest As Short
 Par3000:
         If Err.Number < 0 Then
-            cod = Hex(Err.Number)
+            cod = Val("&H" & Hex(Err.Number))
         Else
             cod = Err.Number
         End If
@@ -946,7 +946,7 @@ Trap4000:
         Dim varrest As Short
 Par4000:
         If Err.Number < 0 Then
-            cod = Hex(Err.Number)
+            cod = Val("&H" & Hex(Err.Number))
         Else
             cod = Err.Number
         End If
@@ -1382,7 +1382,7 @@ Trap9500:
 9500:
 
         If Err.Number < 0 Then
-            errefail = Hex(Err.Number)
+            errefail = Val("&H" & Hex(Err.Number))
         Else
             errefail = Err.Number
         End If
