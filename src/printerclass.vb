@@ -483,7 +483,7 @@ L0:
     End Sub
     Dim hf As Integer
     Public Sub Circle(ByVal P As PointF, ByVal radius As Double, ByVal opt As Short)
-        Circle(P, radius, Me.currentdrawcolor, 0, 360, 1, opt)
+        Circle(P, radius, Me.currentdrawcolor, 0, 2 * Math.PI, 1, opt)
     End Sub
 
     ''' <summary>
@@ -1061,10 +1061,10 @@ L5:
                                             myPoint.Y - radiusy, _
                                             diameter, diameter)
                     pen.Color = Pages(PageIndex).Circles(mylc).drawColor
-                    ' Only a start of 0 with a sweep of exactly 360 after rounding takes the
+                    ' Only a start of 0 with a sweep of exactly -360 after rounding takes the
                     ' ellipse path. Anything else is drawn as a pie.
                     If CInt(Pages(PageIndex).Circles(mylc).start) <> 0 Or _
-                        Not (CInt(Pages(PageIndex).Circles(mylc).sweep) = 360) Then
+                        Not (CInt(Pages(PageIndex).Circles(mylc).sweep) = -360) Then
                         e.Graphics.DrawPie(pen, pagerect, Pages(PageIndex).Circles(mylc).start, Pages(PageIndex).Circles(mylc).sweep)
                     Else
                         e.Graphics.DrawEllipse(pen, pagerect)
@@ -1075,7 +1075,7 @@ L5:
                     End If
                     If Pages(PageIndex).Circles(mylc).FillStyle = VB6FillStyleConstants.vb6FSSolid Then
                         If CInt(Pages(PageIndex).Circles(mylc).start) <> 0 Or _
-                        Not (CInt(Pages(PageIndex).Circles(mylc).sweep) = 360) Then
+                        Not (CInt(Pages(PageIndex).Circles(mylc).sweep) = -360) Then
 
                             e.Graphics.FillPie(New SolidBrush(Pages(PageIndex).Circles(mylc).FillColor), _
                             pagerect, Pages(PageIndex).Circles(mylc).start, Pages(PageIndex).Circles(mylc).sweep)
@@ -1090,7 +1090,7 @@ L5:
                         ' the recorded color.
                         hs = CShort(Pages(PageIndex).Circles(mylc).FillStyle)
                         If CInt(Pages(PageIndex).Circles(mylc).start) <> 0 Or _
-                            Not (CInt(Pages(PageIndex).Circles(mylc).sweep) = 360) Then
+                            Not (CInt(Pages(PageIndex).Circles(mylc).sweep) = -360) Then
                             e.Graphics.FillPie(New System.Drawing.Drawing2D.HatchBrush(converttoHS(hs),
                             fillcolor, Color.White), pagerect, Pages(PageIndex).Circles(mylc).start, Pages(PageIndex).Circles(mylc).sweep)
                         Else
