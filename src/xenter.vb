@@ -127,8 +127,9 @@ canot:
             Else
                 m = -1 : r = 0
                 Do
-                    ' A zero mac is never above 10^m, so it also never matches.
-                    If Math.Abs(mac) > (10 ^ m) And Math.Abs(mac) <= (10 ^ (m + 1)) Then
+                    ' A zero mac is never above 10^m, so it is taken at m = −1, which gives it the
+                    ' factor of |mac| = 1.
+                    If (Math.Abs(mac) > (10 ^ m) Or mac = 0) And Math.Abs(mac) <= (10 ^ (m + 1)) Then
                         If x1 >= 0 Then facto = m - sigx + 3
                         If x1 < 0 Then facto = m - sigx + 3
                         Exit Do
@@ -152,7 +153,7 @@ canot:
             Else
                 m = -1 : r = 0
                 Do
-                    If Math.Abs(mac) > (10 ^ m) And Math.Abs(mac) <= (10 ^ (m + 1)) Then
+                    If (Math.Abs(mac) > (10 ^ m) Or mac = 0) And Math.Abs(mac) <= (10 ^ (m + 1)) Then
                         If x1 >= 0 Then facto = (m - a) + b + 1
                         If x1 < 0 Then facto = (m - a) + b + 1
                         Exit Do

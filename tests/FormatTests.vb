@@ -17,4 +17,13 @@ Public Class FormatTests
         Assert.Equal(CSng(1440 / (New System.Windows.Forms.Form).CreateGraphics().DpiX), tpp, 3)
         Assert.Equal(9600 / tpp, vbcompat.wxi(1, 9600, 0, "x"), 0)
     End Sub
+
+    <Fact>
+    Public Sub AZeroMaximumOfTheXAxisTakesTheFactorOfOne()
+        PRINCIPZ.sigx = 5 : PRINCIPZ.x1 = 0
+        CENTERZ.factorfax(1)
+        Dim ofone As Short = PRINCIPZ.fax
+        CENTERZ.factorfax(0)
+        Assert.Equal(ofone, PRINCIPZ.fax)
+    End Sub
 End Class
