@@ -13,7 +13,6 @@ Partial Module CLASREGR
         Dim a As Object
         Dim b As Boolean
         Dim ligne() As Object
-        Dim lignes(,) As Object
 
         udrzload()
         texte1 = concatext(1, mess(960, 1)) ' fenêtre de message 

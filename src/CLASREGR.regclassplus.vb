@@ -122,6 +122,7 @@ Partial Module CLASREGR
             supregclas()
         Else
             partitiom()
+            cvals = lignes
 
             ReDim tableau2(xi, maxclasn, 4)
             ReDim cumuly(xi), mop(xi)

@@ -41,6 +41,7 @@ Partial Module CLASREGR
     Dim tablexi() As Single
     Dim tabley() As Single
     Dim tablexy() As Single
+    Dim lignes(,) As Object
     Dim partix() As String
     Dim partiy() As String
     Dim noaffect() As Integer
