@@ -1720,8 +1720,8 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
                 Else
                     sweepalfa = -Abs(endalfa - startalfa)
                 End If
-                ' Only a start of 0 with a 360 sweep uses the plain ellipse.
-                If CShort((startalfa)) <> 0 Or CShort((sweepalfa)) <> 360 Then
+                ' Only a start of 0 with a full sweep (360, or -360 for st 0 and fn 2π) uses the plain ellipse.
+                If CShort((startalfa)) <> 0 Or Abs(CShort((sweepalfa))) <> 360 Then
                     gop.DrawPie(curpen, rct, startalfa, sweepalfa)
 
                     If trans_til(fillobj.curstyle, 0) > -2 Then
