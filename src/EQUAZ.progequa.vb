@@ -164,9 +164,9 @@ pos100: udrzload()
         Texte1 = concatext(1, mess(288, 1) & Space(1) & c & Space(1) & mess(728, 1) & nom(c))
         antwort = "n" : evalutext()
         If testkit(1) Then repet = repet + 1 : sortie() : Exit Sub
-' Cancelling a name goes back to lecord0, which resets c to 1 and regenerates every curve from the
-' first.
-pos101: If intermed = "annul" Then ret = showmess(0, mess(29, 0), 64, mess(99, 0)) : GoTo lecord0
+' Cancelling a name goes back to pos3x, which resets the record counter and c to 1 and regenerates
+' every curve from the first.
+pos101: If intermed = "annul" Then ret = showmess(0, mess(29, 0), 64, mess(99, 0)) : GoTo pos3x
 pos101a:
         fiche2.nomi = intermed
 ' File 2 holds one record per curve, numbered by the curve index.

@@ -84,6 +84,20 @@ Public Class FilesTests
         Next
     End Sub
 
+    ' Two constant curves, y = 5 and y = 7, at x = 1, 2, 3: the name of the first is cancelled, so the curves are written again from the first.
+    <Fact>
+    Public Sub EquationCurvesWrittenAgainAfterACancelledNameStartAtTheFirstRecord()
+        Dim f As String = IO.Path.Combine(IO.Path.GetDirectoryName(DataTests.Copie("data/mesures.xy")), "equation.xy")
+        DataTests.Menu()
+        ' 2 curves of 3 points from x = 1 by 1; degrees 0 and 0 of each curve, coefficients 5 / 1 and 7 / 1; the first
+        ' name cancelled, then A and B; the comments kept.
+        Using a As New Answers("0", "0", "0", "0", "5", "1", "7", "1", "annul", "A", "B", "n"), d As New Typist(a, Dialog, f),
+              p As New Typist(a, GetType(feuille13), "2", "3", "1", "1")
+            PRINCIPZ.launchmod("progequa")
+        End Using
+        Assert.Equal({1, 1, 5, 1, 2, 5, 1, 3, 5, 2, 1, 7, 2, 2, 7, 2, 3, 7}, Courbes(f))
+    End Sub
+
     ' Curve, x and y of each point of a .xy file of several curves (DataTests.Points reads the first curve's): header
     ' 103 bytes, per curve 62 (point count first), 2, then 30 per point (x, y, curve).
     Private Shared Function Courbes(f As String) As Double()
