@@ -1631,10 +1631,14 @@ If xcom <> "1" Then
 FileGet(1, fiche4, posTitre)
 
 lignec(ligIdx) = ligIdx & Space(5) & fiche4.texti
+' Without the name check tab_titre is still empty: the records are kept here, so that clearing a
+' comment rewrites the other three fields unchanged.
+If ligneVar = 0 Then tab_titre(ligIdx, 1) = fiche4.reperi : tab_titre(ligIdx, 2) = fiche4.varnomi : tab_titre(ligIdx, 3) = fiche4.texti : tab_titre(ligIdx, 4) = fiche4.disponi
 Else
 FileGet(1, fiche6, posTitre)
 
 lignec(ligIdx) = ligIdx & Space(5) & fiche6.texti
+If ligneVar = 0 Then tab_titre(ligIdx, 1) = fiche6.reperi : tab_titre(ligIdx, 2) = fiche6.varnomi : tab_titre(ligIdx, 3) = fiche6.texti : tab_titre(ligIdx, 4) = fiche6.disponi
 End If
 
 posTitre = posTitre + longFiche

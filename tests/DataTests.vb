@@ -158,6 +158,31 @@ Public Class DataTests
         Assert.Equal({1, 2.5, 2, 3.5, 3, 4.25, 4, 6}, Points(f))
     End Sub
 
+    <Fact>
+    Public Sub DetectionClearsACommentLineAndKeepsTheRestOfItsRecord()
+        ' mesures.xy (no names declared, so no check of the names) with a comment and a name on title line 1.
+        Dim f As String = Copie("data/mesures.xy"), b() As Byte = IO.File.ReadAllBytes(f)
+        System.Text.Encoding.ASCII.GetBytes("Un commentaire").CopyTo(b, 292) : System.Text.Encoding.ASCII.GetBytes("Temp").CopyTo(b, 362)
+        IO.File.WriteAllBytes(f, b)
+        ' The comments not confirmed, line 1 deleted (the other questions, and the note of the x check if it is
+        ' seen, answered as they come); backups confirmed; then the file is saved.
+        Dim reply As Action(Of Form) =
+            Sub(w)
+                Dim p As Feuille3 = w
+                p.Texte2.Text = If(p.RichText1p.Text.StartsWith("Do you confirm the displayed lines as comments"), "n", If(p.RichText1p.Text.StartsWith("Enter the interval"), "1-1", ""))
+                p.Commande1.PerformClick()
+            End Sub
+        Menu()
+        Using a As New Answers(), d As New Typist(a, Dialog, f), g As New Typist(a, GetType(Feuille1)), m As New Typist(a, MessageBoxes, "!Yes"),
+              q As New Typist(a, GetType(Feuille3), reply, reply, reply, reply, reply, reply)
+            PRINCIPZ.launchmod("détection")
+            PRINCIPZ.launchmod("sauvegarder")
+        End Using
+        ' Title line 1, after the points: a mark, the comment (70), the name (10), a spare.
+        Dim t As String = System.Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(f), 291, 82).Replace(ChrW(0), " ")
+        Assert.Equal({"", "Temp"}, {Trim(t.Substring(1, 70)), Trim(t.Substring(71, 10))})
+    End Sub
+
     '----- helpers
 
     ' A copy of a file of tests/data in a new folder.
