@@ -389,7 +389,7 @@ feuille1_image1(decal + 1, 1) = "courbe " & f & " nombre de points " & nop(f) : 
 ' Pages hold 18 lines. When decal reaches 18 the page is shown, the screen is cleared and a
 ' three-line header is rewritten, so decal restarts at 3.
 If decal >= 18 Then
-Feuille1.Commande1.Enabled = True : Feuille1.Hide() : keyp = "ena" : Call maj_f1(decal + 1, decal + 18) : Call drz_showmodal(1, 0, 0)
+Feuille1.Commande1.Enabled = True : Feuille1.Hide() : keyp = "ena" : Call maj_f1(1, decal + 1) : Call drz_showmodal(1, 0, 0)
 If testkit(2) Then Exit Sub
 Call raz_f1(1, 18) : Call drz_cls(11, 0)
 feuille1_image1(1, 1) = "2° contrôle (suite) :" : feuille1_image1(2, 1) = "nombre total de points d'après fichier 2 et 3      = " & nopsum : feuille1_image1(3, 1) = "nombre de lignes de coordonnées fichier 1          = " & nopi2
@@ -453,7 +453,7 @@ For f = 1 To fiche3.nbci
 feuille1_image1(decal + 1, 1) = "curve " & f & " number of points " & nop(f)
 
 If decal >= 18 Then
-Feuille1.Commande1.Enabled = True : Feuille1.Hide() : keyp = "ena" : Call maj_f1(decal + 1, decal + 18) : Call drz_showmodal(1, 0, 0)
+Feuille1.Commande1.Enabled = True : Feuille1.Hide() : keyp = "ena" : Call maj_f1(1, decal + 1) : Call drz_showmodal(1, 0, 0)
 If testkit(2) Then Exit Sub
 Call raz_f1(1, 18)
 feuille1_image1(1, 1) = "2° control (continued) :" : feuille1_image1(2, 1) = "total number of points according to files 2 and 3      = " & nopsum : feuille1_image1(3, 1) = "total number of coordinates file 1          = " & nopi2 : decal = 3

@@ -183,6 +183,31 @@ Public Class DataTests
         Assert.Equal({"", "Temp"}, {Trim(t.Substring(1, 70)), Trim(t.Substring(71, 10))})
     End Sub
 
+    <Fact>
+    Public Sub DetectionShowsTheCurvesOfAFullPageOfThePointCheck()
+        ' mesures.xy made 12 curves, the record of curve 1 copied with no points for the others; curve 1 says 3 points,
+        ' so the points of the curves do not add up to those of the file.
+        Dim f As String = Copie("data/mesures.xy"), b As List(Of Byte) = IO.File.ReadAllBytes(f).ToList(), r As List(Of Byte) = b.GetRange(103, 62)
+        r(0) = 0 : b(5) = 12 : b(103) = 3
+        For k As Integer = 2 To 12 : b.InsertRange(165, r) : Next
+        IO.File.WriteAllBytes(f, b.ToArray())
+        ' The lines of text of each new drawing shown.
+        Dim shown As New List(Of Integer)
+        Dim shot As Action(Of Form) =
+            Sub(w)
+                Dim n As Integer = Lines(New Drawing.Bitmap(CType(w, Feuille1).Image1.Image))
+                If n > 0 And (shown.Count = 0 OrElse n <> shown.Last()) Then shown.Add(n)
+                CType(w, Feuille1).Commande1.PerformClick()
+            End Sub
+        Menu()
+        Using a As New Answers(), d As New Typist(a, Dialog, f), g As New Typist(a, GetType(Feuille1), shot, shot, shot, shot, shot), m As New Typist(a, MessageBoxes)
+            PRINCIPZ.launchmod("détection")
+        End Using
+        ' After the start and the curve count check, the first page of the point check adds the count check, the
+        ' totals and the lines of curves 1 to 11.
+        Assert.InRange(shown(2) - shown(1), 11, 17)
+    End Sub
+
     '----- helpers
 
     ' A copy of a file of tests/data in a new folder.
@@ -204,6 +229,14 @@ Public Class DataTests
     Friend Shared Function Points(f As String) As Double()
         Dim b() As Byte = IO.File.ReadAllBytes(f), p As Integer = 103 + BitConverter.ToInt16(b, 5) * 62 + 2
         Return Enumerable.Range(0, 2 * BitConverter.ToInt32(b, 103)).Select(Function(i) BitConverter.ToDouble(b, p + (i \ 2) * 30 + (i Mod 2) * 8)).ToArray()
+    End Function
+
+    ' The lines of text of a drawing: the bands of rows drawn on (lines that touch count as one), the background
+    ' being the colour of its last pixel.
+    Private Shared Function Lines(bm As Drawing.Bitmap) As Integer
+        Dim back As Integer = bm.GetPixel(bm.Width - 1, bm.Height - 1).ToArgb()
+        Dim ink As Func(Of Integer, Boolean) = Function(y) y >= 0 AndAlso Enumerable.Range(0, bm.Width).Any(Function(x) bm.GetPixel(x, y).ToArgb() <> back)
+        Return Enumerable.Range(0, bm.Height).Count(Function(y) ink(y) And Not ink(y - 1))
     End Function
 
     ' The rows of the grid, cells of the columns 0 to 4 (record, x, y, curve, point).
