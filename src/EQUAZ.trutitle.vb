@@ -48,8 +48,8 @@ Partial Module EQUAZ
 	End Function
 
 
-	Public Sub waiting()
-		'purpose: introduce the nb of measures
+	Public Function waiting() As Integer
+		'purpose: introduce the nb of measures, returned (0 when the user gives up)
 		'parameters: none
 
 		'standard variables declaration
@@ -89,13 +89,14 @@ Partial Module EQUAZ
                     If nbmes > nblim Or nbmes < 2 Then
                         retour = PRINCIPZ.showmess(0, MESSAGIZ.mess(236, 0), 32, MESSAGIZ.mess(118, 0)) 'retry with error msg
                     Else
+                        waiting = nbmes
                         Exit Do
                     End If
                 End If
             End If
 suite:
         Loop
-	End Sub
+	End Function
 
 	Public Function yfunc1(ByRef c As Short, ByRef x1 As Single) As Single
 		'polynomes relatives to all lines

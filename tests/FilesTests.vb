@@ -98,6 +98,15 @@ Public Class FilesTests
         Assert.Equal({1, 1, 5, 1, 2, 5, 1, 3, 5, 2, 1, 7, 2, 2, 7, 2, 3, 7}, Courbes(f))
     End Sub
 
+    ' The number of measures asked for the equations: 2 is refused, 5 is returned.
+    <Fact>
+    Public Sub NumberOfMeasuresTypedIsReturned()
+        DataTests.Menu()
+        Using a As New Answers(), p As New Typist(a, GetType(feuille13), "2", "5")
+            Assert.Equal(5, EQUAZ.waiting())
+        End Using
+    End Sub
+
     ' Curve, x and y of each point of a .xy file of several curves (DataTests.Points reads the first curve's): header
     ' 103 bytes, per curve 62 (point count first), 2, then 30 per point (x, y, curve).
     Private Shared Function Courbes(f As String) As Double()
