@@ -80,6 +80,10 @@ Partial Module CENTERZ
                 prz_print(CStr(epslon(inst)), 1)
                 cursoxp = prs_currentx(pzcase)
             Else
+                ' As on screen: eps is shown as Exp(|eps|), or 0 for a zero eps, and the lower bound
+                ' as Exp(y1) less it, or 0 for a gap below 0.005.
+                If epslon(inst) <> 0 Then sy2 = Math.Exp(Math.Abs(epslon(inst)))
+                If Math.Abs(Math.Exp(y1) - sy2) >= 0.005 Then sy1 = Math.Abs(Math.Exp(y1) - sy2)
                 prz_print("y1,2=", 1)
                 prz_print(VB6.Format(sy1, "0.00e+000"), 1)
                 prz_print(",", 1)

@@ -201,4 +201,34 @@ Public Class PrintTests
             Assert.DoesNotContain("not available", b(3))
         End Using
     End Sub
+
+    ' The series with a last point of 25000 and its y shifted by its least value is offered the semilog scale,
+    ' which the user takes, and printed on its 80 columns: the caption gives the lower y bound and eps as the
+    ' screen does, Exp(y1) less Exp(|eps|) (0 here) and Exp(|eps|), the 4 of the shift.
+    <Fact>
+    Public Sub SemilogPrintGivesTheLowerBoundAndEps()
+        Start.Once()
+        Dim before As String() = Pdfs(), wide As String() = series.Clone(), t As New Timer With {.Interval = 50}
+        wide(18) = "25000" : wide(20) = "O"
+        ' The semilog question is a window of the program's own, answered Yes; any other such window takes its
+        ' default.
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso x.GetType() Is GetType(Form) AndAlso x.Tag Is Nothing).ToList()
+                                   f.Tag = "answered"
+                                   Dim b As IButtonControl = If(Flat(f).OfType(Of Button)().FirstOrDefault(Function(x) x.Text = "Yes"), f.AcceptButton)
+                                   f.BeginInvoke(New Action(Sub() b.PerformClick()))
+                               Next
+                           End Sub
+        Using a As New Answers(wide), u As New User(a, True)
+            a.keep.Add(GetType(Form))
+            t.Start()
+            Try
+                Plot()
+            Finally
+                t.Stop()
+                PRINCIPZ.imprim = "n"
+            End Try
+        End Using
+        Assert.Contains("y1,2=0.00e+000,2.50e+004eps=4.00e+000", Run("pdftotext", "-raw " & Printed(before) & " -"))
+    End Sub
 End Class
