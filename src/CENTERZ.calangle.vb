@@ -291,7 +291,7 @@ Partial Module CENTERZ
 		inv = 0
 		If System.Math.Abs(x1) > 1.025 * System.Math.Abs(x2) Then inv = 0.95
 		If System.Math.Abs(x1) < 0.975 * System.Math.Abs(x2) Then inv = 1.05
-		If System.Math.Abs(x1) <= 1.025 * System.Math.Abs(x2) Or System.Math.Abs(x1) >= 0.975 * System.Math.Abs(x2) Then inv = 1
+		If System.Math.Abs(x1) <= 1.025 * System.Math.Abs(x2) And System.Math.Abs(x1) >= 0.975 * System.Math.Abs(x2) Then inv = 1
 		If inv = 0 Then
 			inv = 1
 		End If

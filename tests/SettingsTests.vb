@@ -131,6 +131,24 @@ Public Class SettingsTests
         End Using
     End Sub
 
+    ' The factor that places the y axis of an x range across zero: 0.95 where x1 is over 2.5% longer than x2,
+    ' 1.05 where it is over 2.5% shorter, 1 in between.
+    <Fact>
+    Public Sub AxisFactorFollowsTheLongerSideOfX()
+        Start.Once()
+        Dim was() As Single = {PRINCIPZ.x1, PRINCIPZ.x2}
+        Try
+            PRINCIPZ.x1 = -100 : PRINCIPZ.x2 = 10
+            Assert.Equal(0.95F, CENTERZ.calko())
+            PRINCIPZ.x1 = -10 : PRINCIPZ.x2 = 100
+            Assert.Equal(1.05F, CENTERZ.calko())
+            PRINCIPZ.x1 = -100 : PRINCIPZ.x2 = 101
+            Assert.Equal(1.0F, CENTERZ.calko())
+        Finally
+            PRINCIPZ.x1 = was(0) : PRINCIPZ.x2 = was(1)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub FontChosenInTheDialogIsKept()
         Start.Once()
