@@ -105,7 +105,8 @@ error_Renamed:
 
         Dim tableau As Short
 
-        ' With dpixtab and showax both "O", a nonzero posh replaces the computed margin.
+        ' The x scale is brought back from the height nhpt to the nominal hpt, as nesp2 is.
+        tableau = PRINCIPZ.hpt
         PRINCIPZ.ex2 = PRINCIPZ.ex2 * tableau / PRINCIPZ.nhpt
         PRINCIPZ.inipolp = "n"
 

@@ -231,4 +231,19 @@ Public Class PrintTests
         End Using
         Assert.Contains("y1,2=0.00e+000,2.50e+004eps=4.00e+000", Run("pdftotext", "-raw " & Printed(before) & " -"))
     End Sub
+
+    ' After a print the printer's x scale is brought back from the drawing's height to the nominal one, here the
+    ' same, and so kept.
+    <Fact>
+    Public Sub PrintEndKeepsTheXScale()
+        Start.Once()
+        Dim was() As Double = {PRINCIPZ.ex2, PRINCIPZ.nhpt, PRINCIPZ.hpt}
+        Try
+            PRINCIPZ.ex2 = 2.5 : PRINCIPZ.hpt = PRINCIPZ.resov : PRINCIPZ.nhpt = PRINCIPZ.hpt
+            CENTERZ.dnipolyp()
+            Assert.Equal(2.5, PRINCIPZ.ex2)
+        Finally
+            PRINCIPZ.ex2 = was(0) : PRINCIPZ.nhpt = was(1) : PRINCIPZ.hpt = was(2)
+        End Try
+    End Sub
 End Class
