@@ -746,7 +746,7 @@ L3:
             ' For a curve with a criterion, the whole record count is taken as the most points it
             ' can yield. A curve without one keeps the nop set when its range was chosen (fin -
             ' début + 1).
-            If requete(f) <> "" Or IsNothing(requete(f)) Then
+            If requete(f) <> "" Or ifempty(requete(f)) Then
                 nop(f) = Adodc1.Recordset.RecordCount
             End If
 4110:       If maxxpt < nop(f) Then maxxpt = nop(f)

@@ -66,7 +66,7 @@ Partial Module IMPORTZ
 
 4105:
         For PRINCIPZ.f = 1 To nbc
-            If requete(PRINCIPZ.f) <> "" Or IsNothing(requete(PRINCIPZ.f)) Then nop(PRINCIPZ.f) = l
+            If requete(PRINCIPZ.f) <> "" Or ifempty(requete(PRINCIPZ.f)) Then nop(PRINCIPZ.f) = l
 4110:
             If maxxpt < nop(PRINCIPZ.f) Then
                 maxxpt = nop(PRINCIPZ.f)

@@ -31,21 +31,25 @@ Public Class ImportTests
 
     <Fact>
     Public Sub AnOdbcTableImportsAndAMissingOneGivesTheProgramsMessage()
-        Dim d As String = IO.Path.GetDirectoryName(DataTests.Copie("mesures.csv")), db As String = IO.Path.Combine(d, "mesures.db")
-        Dsn("trace", "SQLite3", db)
-        Using c As New OdbcConnection("DSN=trace"), k As New OdbcCommand("create table mesures (x double, y double, nom varchar(10))", c)
-            c.Open() : k.ExecuteNonQuery()
-            k.CommandText = "insert into mesures values (?, ?, 'a')"
-            For i As Integer = 0 To 6 Step 2
-                k.Parameters.Clear() : k.Parameters.AddWithValue("x", Mesures(i)) : k.Parameters.AddWithValue("y", Mesures(i + 1)) : k.ExecuteNonQuery()
-            Next
-        End Using
+        Dim d As String = Sqlite("trace")
         ' qdat as a start leaves it: abscissae that are no dates are stored as such ("N"), as the merge compares them.
         PRINCIPZ.qdat = ""
         Import("", New Object() {""}.Concat(Selection).ToArray(), {"trace", "mesures", d})
         Assert.Equal(Mesures, DataTests.Points(IO.Path.Combine(d, "mesures.xy")))
         Assert.Equal(AscW("N"), CInt(IO.File.ReadAllBytes(IO.Path.Combine(d, "mesures.xy"))(10)))
         Assert.Contains("no such table: absent", Import("", {}, {"trace", "absent"}, "", "!Abort"))
+    End Sub
+
+    ' Records 3 to 4 of an ODBC table, a curve without criterion: the points are read in sequence and their
+    ' arrays sized for the 2 points of the range, not for the whole table.
+    <Fact>
+    Public Sub AnOdbcRangeWithoutCriterionSizesItsPointsForTheRange()
+        Dim d As String = Sqlite("plage")
+        ' A first import of the session: no largest count of an earlier one.
+        PRINCIPZ.qdat = "" : PRINCIPZ.maxxpt = 0
+        Import("", {"", "!sélectionner", "3", "4", "x", "!suivant", "!sélectionner", "y", "!finselect"}, {"plage", "mesures", d})
+        Assert.Equal({3, 4.25, 4, 6}, DataTests.Points(IO.Path.Combine(d, "mesures.xy")))
+        Assert.Equal(2, PRINCIPZ.maxpt)
     End Sub
 
     ' A Btrieve file (.dat, in a folder of its own) that no reader here reads: opening it gives the program's own
@@ -74,8 +78,12 @@ Public Class ImportTests
     <Fact>
     Public Sub AnEndBeforeTheStartIsAskedAgain()
         Dim f As String = DataTests.Copie("mesures.csv")
+        ' A first import of the session: no largest count of an earlier one.
+        PRINCIPZ.maxxpt = 0
         Import(f, {"11", "", "!sélectionner", "3", "2", "4", "x", "!suivant", "!sélectionner", "y", "!finselect"}, {})
         Assert.Equal({3, 4.25, 4, 6}, DataTests.Points(IO.Path.ChangeExtension(f, ".xy")))
+        ' A curve without criterion: the points are sized for the range.
+        Assert.Equal(2, PRINCIPZ.maxpt)
     End Sub
 
     ' The .xy file beside f that the import of its fields x and y writes, the type (and table) typed first.
@@ -94,6 +102,21 @@ Public Class ImportTests
             PRINCIPZ.launchmod("progimport")
             Return String.Join("|", a.Seen.Concat(m.Seen))
         End Using
+    End Function
+
+    ' The folder of a SQLite database whose table mesures holds the points, as the ODBC source name (one per
+    ' test: unixODBC keeps a source as it first read it).
+    Private Shared Function Sqlite(name As String) As String
+        Dim d As String = IO.Path.GetDirectoryName(DataTests.Copie("mesures.csv")), db As String = IO.Path.Combine(d, "mesures.db")
+        Dsn(name, "SQLite3", db)
+        Using c As New OdbcConnection("DSN=" & name), k As New OdbcCommand("create table mesures (x double, y double, nom varchar(10))", c)
+            c.Open() : k.ExecuteNonQuery()
+            k.CommandText = "insert into mesures values (?, ?, 'a')"
+            For i As Integer = 0 To 6 Step 2
+                k.Parameters.Clear() : k.Parameters.AddWithValue("x", Mesures(i)) : k.Parameters.AddWithValue("y", Mesures(i + 1)) : k.ExecuteNonQuery()
+            Next
+        End Using
+        Return d
     End Function
 
     ' An ODBC data source of its own: an odbc.ini beside the database that unixODBC reads (ODBCINI).
