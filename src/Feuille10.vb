@@ -617,9 +617,9 @@ L3:
                         Case 6
                             requete(g) = requete(g) & New String(" ", 1) & "and" & New String(" ", 1) & champ2(g) & "<>" & term2
                         Case 7
-                            requete(g) = requete(g) & New String(" ", 1) & "between" & New String(" ", 1) & term2a & New String(" ", 1) & "and" & New String(" ", 1) & term2b
+                            requete(g) = requete(g) & New String(" ", 1) & "and" & New String(" ", 1) & champ2(g) & New String(" ", 1) & "between" & New String(" ", 1) & term2a & New String(" ", 1) & "and" & New String(" ", 1) & term2b
                         Case 8
-                            requete(g) = requete(g) & New String(" ", 1) & "not between" & New String(" ", 1) & "#" & term2a & "#" & New String(" ", 1) & "and" & New String(" ", 1) & "#" & term2b & "#"
+                            requete(g) = requete(g) & New String(" ", 1) & "and" & New String(" ", 1) & champ2(g) & New String(" ", 1) & "not between" & New String(" ", 1) & term2a & New String(" ", 1) & "and" & New String(" ", 1) & term2b
                     End Select
                 Else
                     Select Case reponse
@@ -636,9 +636,9 @@ L3:
                         Case 6
                             requete(g) = requete(g) & New String(" ", 1) & "and" & New String(" ", 1) & champ2(g) & "<>" & "#" & term2 & "#"
                         Case 7
-                            requete(g) = requete(g) & champ2(g) & New String(" ", 1) & "between" & New String(" ", 1) & "#" & term2a & "#" & New String(" ", 1) & "and" & New String(" ", 1) & "#" & term2b & "#"
+                            requete(g) = requete(g) & New String(" ", 1) & "and" & New String(" ", 1) & champ2(g) & New String(" ", 1) & "between" & New String(" ", 1) & "#" & term2a & "#" & New String(" ", 1) & "and" & New String(" ", 1) & "#" & term2b & "#"
                         Case 8
-                            requete(g) = requete(g) & champ2(g) & New String(" ", 1) & "not between" & New String(" ", 1) & "#" & term2a & "#" & New String(" ", 1) & "and" & New String(" ", 1) & "#" & term2b & "#"
+                            requete(g) = requete(g) & New String(" ", 1) & "and" & New String(" ", 1) & champ2(g) & New String(" ", 1) & "not between" & New String(" ", 1) & "#" & term2a & "#" & New String(" ", 1) & "and" & New String(" ", 1) & "#" & term2b & "#"
                     End Select
                 End If
             End If
