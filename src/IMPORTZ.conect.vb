@@ -111,11 +111,11 @@ Partial Module IMPORTZ
             Case 1
                 'access
             Case 2
-                daodbengine_definst.IniPath = "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Jet\4.0\ISAM Formats\Dbase IV"
-            Case 3
                 daodbengine_definst.IniPath = "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Jet\4.0\ISAM Formats\FoxPro 2.0"
-            Case 4
+            Case 3
                 daodbengine_definst.IniPath = "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Jet\4.0\ISAM Formats\FoxPro 2.5"
+            Case 4
+                daodbengine_definst.IniPath = "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Jet\4.0\ISAM Formats\dBase III"
             Case 5
                 daodbengine_definst.IniPath = "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Jet\4.0\ISAM Formats\dBase IV"
             Case 6
