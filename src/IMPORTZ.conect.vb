@@ -95,8 +95,8 @@ Partial Module IMPORTZ
         End Select
 
         ' Builds the driver string from base, hard and param. Case 4 gives "dBase III;", and case
-        ' 7 with password abc gives "Paradox 3.X;pwd=abc;".
-        connexion = base & " " & hard & param
+        ' 7 with password abc gives "Paradox 3.X;pwd=abc;". Cases 8 and 12 keep their own string.
+        If typ <> 8 And typ <> 12 Then connexion = base & " " & hard & param
         Call dbconnect(connexion)
         testerreur = False
 
