@@ -208,24 +208,14 @@ Public Class PrintTests
     <Fact>
     Public Sub SemilogPrintGivesTheLowerBoundAndEps()
         Start.Once()
-        Dim before As String() = Pdfs(), wide As String() = series.Clone(), t As New Timer With {.Interval = 50}
+        Dim before As String() = Pdfs(), wide As String() = series.Clone()
         wide(18) = "25000" : wide(20) = "O"
         ' The semilog question is a window of the program's own, answered Yes; any other such window takes its
         ' default.
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso x.GetType() Is GetType(Form) AndAlso x.Tag Is Nothing).ToList()
-                                   f.Tag = "answered"
-                                   Dim b As IButtonControl = If(Flat(f).OfType(Of Button)().FirstOrDefault(Function(x) x.Text = "Yes"), f.AcceptButton)
-                                   f.BeginInvoke(New Action(Sub() b.PerformClick()))
-                               Next
-                           End Sub
-        Using a As New Answers(wide), u As New User(a, True)
-            a.keep.Add(GetType(Form))
-            t.Start()
+        Using a As New Answers(wide), u As New User(a, True), q As New Typist(a, GetType(Form), "!Yes")
             Try
                 Plot()
             Finally
-                t.Stop()
                 PRINCIPZ.imprim = "n"
             End Try
         End Using
