@@ -1901,6 +1901,7 @@ If modifie = "" Then feuille1_image1(ligne5 + 1, 2) = "10" Else feuille1_image1(
 feuille1_image1(ligne5 + 2, 2) = "0"
 
 Feuille1.Commande1.Enabled = True : Feuille1.Hide() : keyp = "ena" : Call maj_f1(1, ligne5 + 2) : Call drz_showmodal(1, 0, 0)
+If modifie <> "" Then Call ef_update(5, -1)
 If testkit(2) Then Exit Sub
 46600:
 End If

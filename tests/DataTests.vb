@@ -208,6 +208,28 @@ Public Class DataTests
         Assert.InRange(shown(2) - shown(1), 11, 17)
     End Sub
 
+    <Fact>
+    Public Sub DetectionWritesTheSettingsLinesMarkedInvalidFromAPartRange()
+        ' mesures.xy has no settings: its 20 lines show as n/s.
+        Dim f As String = Copie("data/mesures.xy")
+        ' The settings not confirmed, line 1 marked invalid, then confirmed (the other questions answered as they
+        ' come); then the file is saved.
+        Dim reply As Action(Of Form) =
+            Sub(w)
+                Dim p As Feuille3 = w, t As String = p.RichText1p.Text
+                p.Texte2.Text = If(t.Contains("as tunings") And Not t.Contains("Confirmation request"), "n", If(t.StartsWith("Enter the interval"), "1-1", ""))
+                p.Commande1.PerformClick()
+            End Sub
+        Menu()
+        Using a As New Answers(), d As New Typist(a, Dialog, f), g As New Typist(a, GetType(Feuille1)), m As New Typist(a, MessageBoxes, "!Yes"),
+              q As New Typist(a, GetType(Feuille3), reply, reply, reply, reply, reply, reply)
+            PRINCIPZ.launchmod("détection")
+            PRINCIPZ.launchmod("sauvegarder")
+        End Using
+        ' Settings line 1 follows the 25 title lines (82 bytes each, from byte 293); its mark is its byte 42.
+        Assert.Equal(AscW("#"), IO.File.ReadAllBytes(f).ElementAtOrDefault(293 + 25 * 82 + 42))
+    End Sub
+
     '----- helpers
 
     ' A copy of a file of tests/data in a new folder.
