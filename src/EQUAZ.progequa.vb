@@ -124,7 +124,7 @@ lir3:
             Else
                 ' Abscissa after the last point. The loop stops one step before it, so each curve
                 ' gets deg points. Example: aa=1, deg=5, bb=0.5 gives 3.5, so q runs 1, 1.5, 2,
-                ' 2.5, 3.
+                ' 2.5, 3. A deleted point moves it one step on for its own curve only.
                 valeurmax = aa + deg * bb
                 If valeurmax > 16383 Or valeurmax < -16383 Then
                     ret = showmess(0, mess(281, 0), 16, mess(118, 0)) : GoTo lir3
@@ -140,8 +140,8 @@ lir3:
 pos3x:  'initialisation des variables
         nof = 1
 lecord0: c = 1
-pos30:  pt3 = 1
-290:    For q = aa To valeurmax - bb Step bb
+pos30:  pt3 = 1 : valeurmax = aa + deg * bb
+290:    q = aa : Do While System.Math.Sign(bb) * q <= System.Math.Sign(bb) * (valeurmax - bb)
 295:        pa(c, CInt(q + cpapb)) = 0
             pb(c, CInt(q + cpapb)) = 0
 300:        fiche.absc = q
@@ -153,8 +153,9 @@ pos30:  pt3 = 1
 330:        fiche.ordpnt = pt3
 340:        nregi = calcnumpos1(nbc, nof) : FilePut(1, fiche, nregi)
 350:        pt3 = pt3 + 1 : nof = nof + 1
-360:        If resultq = "x" Then valeurmax = valeurmax + 1
-        Next
+360:        If resultq = "x" Then valeurmax = valeurmax + bb
+            q = q + bb
+        Loop
         Dim testv As String
 ' pt3 is incremented after every written point, so pt3 - 1 is the number of points kept for this
 ' curve.

@@ -98,6 +98,21 @@ Public Class FilesTests
         Assert.Equal({1, 1, 5, 1, 2, 5, 1, 3, 5, 2, 1, 7, 2, 2, 7, 2, 3, 7}, Courbes(f))
     End Sub
 
+    ' Two curves of 3 points from x = 1 by 1: 1 / (x - 2), whose point at x = 2 is deleted, then y = 7. The first
+    ' curve is made up to 3 points with x = 4; the second keeps its 3.
+    <Fact>
+    Public Sub EquationPointDeletedIsMadeUpInItsOwnCurve()
+        Dim f As String = IO.Path.Combine(IO.Path.GetDirectoryName(DataTests.Copie("data/mesures.xy")), "equation.xy")
+        DataTests.Menu()
+        ' Degrees 0 / 1 and 0 / 0, coefficients 1 / -2, 1 and 7 / 1; the deletion of x = 2 confirmed (Yes); names A
+        ' and B; the comments kept.
+        Using a As New Answers("0", "1", "0", "0", "1", "-2", "1", "7", "1", "A", "B", "n"), d As New Typist(a, Dialog, f),
+              p As New Typist(a, GetType(feuille13), "2", "3", "1", "1")
+            PRINCIPZ.launchmod("progequa")
+        End Using
+        Assert.Equal({1, 1, -1, 1, 3, 1, 1, 4, 0.5, 2, 1, 7, 2, 2, 7, 2, 3, 7}, Courbes(f))
+    End Sub
+
     ' The number of measures asked for the equations: 2 is refused, 5 is returned.
     <Fact>
     Public Sub NumberOfMeasuresTypedIsReturned()
