@@ -759,6 +759,7 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
                             ppath.AddRectangle(srect)
                             gop.FillPath(pcurbrush, ppath)
                         End If
+                        gop.DrawRectangle(pcurpen, srect)
                     Case "BF"
                         Dim ppath2 As Drawing2D.GraphicsPath
                         ppath2 = New Drawing2D.GraphicsPath

@@ -236,4 +236,17 @@ Public Class PrintTests
             PRINCIPZ.ex2 = was(0) : PRINCIPZ.nhpt = was(1) : PRINCIPZ.hpt = was(2)
         End Try
     End Sub
+
+    ' A box (style B) drawn on the page is outlined in the line's color over its fill, as the square marks of the
+    ' points are.
+    <Fact>
+    Public Sub BoxOnThePageHasItsOutline()
+        Start.Once()
+        Dim page As New Bitmap(40, 40)
+        PRINCIPZ.gop = Graphics.FromImage(page)
+        printz.prz_line(5, 5, 30, 20, 0, 0, QBColor(12), "B")
+        For Each p As Point In {New Point(5, 12), New Point(30, 12), New Point(17, 5), New Point(17, 20)}
+            Assert.Equal(Color.Red.ToArgb(), page.GetPixel(p.X, p.Y).ToArgb())
+        Next
+    End Sub
 End Class
