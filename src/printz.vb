@@ -127,12 +127,12 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
         rlen = GetProfileString("windows", "device", "", Lpbuffer0, 64)
 
         Lpbuffer = VB.Left(Lpbuffer0, rlen)
-        comma1 = InStr(Lpbuffer, ",")
+        comma1 = InStr(Lpbuffer & ",", ",")
         driver0 = VB.Left(Lpbuffer, comma1 - 1)
         informu = informu & q & "Printer = " & driver0
         Lpbuffer0 = Mid(Lpbuffer, comma1 + 1)
         'find the port
-        wp1 = InStr(Lpbuffer0, ",")
+        wp1 = InStr(Lpbuffer0 & ",", ",")
         driver = VB.Left(Lpbuffer0, wp1 - 1)
         informu = informu & q & "Driver = " & driver
         ' The second comma sits at comma1 + wp1 in the full string. In the example that is 3 + 9,
