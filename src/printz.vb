@@ -2733,12 +2733,12 @@ again:
         rlen = GetProfileString("windows", "device", "", Lpbuffer0, 64)
 
         Lpbuffer = VB.Left(Lpbuffer0, rlen)
-        comma1 = InStr(Lpbuffer, ",")
+        comma1 = InStr(Lpbuffer & ",", ",")
         driver0 = VB.Left(Lpbuffer, comma1 - 1)
         informu = informu & q & "Printer = " & driver0
         Lpbuffer0 = Mid(Lpbuffer, comma1 + 1)
         'find the port
-        wp1 = InStr(Lpbuffer0, ",")
+        wp1 = InStr(Lpbuffer0 & ",", ",")
         driver = VB.Left(Lpbuffer0, wp1 - 1)
         informu = informu & q & "Driver = " & driver
         port0 = Mid(Lpbuffer, comma1 + wp1 + 1)
