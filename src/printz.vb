@@ -2616,7 +2616,7 @@ again:
             End If
         Next p0
 
-        If nbvirgules > p0 Then
+        If nbvirgules >= p0 Then
             PrintLine(newfn(nf, 1), infox(nbvirgules))
         Else
             PrintLine(newfn(nf, 1), "")

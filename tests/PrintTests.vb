@@ -249,4 +249,22 @@ Public Class PrintTests
             Assert.Equal(Color.Red.ToArgb(), page.GetPixel(p.X, p.Y).ToArgb())
         Next
     End Sub
+
+    ' A line written field by field to a file of the program's keeps its last field, with or without commas.
+    <Fact>
+    Public Sub LineWrittenByFieldsKeepsItsLastField()
+        Start.Once()
+        Dim f As String = IO.Path.GetTempFileName()
+        Try
+            PRINCIPZ.newfm(14) = f
+            PRINCIPZ.opnfn(14, "")
+            printz.newfprint1(14, "x=1,y")
+            printz.newfprint1(14, "abc")
+            PRINCIPZ.pclose(PRINCIPZ.newfn(14, 1))
+            Assert.Equal({"x=1".PadRight(14) & "y", "abc"}, IO.File.ReadAllLines(f).Skip(1)) 'after the date line of the opening
+        Finally
+            PRINCIPZ.newfm(14) = ""
+            IO.File.Delete(f)
+        End Try
+    End Sub
 End Class
