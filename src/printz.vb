@@ -1490,6 +1490,8 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
                 resolvind(d, e, sp)
                 If dpjparp(5) > 0 Then sp = 2 Else sp = 1
 
+                dpjparp(3) = fc.front
+                dpjparp(4) = fc.back
                 pchangefillcolor(sp, fc.front, fc.back, 1)
 
 
@@ -1497,8 +1499,8 @@ Private Const RC_STRETCHDIB As Int32 = &H2000
 
                 vbprinter.fillcolor = ColorTranslator.FromWin32(fc.back)
                 If dpjparp(5) > 0 Then sp = 2 Else sp = 1
-                ' Only this branch stores the colors in dpjparp(3) and (4), which prz_fillstyle
-                ' and prs_fillcolor read.
+                ' This branch and tpfm 2 store the colors in dpjparp(3) and (4), which
+                ' prz_fillstyle and prs_fillcolor read.
                 dpjparp(3) = fc.front
                 dpjparp(4) = fc.back
                 pchangefillcolor(sp, fc.front, fc.back, 1)

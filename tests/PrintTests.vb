@@ -267,4 +267,14 @@ Public Class PrintTests
             IO.File.Delete(f)
         End Try
     End Sub
+
+    ' The fill colors given for the page are kept for its fill style, and read back.
+    <Fact>
+    Public Sub FillColorsForThePageAreKept()
+        Start.Once()
+        Dim c As New gcolors With {.front = QBColor(12), .back = QBColor(9)}
+        printz.prz_brushcolors(c, 0, 0)
+        Dim r As gcolors = printz.prs_fillcolor(1)
+        Assert.Equal({c.front, c.back}, {r.front, r.back})
+    End Sub
 End Class
