@@ -1249,6 +1249,7 @@ errorhand:
 				PRINCIPZ.fiche2.decalxi = 0
 				FilePut(2, PRINCIPZ.fiche2, PRINCIPZ.nbc)
 			Else
+				FileGet(2, PRINCIPZ.fiche2, lig1)
 				PRINCIPZ.fiche2.nomi = operator_Renamed(oper) & " on " & MESSAGIZ.mess(577) & word1 & ", " & word2
 				FilePut(2, PRINCIPZ.fiche2, lig1)
 			End If

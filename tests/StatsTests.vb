@@ -66,10 +66,11 @@ Public Class StatsTests
         Dim before() As Byte = IO.File.ReadAllBytes(f)
         Job("traitement-multi", {"2", "c1-c2", "c1", "", "2", "c1-c2", "", "annul"}, f, "no", "no", "1", "", "1", "")
         Assert.Equal(before, IO.File.ReadAllBytes(f))
-        ' c1 becomes c1 + c2 and the job ends; Cancel at the title keeps the old one.
+        ' c1 becomes c1 + c2, keeping its own colour (1, where c2 has 2), and the job ends; Cancel at the title keeps the old one.
         Job("traitement-multi", {"2", "c1-c2", "c1", "", "0", "annul"}, f, "no", "no", "1", "")
         Dim b() As Byte = IO.File.ReadAllBytes(f)
         Assert.Equal("deux courbes", Text.Encoding.ASCII.GetString(b, 27, 12))
+        Assert.Equal(1S, BitConverter.ToInt16(b, 103 + 52))
         Assert.Equal({4.0, 16.0, 1.0}, {BitConverter.ToDouble(b, Pos(1) + 8), BitConverter.ToDouble(b, Pos(5) + 8), BitConverter.ToDouble(b, Pos(6) + 8)})
     End Sub
 
