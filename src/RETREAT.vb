@@ -414,7 +414,7 @@ Module RETREAT
 
 405:			absord(opeindice) = UCase(MESSAGIZ.dinputbox(MESSAGIZ.mess(857), MESSAGIZ.mess(475), MESSAGIZ.mess(878), 0, 0))
 				' The prompt repeats until the answer is X or Y; antss keeps that answer for the
-				' computation.
+				' formula text.
 				If absord(opeindice) <> "X" And absord(opeindice) <> "Y" Then GoTo 405
 				antss = absord(opeindice)
 
@@ -596,14 +596,7 @@ Module RETREAT
 				Else
 					absmm = PRINCIPZ.fiche.absc
 				End If
-				' recoor is read from the axis in antss. antss holds the axis chosen for the most
-				' recent function-of-coordinate step, and recoor is not updated between steps.
 				' absmm starts from the result axis yyy.
-				If antss = "Y" Then
-					recoor = PRINCIPZ.fiche.ordo
-				Else
-					recoor = PRINCIPZ.fiche.absc
-				End If
 654:			On Error GoTo 1125
 				'boucle pour operation suivantes
 656:			For pnt = 1 To elemow Step +1
@@ -669,6 +662,12 @@ Module RETREAT
 							End Select
 780:
 						Else
+							' recoor is read from the axis chosen for this step, absord(pnt).
+							If absord(pnt) = "Y" Then
+								recoor = PRINCIPZ.fiche.ordo
+							Else
+								recoor = PRINCIPZ.fiche.absc
+							End If
 790:						Select Case fonction(pnt)
 
 								Case 1
