@@ -677,7 +677,7 @@ Module RETREAT
 									veror = CSng(Math.Cos(recoor))
 
 								Case 3
-									If Math.Cos(absmm) <> 0 Then
+									If Math.Cos(recoor) <> 0 Then
 										veror = CSng(Math.Tan(recoor))
 									Else
 										veror = 0
@@ -688,7 +688,7 @@ Module RETREAT
 									veror = CSng(Math.Abs(recoor))
 
 								Case 5
-									If absmm > 0 Then
+									If recoor > 0 Then
 										veror = CSng(Math.Log(recoor))
 									Else
 										veror = 0
