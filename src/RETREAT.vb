@@ -160,6 +160,7 @@ Module RETREAT
 		Dim posfon() As Short
 		Dim posop() As Short
 		Dim absord() As String
+		Dim garde() As Object
 		Dim opeindice As Short
 		Dim elemow As Short
 		Dim numpt As Integer
@@ -242,10 +243,11 @@ Module RETREAT
 						Select Case choix
 
 							Case 6
-								' Jumping to label 642 skips the array reset below. The steps
-								' applied are therefore those still held in the step arrays and
-								' opeindice from the last formula entered.
+								' Jumping to label 642 skips the array reset below. The steps of
+								' the last formula accepted, kept in garde, go back into the step
+								' arrays and opeindice, over any formula entered and refused since.
 								supablo(ligcou) = supablo(ligcou - subcou)
+								opunun = garde(0) : aveccossin = garde(1) : operation = garde(2) : coroper = garde(3) : fonction = garde(4) : posfon = garde(5) : absord = garde(6) : opeindice = garde(7)
 								GoTo 642
 
 							Case 2
@@ -550,6 +552,7 @@ Module RETREAT
 				supablo(ligcou) = ""
 				GoTo 1200
 			End If
+			garde = New Object() {opunun, aveccossin, operation, coroper, fonction, posfon, absord, opeindice}
 
 642:		elemow = opeindice
 			numpt = 1

@@ -59,6 +59,16 @@ Public Class StatsTests
     End Sub
 
     <Fact>
+    Public Sub MonoStepsReadTheirOwnAxisAndAReusedFormulaIsTheOneShown()
+        Dim f As String = Copie()
+        ' Curve 1: Y - id(Y) + Log(X) gives ln x. Curve 2 refuses Y + 100, starts again and takes curve 1's formula.
+        Job("traitement-mono", {}, "", f, "no", "no", "1", "2", "", "no", "8", "Y", "", "1", "1", "", "no", "5", "X", "no", "", "Y",
+            "no", "1", "1", "", "", "100", "no", "no", "", "", "Y")
+        Dim b() As Byte = IO.File.ReadAllBytes(f)
+        Assert.Equal({0.6931, 0.6931}, {Math.Round(BitConverter.ToDouble(b, Pos(2) + 8), 4), Math.Round(BitConverter.ToDouble(b, Pos(7) + 8), 4)})
+    End Sub
+
+    <Fact>
     Public Sub MultiAddsOneCurveToAnother()
         Dim f As String = Copie()
         ' c1 becomes c1 + c2, then a third curve c1 + c2 is added; Cancel at "other transformations?" puts the file back
