@@ -910,6 +910,7 @@ L3:
                         End If
 6322:
                     End If
+                    limi1 = 1
 6325:               Do While reponse
 6330:                   reponse = mfind.FindNext()
 6335:                   If reponse Then
