@@ -1021,8 +1021,8 @@ L4:
         finsel = ""
         Exit Sub
 ' Error 3426 is skipped and reading continues with the next statement. Errors 3070 or 3077 clear
-' every criterion up to curve g, set sqlind to "new" and sele to 0. Every error then leaves
-' through L4.
+' every criterion up to curve g, set sqlind to "new" and sele to 0. Any other error is shown with
+' its own text. Every error then leaves through L4.
 L5:
 14500:  If Err.Number = 3426 Then
             Resume Next
@@ -1038,6 +1038,8 @@ L5:
 114540:     drz_cls(101, 0)
             drz_print(101, 0, mess(371, 0), 0, 0)
 14580:
+        Else
+            reponse = showmess(0, ErrorToString(), 16, mess(98, 0))
         End If
 14590:  Resume L4
     End Sub

@@ -52,6 +52,15 @@ Public Class ImportTests
         Assert.Equal(2, PRINCIPZ.maxpt)
     End Sub
 
+    ' Ordinates taken from the text field nom ('a'): the read fails and its error is shown; the selection starts
+    ' again, and the user closes the window.
+    <Fact>
+    Public Sub AnOdbcValueThatIsNoNumberShowsTheError()
+        Dim d As String = Sqlite("texte")
+        Dim shown As String = Import("", {"", "!sélectionner", "", "", "x", "!suivant", "!suivant", "!sélectionner", "y", "!finselect", "!commande3"}, {"texte", "mesures", d})
+        Assert.Contains("'Single'", shown)
+    End Sub
+
     ' A Btrieve file (.dat, in a folder of its own) that no reader here reads: opening it gives the program's own
     ' import error, answered No (stop).
     <Fact>
