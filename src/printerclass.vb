@@ -291,6 +291,10 @@ Public Class printerclass
         Pages(0).scalewidth = prnscalewidth
         Pages(0).scaletop = prnscaletop
         Pages(0).scaleleft = prnscaleleft
+        ' The user scale, the starting mode, covers the printable area in page units until scales
+        ' or the scale properties change it.
+        vbscaleheight = prnscaleheight
+        vbscalewidth = prnscalewidth
 
         setfigures()
         ' diminfo is a structure, so this stores a copy. The printing loops read the zero counts
