@@ -627,11 +627,11 @@ L2:
 
         ge = printergraphics(MyDoc.PrinterSettings)
 
-        ' Measured sizes are divided by 100 and taken as inches (mode 5) before conversion into
-        ' the text's scale mode.
+        ' The margin and measured sizes, in hundredths of an inch, are divided by 100 and taken as
+        ' inches (mode 5) before conversion into the text's scale mode.
         Select Case infosup
             Case 0
-                vbCurrentX.absc = convertto(vbScaleMode, myscalemode, PageSetup.Margins.Left, 1)
+                vbCurrentX.absc = convertto(5, myscalemode, PageSetup.Margins.Left / 100, 1)
 
                 vbCurrentX.scm = myscalemode
 

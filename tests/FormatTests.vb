@@ -26,4 +26,16 @@ Public Class FormatTests
         CENTERZ.factorfax(0)
         Assert.Equal(ofone, PRINCIPZ.fax)
     End Sub
+
+    <Fact>
+    Public Sub APrintedLineOnThePrinterClassGoesDownAndBackToTheMargin()
+        PRINCIPZ.tpfm = 3 : printz.pzcase = 1
+        printz.setprinter("") 'a new printerclass, its scale not yet set
+        Dim y As Single = printz.prs_currenty(1)
+        printz.prz_print("ligne", 0)
+        Assert.True(printz.prs_currenty(1) > y)
+        printz.prz_scalewidth(0, 2000)
+        printz.prz_print("ligne", 0) 'the margin, in hundredths of an inch, in the user scale
+        Assert.Equal(PRINCIPZ.vbprinter.convertfromPU(0, printerclass.PageSetup.Margins.Left, 1), printz.prs_currentx(1), 1)
+    End Sub
 End Class
