@@ -222,7 +222,7 @@ Public Class printerclass
     Private currentfillcolor As Color
     Private currentdrawcolor As Color
     Private currentdrawstyle As VBDrawStyleConstants = VBDrawStyleConstants.vbDSSolid
-    Private currentdrawwidth As Short
+    Private currentdrawwidth As Short = 1
     'end manual changes
     Private currentFillStyle As VB6FillStyleConstants = VB6FillStyleConstants.vb6FSTransparent
     Private innerorientation As pageorientation
