@@ -1046,9 +1046,9 @@ L5:
                         Pages(PageIndex).Circles(mylc).radius, 1)
                     radiusy = converttoPU(Pages(PageIndex).Circles(mylc).uscalemode, _
                         Pages(PageIndex).Circles(mylc).radius, 2)
-                    ' changesm returns the mode unchanged, but as a side effect it also converts
-                    ' the current position and scale fields into that mode.
-                    scmod = changesm(Pages(PageIndex).Circles(mylc).uscalemode)
+                    ' The circle's own recorded mode, taken as is: printing leaves the current
+                    ' position and scale fields as they are.
+                    scmod = Pages(PageIndex).Circles(mylc).uscalemode
                     myPoint.X = CSng(converttoPU(scmod, _
                         Pages(PageIndex).Circles(mylc).center.X, 1))
                     myPoint.Y = CSng(converttoPU(scmod, _
@@ -1111,7 +1111,7 @@ L5:
                 For mylc = 0 To Pages(PageIndex).Polygons.Length - 1
                     myjcd = Pages(PageIndex).Polygons(mylc).npnt
                     mynbc = Pages(PageIndex).Polygons(mylc).nbc
-                    scmod = changesm(Pages(PageIndex).Polygons(mylc).uscalemode)
+                    scmod = Pages(PageIndex).Polygons(mylc).uscalemode
                     ' npnt is the last index, so the array holds npnt + 1 vertices.
                     ReDim polypoints(myjcd)
                     For f = 1 To nbc
@@ -1153,10 +1153,9 @@ L5:
                     End If
                     TString = Pages(PageIndex).Texts(mylc).supvbinfo
                     solidbrush.Color = Pages(PageIndex).Texts(mylc).acolor
-                    ' Both branches convert with the text's own recorded mode. The first also
-                    ' triggers changesm's side effects.
+                    ' Both branches convert with the text's own recorded mode.
                     If Not (Pages(PageIndex).Texts(mylc).uscalemode = vbScaleMode) Then
-                        scmod = changesm(Pages(PageIndex).Texts(mylc).uscalemode)
+                        scmod = Pages(PageIndex).Texts(mylc).uscalemode
                         x = converttoPU(scmod, Pages(PageIndex).Texts(mylc).upx, 1)
                         myy = converttoPU(scmod, Pages(PageIndex).Texts(mylc).upy, 2)
                     Else
