@@ -1042,10 +1042,12 @@ L5:
         If "N" = "O" And withcircles = 1 Or 1 Then
             If Not IsNothing(Pages(PageIndex).Circles) Then
                 For mylc = 0 To Pages(PageIndex).Circles.Length - 1 - dimfig.nbcirczer
+                    ' The radius is a length: the converted origin is taken off, so a user scale's
+                    ' left and top do not change it.
                     radiusx = converttoPU(Pages(PageIndex).Circles(mylc).uscalemode, _
-                        Pages(PageIndex).Circles(mylc).radius, 1)
+                        Pages(PageIndex).Circles(mylc).radius, 1) - converttoPU(Pages(PageIndex).Circles(mylc).uscalemode, 0, 1)
                     radiusy = converttoPU(Pages(PageIndex).Circles(mylc).uscalemode, _
-                        Pages(PageIndex).Circles(mylc).radius, 2)
+                        Pages(PageIndex).Circles(mylc).radius, 2) - converttoPU(Pages(PageIndex).Circles(mylc).uscalemode, 0, 2)
                     ' The circle's own recorded mode, taken as is: printing leaves the current
                     ' position and scale fields as they are.
                     scmod = Pages(PageIndex).Circles(mylc).uscalemode
@@ -1172,8 +1174,8 @@ L5:
                 For mylc = 0 To Pages(PageIndex).points.Length - 1 - dimfig.nbpntzer
                     mywidth = converttoPU(Pages(PageIndex).points(mylc).uscalemode, Pages(PageIndex).points(mylc).recta.Left, 1)
                     myheight = converttoPU(Pages(PageIndex).points(mylc).uscalemode, Pages(PageIndex).points(mylc).recta.Top, 2)
-                    ptwidth = converttoPU(Pages(PageIndex).points(mylc).uscalemode, Pages(PageIndex).points(mylc).recta.Width, 1)
-                    ptheight = converttoPU(Pages(PageIndex).points(mylc).uscalemode, Pages(PageIndex).points(mylc).recta.Height, 2)
+                    ptwidth = converttoPU(Pages(PageIndex).points(mylc).uscalemode, Pages(PageIndex).points(mylc).recta.Width, 1) - converttoPU(Pages(PageIndex).points(mylc).uscalemode, 0, 1)
+                    ptheight = converttoPU(Pages(PageIndex).points(mylc).uscalemode, Pages(PageIndex).points(mylc).recta.Height, 2) - converttoPU(Pages(PageIndex).points(mylc).uscalemode, 0, 2)
                     ptx = converttoPU(Pages(PageIndex).points(mylc).uscalemode, Pages(PageIndex).points(mylc).centre.X, 1)
                     pty = converttoPU(Pages(PageIndex).points(mylc).uscalemode, Pages(PageIndex).points(mylc).centre.Y, 2)
                     'end manual changes
