@@ -1116,7 +1116,7 @@ L5:
                     scmod = Pages(PageIndex).Polygons(mylc).uscalemode
                     ' npnt is the last index, so the array holds npnt + 1 vertices.
                     ReDim polypoints(myjcd)
-                    For f = 1 To nbc
+                    For f = 1 To mynbc
                         For myjc = 0 To myjcd
                             polypoints(myjc).X = converttoPU(scmod, _
                                 Pages(PageIndex).Polygons(mylc).points(f, myjc).X, 1)
@@ -1127,7 +1127,7 @@ L5:
                             intCurrentX = polypoints(myjc).X
                             intCurrentY = polypoints(myjc).Y
                         Next
-                    Next
+                    ' Each row is a polygon of its own, drawn and filled before the next.
                     pen.Color = Pages(PageIndex).Polygons(mylc).drawcolor
                     e.Graphics.DrawPolygon(pen, polypoints)
                     If Pages(PageIndex).Polygons(mylc).FillStyle = VB6FillStyleConstants.vb6FSTransparent Then
@@ -1144,6 +1144,7 @@ L5:
                             converttoHS(hs), Pages(PageIndex).Polygons(mylc).drawcolor, _
                             Pages(PageIndex).Polygons(mylc).FillColor), polypoints)
                     End If
+                    Next
                 Next
             End If
         End If
