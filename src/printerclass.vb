@@ -917,7 +917,7 @@ L5:
                 For mylc = 0 To Pages(PageIndex).pictures.Length - 1
                     Dim im As Image = Image.FromFile(Pages(PageIndex).pictures(mylc).picname)
                     Dim filepix = im.PixelFormat
-                    ' Both DrawImage calls take the whole image, in pixels, as the source.
+                    ' The rectangle DrawImage calls take the whole image, in pixels, as the source.
                     Dim myrect As New Rectangle(0, 0, im.Width, im.Height)
                     Dim myrect1 As Rectangle
                     ' A "backpic" fills from the axis to the page edge, on the side its
@@ -947,6 +947,10 @@ L5:
                         End If
 
                         e.Graphics.DrawImage(im, myrect1, myrect, GraphicsUnit.Pixel)
+                    ElseIf Not IsNothing(Pages(PageIndex).pictures(mylc).triplet) Then
+                        ' A triplet gives the destination's upper-left, upper-right and lower-left
+                        ' corners, for the source rectangle recorded with it.
+                        e.Graphics.DrawImage(im, Pages(PageIndex).pictures(mylc).triplet, Pages(PageIndex).pictures(mylc).srcrect, GraphicsUnit.Pixel)
                     Else
                         e.Graphics.DrawImage(im, Pages(PageIndex).pictures(mylc).destrect, myrect, GraphicsUnit.Pixel)
                     End If
