@@ -37,7 +37,7 @@ Friend Class Feuille5
         Dim ok As String
         Dim zeichn, clipsel, tirets As String
         Dim clpbrdtxt As String
-		Dim zeile() As String
+		Dim zeile(), lignes() As String
 		Dim i As Short
         Dim s As String
         Dim boute, src, ck As Short
@@ -116,6 +116,13 @@ Friend Class Feuille5
 190:
                 clpbrdtxt = ""
                 If program = "assist" Then
+                    ' The help text is shared out, line by line, over the pages that the dialog
+                    ' offered at first (1 to amplitzmax, within the dialog's highest page).
+                    lignes = Texte1.Lines
+                    For jjj = 0 To UBound(lignes)
+                        anz1 = 1 + jjj * Math.Min(amplitzmax, Feuille6.Dialogue1Print.PrinterSettings.MaximumPage) \ (UBound(lignes) + 1)
+                        zeile(anz1) = zeile(anz1) & lignes(jjj) & q
+                    Next
                 Else
                     ' The upper bound is cpt2max + 1, so indices 1 to cpt2max from écrand are
                     ' valid.
