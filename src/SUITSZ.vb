@@ -541,9 +541,11 @@ L5:
 29100:
             ta(c, i) = yfunc2(c, i, ta(c, i - 1))
             ' When yfunc2 sets resultq to "x", nothing is written and k and j do not advance,
-            ' so the curve can hold fewer than nt2 points. "w" asks for the coefficients again
-            ' before the point is recorded.
+            ' so the curve can hold fewer than nt2 points; the abscissa still counts the point,
+            ' so the next ones keep their own. "w" asks for the coefficients again before the
+            ' point is recorded.
             If resultq = "x" Then
+                tbb(c, i) = tbb(c, i - 1) + 1
             Else
                 If resultq = "w" Then
                     Call entercof()
