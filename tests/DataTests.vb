@@ -172,12 +172,7 @@ Public Class DataTests
                 p.Texte2.Text = If(p.RichText1p.Text.StartsWith("Do you confirm the displayed lines as comments"), "n", If(p.RichText1p.Text.StartsWith("Enter the interval"), "1-1", ""))
                 p.Commande1.PerformClick()
             End Sub
-        Menu()
-        Using a As New Answers(), d As New Typist(a, Dialog, f), g As New Typist(a, GetType(Feuille1)), m As New Typist(a, MessageBoxes, "!Yes"),
-              q As New Typist(a, GetType(Feuille3), reply, reply, reply, reply, reply, reply)
-            PRINCIPZ.launchmod("détection")
-            PRINCIPZ.launchmod("sauvegarder")
-        End Using
+        DetectAndSave(f, reply)
         ' Title line 1, after the points: a mark, the comment (70), the name (10), a spare.
         Dim t As String = System.Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(f), 291, 82).Replace(ChrW(0), " ")
         Assert.Equal({"", "Temp"}, {Trim(t.Substring(1, 70)), Trim(t.Substring(71, 10))})
@@ -220,17 +215,22 @@ Public Class DataTests
                 p.Texte2.Text = If(t.Contains("as tunings") And Not t.Contains("Confirmation request"), "n", If(t.StartsWith("Enter the interval"), "1-1", ""))
                 p.Commande1.PerformClick()
             End Sub
+        DetectAndSave(f, reply)
+        ' Settings line 1 follows the 25 title lines (82 bytes each, from byte 293); its mark is its byte 42.
+        Assert.Equal(AscW("#"), IO.File.ReadAllBytes(f).ElementAtOrDefault(293 + 25 * 82 + 42))
+    End Sub
+
+    '----- helpers
+
+    ' Update > Detection on f, each question of Feuille3 answered by reply and message boxes with Yes; then File > Save.
+    Private Shared Sub DetectAndSave(f As String, reply As Action(Of Form))
         Menu()
         Using a As New Answers(), d As New Typist(a, Dialog, f), g As New Typist(a, GetType(Feuille1)), m As New Typist(a, MessageBoxes, "!Yes"),
               q As New Typist(a, GetType(Feuille3), reply, reply, reply, reply, reply, reply)
             PRINCIPZ.launchmod("détection")
             PRINCIPZ.launchmod("sauvegarder")
         End Using
-        ' Settings line 1 follows the 25 title lines (82 bytes each, from byte 293); its mark is its byte 42.
-        Assert.Equal(AscW("#"), IO.File.ReadAllBytes(f).ElementAtOrDefault(293 + 25 * 82 + 42))
     End Sub
-
-    '----- helpers
 
     ' A copy of a file of tests/data in a new folder.
     Friend Shared Function Copie(name As String, <CallerFilePath> Optional here As String = "") As String
